@@ -16,26 +16,6 @@ Partial Public Class ZenreNiaRoofAntiSag
 
     '==============ZenreNia Diagonal Brace START==================
 
-    Public Property DiagonalBraceType As String
-    Public Property LotOrPhase As String
-    Public Property MinimumDiagonalBraceAngle As Double
-    Public Property MaximumDiagonalBraceAngle As Double
-
-    Public Property DiagonalBraceMaterial As String
-    Public Property DiagonalBraceCoating As String
-    Public Property DiagonalBraceName As String
-    Public Property DiagonalBraceCommodity As String
-    Public Property DiagonalBracePrefix As String
-    Public Property DiagonalBraceRoleName As String
-    Public Property DiagonalBraceOthers As String
-
-    Public Property DiagonalBraceHeaMaterial As String
-    Public Property DiagonalBraceHeaCoating As String
-    Public Property DiagonalBraceHeaName As String
-    Public Property DiagonalBraceHeaCommodity As String
-    Public Property DiagonalBraceHeaPrefix As String
-    Public Property DiagonalBraceHeaRoleName As String
-    Public Property DiagonalBraceHeaOthers As String
 
     Private Function GetSideRailCleatDistToSysCS(ByVal cleat As StraightBeam, ByVal eBeam As StraightBeam) As Double
         Dim cleatWebBolt As Bolt

@@ -391,7 +391,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             m_EavesBraceCleatRole = ConstructRole(EavesBraceCleatRoleName & "#6" & m_RailCount & m_RowCount, eClassType.MemBeam, False)
             Call RoofAntiSagBase1.EnableBeamAttributes(m_EavesBraceCleatRole)
 
-            Call m_EavesBraceCleatRole.set_Attribute(eAttributeCodes.Staad_Cable, 0)
+            m_EavesBraceCleatRole.Attribute(eAttributeCodes.Staad_Cable) = 0
 
             Dim eavesHangerBottomCleat As StraightBeam = ThisJoint.CreateStraightBeam(EavesBraceData.BottomCleatClassName, EavesBraceData.BottomCleatSectionName, m_EavesBraceCleatRole, originPoint, endPoint, tmpCS)
             With eavesHangerBottomCleat

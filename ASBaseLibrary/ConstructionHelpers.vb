@@ -1,0 +1,14 @@
+Public Module ConstructionHelpers
+    Public Function ConstructVector3d(x As Double, y As Double, z As Double) As DSCGEOMCOMLib.Vector3d
+        Return Nothing
+    End Function
+    Public Function ConstructRole(name As String, classType As AstSTEELAUTOMATIONLib.eClassType, Optional flag As Boolean = False) As AstSTEELAUTOMATIONLib.Role
+        Return Nothing
+    End Function
+    ' imported only (ZenreNiaRoofAntiSag.5.vb: Imports ASBaseLibrary.ConstructionHelpers.DetailingHelpers); nothing observed resolving through it
+    Public Class DetailingHelpers
+    End Class
+    ' imported only (ZenreNiaRoofAntiSag.5.vb); nothing observed resolving through it
+    Public Class MemberHelpers
+    End Class
+End Module

@@ -1,0 +1,35 @@
+Public Enum ePersistency
+    epPerJoint
+    epPerPart
+    Job
+    Joint
+    OLEOnly
+    Persistent
+    XYZData
+End Enum
+' placement uncertain: used unqualified in rule files that import only ASBaseLibrary
+Public Enum PromptTypeEnum
+    BraceEndClearance
+    DiagonalBraceAttachmentToBracket
+    DiagonalBraceChannelOrientation
+    DiagonalBraceOffset
+    EavesThickness
+    FixedDistance
+    HILIFTLEFTEND
+    HILIFTRIGHTEND
+    SagSteelFlangeWidth
+    StrutHeight
+    StrutMaterialThick
+    StrutOffset
+    WorkPoint
+    ZenreNiaCantileverSystem
+    ZenreNiaDiagonalHeavy
+    ZenreNiaEavesTieType
+    ZenreNiaRestraintSystem
+    ZenreNiaRoofAntiSag
+    ZenreNiaStrutCommodity
+End Enum
+' placement uncertain (as PromptTypeEnum)
+Public Enum PromptBitmapEnum
+    ZenreNiaBitmap_96
+End Enum

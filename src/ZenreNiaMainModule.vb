@@ -1,0 +1,4 @@
+' Names shared by the ZenreNia rules.
+Public Module ZenreNiaMainModule
+    Public Const ManufacturerName_ZenreNia As String = "ZenreNia"
+End Module

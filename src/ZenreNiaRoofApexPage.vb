@@ -1,0 +1,3 @@
+Public Class ZenreNiaRoofApexPage
+    Inherits ASBaseLibrary.ASPropertyPageBase
+End Class

@@ -96,7 +96,15 @@ Public Class ASRuleBase
             pFiler.WriteItem(entry.Key, entry.Value)
         Next
     End Sub
+    ''' <summary>Hands the pages the rule added to Dialogs to the host, each showing this rule, under their titles.</summary>
     Public Overridable Sub GetUserPages(pagesRet As RulePageArray, pPropSheetData As PropertySheetData) Implements IRule.GetUserPages
+        pPropSheetData.Title = GeneralHelpers.DatabaseUtilities.GetUPSString(Dialogs.MainTitle)
+        For Each entry As KeyValuePair(Of ASPropertyPageBase, Integer) In Dialogs.Pending
+            entry.Key.CurrentRule = Me
+            pagesRet.Add(entry.Key, GeneralHelpers.DatabaseUtilities.GetUPSString(entry.Value))
+            Dialogs.Opened(entry.Key)
+        Next
+        Dialogs.Pending.Clear()
     End Sub
     Public Overridable Sub GetExportData(pExportFiler As IRuleExportFiler) Implements IRule.GetExportData
     End Sub

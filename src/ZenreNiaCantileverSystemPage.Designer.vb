@@ -36,6 +36,8 @@ Partial Class ZenreNiaCantileverSystemPage
         Me.CantiLeverPositionList.Location = New System.Drawing.Point(8, 8)
         Me.CantiLeverPositionList.Name = "CantiLeverPositionList"
         Me.CantiLeverPositionList.OcxState = CType(resources.GetObject("CantiLeverPositionList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CantiLeverPositionList.tableName = "UK_CMB_Side_Types_2"
+        Me.CantiLeverPositionList.Caption = "Cantilever position"
         Me.CantiLeverPositionList.Size = New System.Drawing.Size(295, 21)
         Me.CantiLeverPositionList.TabIndex = 1
         '
@@ -44,6 +46,7 @@ Partial Class ZenreNiaCantileverSystemPage
         Me.CantiLeverRestraintOffsetEdit.Location = New System.Drawing.Point(8, 32)
         Me.CantiLeverRestraintOffsetEdit.Name = "CantiLeverRestraintOffsetEdit"
         Me.CantiLeverRestraintOffsetEdit.OcxState = CType(resources.GetObject("CantiLeverRestraintOffsetEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CantiLeverRestraintOffsetEdit.Caption = "Restraint offset"
         Me.CantiLeverRestraintOffsetEdit.Size = New System.Drawing.Size(275, 21)
         Me.CantiLeverRestraintOffsetEdit.TabIndex = 2
         '
@@ -52,6 +55,8 @@ Partial Class ZenreNiaCantileverSystemPage
         Me.CantiLeverRestraintType.Location = New System.Drawing.Point(8, 56)
         Me.CantiLeverRestraintType.Name = "CantiLeverRestraintType"
         Me.CantiLeverRestraintType.OcxState = CType(resources.GetObject("CantiLeverRestraintType.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CantiLeverRestraintType.tableName = "UK_CMB_RestraintType_6"
+        Me.CantiLeverRestraintType.Caption = "Restraint type"
         Me.CantiLeverRestraintType.Size = New System.Drawing.Size(295, 21)
         Me.CantiLeverRestraintType.TabIndex = 3
         '
@@ -60,6 +65,7 @@ Partial Class ZenreNiaCantileverSystemPage
         Me.Sheet4Bitmap.Location = New System.Drawing.Point(309, 8)
         Me.Sheet4Bitmap.Name = "Sheet4Bitmap"
         Me.Sheet4Bitmap.OcxState = CType(resources.GetObject("Sheet4Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet4Bitmap.Key = 21041
         Me.Sheet4Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet4Bitmap.TabIndex = 36
         '

@@ -32,6 +32,8 @@ Partial Class ZenreNiaEavesTiePage
         Me.EavesTieTypeList.Location = New System.Drawing.Point(8, 8)
         Me.EavesTieTypeList.Name = "EavesTieTypeList"
         Me.EavesTieTypeList.OcxState = CType(resources.GetObject("EavesTieTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.EavesTieTypeList.tableName = "UK_CMB_EavesTieType_2"
+        Me.EavesTieTypeList.Caption = "Eaves tie type"
         Me.EavesTieTypeList.Size = New System.Drawing.Size(295, 21)
         Me.EavesTieTypeList.TabIndex = 1
         '

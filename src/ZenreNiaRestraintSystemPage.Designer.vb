@@ -55,6 +55,8 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.RestraintTypeList.Location = New Point(8, 8)
         Me.RestraintTypeList.Name = "RestraintTypeList"
         Me.RestraintTypeList.OcxState = CType(resources.GetObject("RestraintTypeList.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.RestraintTypeList.tableName = "UK_CMB_AntiSagStrutSysType_2"
+        Me.RestraintTypeList.Caption = "Restraint system"
         Me.RestraintTypeList.Size = New Size(295, 21)
         Me.RestraintTypeList.TabIndex = 0
         '
@@ -63,6 +65,7 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.SystemSettingOut1Edit.Location = New Point(8, 32)
         Me.SystemSettingOut1Edit.Name = "SystemSettingOut1Edit"
         Me.SystemSettingOut1Edit.OcxState = CType(resources.GetObject("SystemSettingOut1Edit.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut1Edit.Caption = "Setting out 1"
         Me.SystemSettingOut1Edit.Size = New Size(275, 21)
         Me.SystemSettingOut1Edit.TabIndex = 1
         '
@@ -71,6 +74,7 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.SystemSettingOut2Edit.Location = New Point(8, 56)
         Me.SystemSettingOut2Edit.Name = "SystemSettingOut2Edit"
         Me.SystemSettingOut2Edit.OcxState = CType(resources.GetObject("SystemSettingOut2Edit.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut2Edit.Caption = "Setting out 2"
         Me.SystemSettingOut2Edit.Size = New Size(275, 21)
         Me.SystemSettingOut2Edit.TabIndex = 2
         '
@@ -79,6 +83,7 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.SystemSettingOut3Edit.Location = New Point(8, 80)
         Me.SystemSettingOut3Edit.Name = "SystemSettingOut3Edit"
         Me.SystemSettingOut3Edit.OcxState = CType(resources.GetObject("SystemSettingOut3Edit.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut3Edit.Caption = "Setting out 3"
         Me.SystemSettingOut3Edit.Size = New Size(275, 21)
         Me.SystemSettingOut3Edit.TabIndex = 3
         '
@@ -87,6 +92,8 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.SystemRoofConditionList.Location = New Point(8, 104)
         Me.SystemRoofConditionList.Name = "SystemRoofConditionList"
         Me.SystemRoofConditionList.OcxState = CType(resources.GetObject("SystemRoofConditionList.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.SystemRoofConditionList.tableName = "UK_CMB_RoofCondition_2"
+        Me.SystemRoofConditionList.Caption = "Roof condition"
         Me.SystemRoofConditionList.Size = New Size(295, 21)
         Me.SystemRoofConditionList.TabIndex = 5
         '
@@ -95,6 +102,8 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.SystemCladdingTypeList.Location = New Point(8, 152)
         Me.SystemCladdingTypeList.Name = "SystemCladdingTypeList"
         Me.SystemCladdingTypeList.OcxState = CType(resources.GetObject("SystemCladdingTypeList.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.SystemCladdingTypeList.tableName = "UK_CMB_RestraintType_4"
+        Me.SystemCladdingTypeList.Caption = "Cladding type"
         Me.SystemCladdingTypeList.Size = New Size(295, 21)
         Me.SystemCladdingTypeList.TabIndex = 6
         '
@@ -103,6 +112,8 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.RestraintSagBarTypeList.Location = New Point(8, 128)
         Me.RestraintSagBarTypeList.Name = "RestraintSagBarTypeList"
         Me.RestraintSagBarTypeList.OcxState = CType(resources.GetObject("RestraintSagBarTypeList.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.RestraintSagBarTypeList.tableName = "UK_CMB_SagBarType"
+        Me.RestraintSagBarTypeList.Caption = "Sag bar type"
         Me.RestraintSagBarTypeList.Size = New Size(295, 21)
         Me.RestraintSagBarTypeList.TabIndex = 7
         '
@@ -111,6 +122,7 @@ Partial Class ZenreNiaRestraintSystemPage
         Me.Sheet1Bitmap.Location = New Point(309, 8)
         Me.Sheet1Bitmap.Name = "Sheet1Bitmap"
         Me.Sheet1Bitmap.OcxState = CType(resources.GetObject("Sheet1Bitmap.OcxState"), Global.System.Windows.Forms.AxHost.State)
+        Me.Sheet1Bitmap.Key = 21035
         Me.Sheet1Bitmap.Size = New Size(200, 200)
         Me.Sheet1Bitmap.TabIndex = 8
         '

@@ -39,6 +39,7 @@ Partial Class ZenreNiaRoofDiagonalPage
       Me.DbDesignRuleCheck.Location = New System.Drawing.Point(8, 8)
       Me.DbDesignRuleCheck.Name = "DbDesignRuleCheck"
       Me.DbDesignRuleCheck.OcxState = CType(resources.GetObject("DbDesignRuleCheck.OcxState"), System.Windows.Forms.AxHost.State)
+      Me.DbDesignRuleCheck.Caption = "Use design rule"
       Me.DbDesignRuleCheck.Size = New System.Drawing.Size(184, 21)
       Me.DbDesignRuleCheck.TabIndex = 0
       '
@@ -47,6 +48,7 @@ Partial Class ZenreNiaRoofDiagonalPage
       Me.AxAstStaticDBTextControl1.Location = New System.Drawing.Point(8, 32)
       Me.AxAstStaticDBTextControl1.Name = "AxAstStaticDBTextControl1"
       Me.AxAstStaticDBTextControl1.OcxState = CType(resources.GetObject("AxAstStaticDBTextControl1.OcxState"), System.Windows.Forms.AxHost.State)
+      Me.AxAstStaticDBTextControl1.Caption = "Braced levels"
       Me.AxAstStaticDBTextControl1.Size = New System.Drawing.Size(148, 21)
       Me.AxAstStaticDBTextControl1.TabIndex = 31
       '
@@ -65,6 +67,8 @@ Partial Class ZenreNiaRoofDiagonalPage
       Me.DbTypeList.Location = New System.Drawing.Point(8, 80)
       Me.DbTypeList.Name = "DbTypeList"
       Me.DbTypeList.OcxState = CType(resources.GetObject("DbTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+      Me.DbTypeList.tableName = "UK_CMB_DiagonalBraceTypes"
+      Me.DbTypeList.Caption = "Brace type"
       Me.DbTypeList.Size = New System.Drawing.Size(295, 21)
       Me.DbTypeList.TabIndex = 33
       '
@@ -73,6 +77,8 @@ Partial Class ZenreNiaRoofDiagonalPage
       Me.DbProfileList.Location = New System.Drawing.Point(8, 56)
       Me.DbProfileList.Name = "DbProfileList"
       Me.DbProfileList.OcxState = CType(resources.GetObject("DbProfileList.OcxState"), System.Windows.Forms.AxHost.State)
+      Me.DbProfileList.tableName = "UK_CMB_DiagonalBraceProfiles"
+      Me.DbProfileList.Caption = "Brace profile"
       Me.DbProfileList.Size = New System.Drawing.Size(295, 21)
       Me.DbProfileList.TabIndex = 34
       '
@@ -81,6 +87,7 @@ Partial Class ZenreNiaRoofDiagonalPage
       Me.Sheet3Bitmap.Location = New System.Drawing.Point(309, 8)
       Me.Sheet3Bitmap.Name = "Sheet3Bitmap"
       Me.Sheet3Bitmap.OcxState = CType(resources.GetObject("Sheet3Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+      Me.Sheet3Bitmap.Key = 21040
       Me.Sheet3Bitmap.Size = New System.Drawing.Size(200, 200)
       Me.Sheet3Bitmap.TabIndex = 35
       '

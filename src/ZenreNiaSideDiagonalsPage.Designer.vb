@@ -49,6 +49,8 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.DbProfileList.Location = New System.Drawing.Point(12, 52)
         Me.DbProfileList.Name = "DbProfileList"
         Me.DbProfileList.OcxState = CType(resources.GetObject("DbProfileList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DbProfileList.tableName = "UK_CMB_DiagonalBraceProfiles"
+        Me.DbProfileList.Caption = "Brace profile"
         Me.DbProfileList.Size = New System.Drawing.Size(295, 21)
         Me.DbProfileList.TabIndex = 38
         '
@@ -57,6 +59,8 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.DbTypeList.Location = New System.Drawing.Point(12, 74)
         Me.DbTypeList.Name = "DbTypeList"
         Me.DbTypeList.OcxState = CType(resources.GetObject("DbTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DbTypeList.tableName = "UK_CMB_DiagonalBraceTypes"
+        Me.DbTypeList.Caption = "Brace type"
         Me.DbTypeList.Size = New System.Drawing.Size(295, 21)
         Me.DbTypeList.TabIndex = 37
         '
@@ -65,6 +69,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.AxAstStaticDBTextControl1.Location = New System.Drawing.Point(12, 30)
         Me.AxAstStaticDBTextControl1.Name = "AxAstStaticDBTextControl1"
         Me.AxAstStaticDBTextControl1.OcxState = CType(resources.GetObject("AxAstStaticDBTextControl1.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.AxAstStaticDBTextControl1.Caption = "Braced levels"
         Me.AxAstStaticDBTextControl1.Size = New System.Drawing.Size(148, 21)
         Me.AxAstStaticDBTextControl1.TabIndex = 36
         '
@@ -73,6 +78,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.DbDesignRuleCheck.Location = New System.Drawing.Point(12, 8)
         Me.DbDesignRuleCheck.Name = "DbDesignRuleCheck"
         Me.DbDesignRuleCheck.OcxState = CType(resources.GetObject("DbDesignRuleCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.DbDesignRuleCheck.Caption = "Use design rule"
         Me.DbDesignRuleCheck.Size = New System.Drawing.Size(184, 21)
         Me.DbDesignRuleCheck.TabIndex = 35
         '
@@ -91,6 +97,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.Sheet4Bitmap.Location = New System.Drawing.Point(313, 10)
         Me.Sheet4Bitmap.Name = "Sheet4Bitmap"
         Me.Sheet4Bitmap.OcxState = CType(resources.GetObject("Sheet4Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet4Bitmap.Key = 21047
         Me.Sheet4Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet4Bitmap.TabIndex = 40
         '
@@ -99,6 +106,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.TopFixingEqualBothSidesCheck.Location = New System.Drawing.Point(12, 140)
         Me.TopFixingEqualBothSidesCheck.Name = "TopFixingEqualBothSidesCheck"
         Me.TopFixingEqualBothSidesCheck.OcxState = CType(resources.GetObject("TopFixingEqualBothSidesCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingEqualBothSidesCheck.Caption = "Equal both sides"
         Me.TopFixingEqualBothSidesCheck.Size = New System.Drawing.Size(184, 21)
         Me.TopFixingEqualBothSidesCheck.TabIndex = 43
         '
@@ -107,6 +115,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.BoltPositionXRightEdit.Location = New System.Drawing.Point(12, 184)
         Me.BoltPositionXRightEdit.Name = "BoltPositionXRightEdit"
         Me.BoltPositionXRightEdit.OcxState = CType(resources.GetObject("BoltPositionXRightEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.BoltPositionXRightEdit.Caption = "Right bolt position"
         Me.BoltPositionXRightEdit.Size = New System.Drawing.Size(275, 21)
         Me.BoltPositionXRightEdit.TabIndex = 45
         '
@@ -115,6 +124,8 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.TopFixingRightList.Location = New System.Drawing.Point(12, 162)
         Me.TopFixingRightList.Name = "TopFixingRightList"
         Me.TopFixingRightList.OcxState = CType(resources.GetObject("TopFixingRightList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingRightList.tableName = "UK_CMB_TopFixing"
+        Me.TopFixingRightList.Caption = "Right top fixing"
         Me.TopFixingRightList.Size = New System.Drawing.Size(295, 21)
         Me.TopFixingRightList.TabIndex = 44
         '
@@ -123,6 +134,7 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.BoltPositionXLeftEdit.Location = New System.Drawing.Point(12, 118)
         Me.BoltPositionXLeftEdit.Name = "BoltPositionXLeftEdit"
         Me.BoltPositionXLeftEdit.OcxState = CType(resources.GetObject("BoltPositionXLeftEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.BoltPositionXLeftEdit.Caption = "Left bolt position"
         Me.BoltPositionXLeftEdit.Size = New System.Drawing.Size(275, 21)
         Me.BoltPositionXLeftEdit.TabIndex = 42
         '
@@ -131,6 +143,8 @@ Partial Class ZenreNiaSideDiagonalsPage
         Me.TopFixingLeftList.Location = New System.Drawing.Point(12, 96)
         Me.TopFixingLeftList.Name = "TopFixingLeftList"
         Me.TopFixingLeftList.OcxState = CType(resources.GetObject("TopFixingLeftList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopFixingLeftList.tableName = "UK_CMB_TopFixing"
+        Me.TopFixingLeftList.Caption = "Left top fixing"
         Me.TopFixingLeftList.Size = New System.Drawing.Size(295, 21)
         Me.TopFixingLeftList.TabIndex = 41
         '

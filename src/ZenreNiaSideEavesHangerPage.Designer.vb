@@ -40,6 +40,7 @@ Partial Class ZenreNiaSideEavesHangerPage
         Me.EavesHangerStrutCheck.Location = New System.Drawing.Point(12, 10)
         Me.EavesHangerStrutCheck.Name = "EavesHangerStrutCheck"
         Me.EavesHangerStrutCheck.OcxState = CType(resources.GetObject("EavesHangerStrutCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.EavesHangerStrutCheck.Caption = "Eaves hanger strut"
         Me.EavesHangerStrutCheck.Size = New System.Drawing.Size(184, 21)
         Me.EavesHangerStrutCheck.TabIndex = 1
         '
@@ -48,6 +49,7 @@ Partial Class ZenreNiaSideEavesHangerPage
         Me.EavesBraceCleatCheck.Location = New System.Drawing.Point(12, 35)
         Me.EavesBraceCleatCheck.Name = "EavesBraceCleatCheck"
         Me.EavesBraceCleatCheck.OcxState = CType(resources.GetObject("EavesBraceCleatCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.EavesBraceCleatCheck.Caption = "Eaves brace cleat"
         Me.EavesBraceCleatCheck.Size = New System.Drawing.Size(184, 21)
         Me.EavesBraceCleatCheck.TabIndex = 2
         '
@@ -56,6 +58,7 @@ Partial Class ZenreNiaSideEavesHangerPage
         Me.Sheet3Bitmap.Location = New System.Drawing.Point(309, 10)
         Me.Sheet3Bitmap.Name = "Sheet3Bitmap"
         Me.Sheet3Bitmap.OcxState = CType(resources.GetObject("Sheet3Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet3Bitmap.Key = 21046
         Me.Sheet3Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet3Bitmap.TabIndex = 38
         '
@@ -64,6 +67,7 @@ Partial Class ZenreNiaSideEavesHangerPage
         Me.ChangeHandingCheck.Location = New System.Drawing.Point(12, 62)
         Me.ChangeHandingCheck.Name = "ChangeHandingCheck"
         Me.ChangeHandingCheck.OcxState = CType(resources.GetObject("ChangeHandingCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.ChangeHandingCheck.Caption = "Change handing"
         Me.ChangeHandingCheck.Size = New System.Drawing.Size(184, 20)
         Me.ChangeHandingCheck.TabIndex = 3
         '

@@ -46,6 +46,7 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.SystemSettingOut3Edit.Location = New System.Drawing.Point(12, 105)
         Me.SystemSettingOut3Edit.Name = "SystemSettingOut3Edit"
         Me.SystemSettingOut3Edit.OcxState = CType(resources.GetObject("SystemSettingOut3Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut3Edit.Caption = "Setting out 3"
         Me.SystemSettingOut3Edit.Size = New System.Drawing.Size(275, 21)
         Me.SystemSettingOut3Edit.TabIndex = 7
         '
@@ -54,6 +55,7 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.SystemSettingOut2Edit.Location = New System.Drawing.Point(12, 80)
         Me.SystemSettingOut2Edit.Name = "SystemSettingOut2Edit"
         Me.SystemSettingOut2Edit.OcxState = CType(resources.GetObject("SystemSettingOut2Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut2Edit.Caption = "Setting out 2"
         Me.SystemSettingOut2Edit.Size = New System.Drawing.Size(275, 21)
         Me.SystemSettingOut2Edit.TabIndex = 6
         '
@@ -62,6 +64,7 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.SystemSettingOut1Edit.Location = New System.Drawing.Point(12, 55)
         Me.SystemSettingOut1Edit.Name = "SystemSettingOut1Edit"
         Me.SystemSettingOut1Edit.OcxState = CType(resources.GetObject("SystemSettingOut1Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut1Edit.Caption = "Setting out 1"
         Me.SystemSettingOut1Edit.Size = New System.Drawing.Size(275, 21)
         Me.SystemSettingOut1Edit.TabIndex = 5
         '
@@ -70,6 +73,8 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.SystemTypeList.Location = New System.Drawing.Point(12, 30)
         Me.SystemTypeList.Name = "SystemTypeList"
         Me.SystemTypeList.OcxState = CType(resources.GetObject("SystemTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SystemTypeList.tableName = "UK_CMB_SideRailSystemType"
+        Me.SystemTypeList.Caption = "Restraint system"
         Me.SystemTypeList.Size = New System.Drawing.Size(295, 21)
         Me.SystemTypeList.TabIndex = 4
         '
@@ -78,6 +83,8 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.StrutTypeList.Location = New System.Drawing.Point(12, 5)
         Me.StrutTypeList.Name = "StrutTypeList"
         Me.StrutTypeList.OcxState = CType(resources.GetObject("StrutTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.StrutTypeList.tableName = "UK_CMB_SideRailRestraintType"
+        Me.StrutTypeList.Caption = "Restraint type"
         Me.StrutTypeList.Size = New System.Drawing.Size(295, 21)
         Me.StrutTypeList.TabIndex = 8
         '
@@ -86,6 +93,7 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.SystemSettingOut4Edit.Location = New System.Drawing.Point(12, 130)
         Me.SystemSettingOut4Edit.Name = "SystemSettingOut4Edit"
         Me.SystemSettingOut4Edit.OcxState = CType(resources.GetObject("SystemSettingOut4Edit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SystemSettingOut4Edit.Caption = "Setting out 4"
         Me.SystemSettingOut4Edit.Size = New System.Drawing.Size(275, 21)
         Me.SystemSettingOut4Edit.TabIndex = 9
         '
@@ -94,6 +102,8 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.CladdingTypeList.Location = New System.Drawing.Point(12, 155)
         Me.CladdingTypeList.Name = "CladdingTypeList"
         Me.CladdingTypeList.OcxState = CType(resources.GetObject("CladdingTypeList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.CladdingTypeList.tableName = "UK_CMB_SideRailCladdingType"
+        Me.CladdingTypeList.Caption = "Cladding type"
         Me.CladdingTypeList.Size = New System.Drawing.Size(295, 21)
         Me.CladdingTypeList.TabIndex = 10
         '
@@ -102,6 +112,8 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.FlushWebList.Location = New System.Drawing.Point(12, 180)
         Me.FlushWebList.Name = "FlushWebList"
         Me.FlushWebList.OcxState = CType(resources.GetObject("FlushWebList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FlushWebList.tableName = "UK_CMB_SideRailFlushWeb"
+        Me.FlushWebList.Caption = "Flush web"
         Me.FlushWebList.Size = New System.Drawing.Size(295, 21)
         Me.FlushWebList.TabIndex = 11
         '
@@ -110,6 +122,7 @@ Partial Class ZenreNiaSideRestraintSystemPage
         Me.Sheet1Bitmap.Location = New System.Drawing.Point(313, 5)
         Me.Sheet1Bitmap.Name = "Sheet1Bitmap"
         Me.Sheet1Bitmap.OcxState = CType(resources.GetObject("Sheet1Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet1Bitmap.Key = 21044
         Me.Sheet1Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet1Bitmap.TabIndex = 37
         '

@@ -41,6 +41,8 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.VerticalRailFixingFaceList.Location = New System.Drawing.Point(12, 10)
         Me.VerticalRailFixingFaceList.Name = "VerticalRailFixingFaceList"
         Me.VerticalRailFixingFaceList.OcxState = CType(resources.GetObject("VerticalRailFixingFaceList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.VerticalRailFixingFaceList.tableName = "UK_CMB_VerticalRailFixingFace"
+        Me.VerticalRailFixingFaceList.Caption = "Fixing face"
         Me.VerticalRailFixingFaceList.Size = New System.Drawing.Size(295, 21)
         Me.VerticalRailFixingFaceList.TabIndex = 9
         '
@@ -49,6 +51,7 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.SwapFirstTypeCheck.Location = New System.Drawing.Point(12, 35)
         Me.SwapFirstTypeCheck.Name = "SwapFirstTypeCheck"
         Me.SwapFirstTypeCheck.OcxState = CType(resources.GetObject("SwapFirstTypeCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.SwapFirstTypeCheck.Caption = "Swap first type"
         Me.SwapFirstTypeCheck.Size = New System.Drawing.Size(184, 21)
         Me.SwapFirstTypeCheck.TabIndex = 10
         '
@@ -57,6 +60,7 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.UseTopHatCheck.Location = New System.Drawing.Point(12, 60)
         Me.UseTopHatCheck.Name = "UseTopHatCheck"
         Me.UseTopHatCheck.OcxState = CType(resources.GetObject("UseTopHatCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.UseTopHatCheck.Caption = "Use top hat"
         Me.UseTopHatCheck.Size = New System.Drawing.Size(184, 21)
         Me.UseTopHatCheck.TabIndex = 11
         '
@@ -65,6 +69,7 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.TopHatUpperProjectionEdit.Location = New System.Drawing.Point(12, 110)
         Me.TopHatUpperProjectionEdit.Name = "TopHatUpperProjectionEdit"
         Me.TopHatUpperProjectionEdit.OcxState = CType(resources.GetObject("TopHatUpperProjectionEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopHatUpperProjectionEdit.Caption = "Top hat upper projection"
         Me.TopHatUpperProjectionEdit.Size = New System.Drawing.Size(275, 21)
         Me.TopHatUpperProjectionEdit.TabIndex = 15
         '
@@ -73,6 +78,7 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.TopHatLowerProjectionEdit.Location = New System.Drawing.Point(12, 85)
         Me.TopHatLowerProjectionEdit.Name = "TopHatLowerProjectionEdit"
         Me.TopHatLowerProjectionEdit.OcxState = CType(resources.GetObject("TopHatLowerProjectionEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopHatLowerProjectionEdit.Caption = "Top hat lower projection"
         Me.TopHatLowerProjectionEdit.Size = New System.Drawing.Size(275, 21)
         Me.TopHatLowerProjectionEdit.TabIndex = 14
         '
@@ -81,6 +87,7 @@ Partial Class ZenreNiaSideVerticalRailsPage
         Me.Sheet2Bitmap.Location = New System.Drawing.Point(313, 10)
         Me.Sheet2Bitmap.Name = "Sheet2Bitmap"
         Me.Sheet2Bitmap.OcxState = CType(resources.GetObject("Sheet2Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet2Bitmap.Key = 21045
         Me.Sheet2Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet2Bitmap.TabIndex = 38
         '

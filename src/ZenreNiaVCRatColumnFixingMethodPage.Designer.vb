@@ -36,6 +36,8 @@ Partial Class ZenreNiaVCRatColumnFixingMethodPage
         Me.FixingMethodList.Location = New System.Drawing.Point(12, 12)
         Me.FixingMethodList.Name = "FixingMethodList"
         Me.FixingMethodList.OcxState = CType(resources.GetObject("FixingMethodList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.FixingMethodList.tableName = "UK_CMB_VCRatColumnFixingMethod"
+        Me.FixingMethodList.Caption = "Fixing method"
         Me.FixingMethodList.Size = New System.Drawing.Size(295, 21)
         Me.FixingMethodList.TabIndex = 17
         '
@@ -44,6 +46,7 @@ Partial Class ZenreNiaVCRatColumnFixingMethodPage
         Me.ChangeHandingCheck.Location = New System.Drawing.Point(12, 39)
         Me.ChangeHandingCheck.Name = "ChangeHandingCheck"
         Me.ChangeHandingCheck.OcxState = CType(resources.GetObject("ChangeHandingCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.ChangeHandingCheck.Caption = "Change handing"
         Me.ChangeHandingCheck.Size = New System.Drawing.Size(184, 20)
         Me.ChangeHandingCheck.TabIndex = 18
         '
@@ -52,6 +55,7 @@ Partial Class ZenreNiaVCRatColumnFixingMethodPage
         Me.OffsetEdit.Location = New System.Drawing.Point(12, 65)
         Me.OffsetEdit.Name = "OffsetEdit"
         Me.OffsetEdit.OcxState = CType(resources.GetObject("OffsetEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.OffsetEdit.Caption = "Offset"
         Me.OffsetEdit.Size = New System.Drawing.Size(275, 21)
         Me.OffsetEdit.TabIndex = 19
         '
@@ -60,6 +64,7 @@ Partial Class ZenreNiaVCRatColumnFixingMethodPage
         Me.Sheet2Bitmap.Location = New System.Drawing.Point(311, 14)
         Me.Sheet2Bitmap.Name = "Sheet2Bitmap"
         Me.Sheet2Bitmap.OcxState = CType(resources.GetObject("Sheet2Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet2Bitmap.Key = 21052
         Me.Sheet2Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet2Bitmap.TabIndex = 40
         '

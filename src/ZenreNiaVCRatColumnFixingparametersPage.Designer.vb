@@ -42,6 +42,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.PlateThicknessEdit.Location = New System.Drawing.Point(12, 12)
         Me.PlateThicknessEdit.Name = "PlateThicknessEdit"
         Me.PlateThicknessEdit.OcxState = CType(resources.GetObject("PlateThicknessEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.PlateThicknessEdit.Caption = "Plate thickness"
         Me.PlateThicknessEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateThicknessEdit.TabIndex = 20
         '
@@ -50,6 +51,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.PlateWidthEdit.Location = New System.Drawing.Point(12, 39)
         Me.PlateWidthEdit.Name = "PlateWidthEdit"
         Me.PlateWidthEdit.OcxState = CType(resources.GetObject("PlateWidthEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.PlateWidthEdit.Caption = "Plate width"
         Me.PlateWidthEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateWidthEdit.TabIndex = 21
         '
@@ -58,6 +60,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.PlateEndDistanceEdit.Location = New System.Drawing.Point(12, 66)
         Me.PlateEndDistanceEdit.Name = "PlateEndDistanceEdit"
         Me.PlateEndDistanceEdit.OcxState = CType(resources.GetObject("PlateEndDistanceEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.PlateEndDistanceEdit.Caption = "Plate end distance"
         Me.PlateEndDistanceEdit.Size = New System.Drawing.Size(275, 21)
         Me.PlateEndDistanceEdit.TabIndex = 22
         '
@@ -66,6 +69,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.WeldSizeEdit.Location = New System.Drawing.Point(12, 93)
         Me.WeldSizeEdit.Name = "WeldSizeEdit"
         Me.WeldSizeEdit.OcxState = CType(resources.GetObject("WeldSizeEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.WeldSizeEdit.Caption = "Weld size"
         Me.WeldSizeEdit.Size = New System.Drawing.Size(275, 21)
         Me.WeldSizeEdit.TabIndex = 23
         '
@@ -74,6 +78,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.VerticalRailGapEdit.Location = New System.Drawing.Point(12, 120)
         Me.VerticalRailGapEdit.Name = "VerticalRailGapEdit"
         Me.VerticalRailGapEdit.OcxState = CType(resources.GetObject("VerticalRailGapEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.VerticalRailGapEdit.Caption = "Rail gap"
         Me.VerticalRailGapEdit.Size = New System.Drawing.Size(275, 21)
         Me.VerticalRailGapEdit.TabIndex = 24
         '
@@ -82,6 +87,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.VerticalRailEndDistanceEdit.Location = New System.Drawing.Point(12, 147)
         Me.VerticalRailEndDistanceEdit.Name = "VerticalRailEndDistanceEdit"
         Me.VerticalRailEndDistanceEdit.OcxState = CType(resources.GetObject("VerticalRailEndDistanceEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.VerticalRailEndDistanceEdit.Caption = "Rail end distance"
         Me.VerticalRailEndDistanceEdit.Size = New System.Drawing.Size(275, 21)
         Me.VerticalRailEndDistanceEdit.TabIndex = 25
         '
@@ -90,6 +96,7 @@ Partial Class ZenreNiaVCRatColumnFixingparametersPage
         Me.Sheet3Bitmap.Location = New System.Drawing.Point(303, 14)
         Me.Sheet3Bitmap.Name = "Sheet3Bitmap"
         Me.Sheet3Bitmap.OcxState = CType(resources.GetObject("Sheet3Bitmap.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.Sheet3Bitmap.Key = 21053
         Me.Sheet3Bitmap.Size = New System.Drawing.Size(200, 200)
         Me.Sheet3Bitmap.TabIndex = 40
         '

@@ -38,6 +38,7 @@ Partial Class ZenreNiaVCRatColumnVerticalRailsPage
         Me.TopHatUpperProjectionEdit.Location = New System.Drawing.Point(12, 89)
         Me.TopHatUpperProjectionEdit.Name = "TopHatUpperProjectionEdit"
         Me.TopHatUpperProjectionEdit.OcxState = CType(resources.GetObject("TopHatUpperProjectionEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopHatUpperProjectionEdit.Caption = "Top hat upper projection"
         Me.TopHatUpperProjectionEdit.Size = New System.Drawing.Size(275, 21)
         Me.TopHatUpperProjectionEdit.TabIndex = 19
         '
@@ -46,6 +47,7 @@ Partial Class ZenreNiaVCRatColumnVerticalRailsPage
         Me.TopHatLowerProjectionEdit.Location = New System.Drawing.Point(12, 64)
         Me.TopHatLowerProjectionEdit.Name = "TopHatLowerProjectionEdit"
         Me.TopHatLowerProjectionEdit.OcxState = CType(resources.GetObject("TopHatLowerProjectionEdit.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.TopHatLowerProjectionEdit.Caption = "Top hat lower projection"
         Me.TopHatLowerProjectionEdit.Size = New System.Drawing.Size(275, 21)
         Me.TopHatLowerProjectionEdit.TabIndex = 18
         '
@@ -54,6 +56,7 @@ Partial Class ZenreNiaVCRatColumnVerticalRailsPage
         Me.UseTopHatCheck.Location = New System.Drawing.Point(12, 39)
         Me.UseTopHatCheck.Name = "UseTopHatCheck"
         Me.UseTopHatCheck.OcxState = CType(resources.GetObject("UseTopHatCheck.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.UseTopHatCheck.Caption = "Use top hat"
         Me.UseTopHatCheck.Size = New System.Drawing.Size(184, 21)
         Me.UseTopHatCheck.TabIndex = 17
         '
@@ -62,6 +65,8 @@ Partial Class ZenreNiaVCRatColumnVerticalRailsPage
         Me.VerticalRailFixingFaceList.Location = New System.Drawing.Point(12, 12)
         Me.VerticalRailFixingFaceList.Name = "VerticalRailFixingFaceList"
         Me.VerticalRailFixingFaceList.OcxState = CType(resources.GetObject("VerticalRailFixingFaceList.OcxState"), System.Windows.Forms.AxHost.State)
+        Me.VerticalRailFixingFaceList.tableName = "UK_CMB_VCRatColumnFixingFace"
+        Me.VerticalRailFixingFaceList.Caption = "Fixing face"
         Me.VerticalRailFixingFaceList.Size = New System.Drawing.Size(295, 21)
         Me.VerticalRailFixingFaceList.TabIndex = 16
         '

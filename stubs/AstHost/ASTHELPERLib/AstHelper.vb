@@ -3,14 +3,16 @@
 
 Namespace ASTHELPERLib
     ' placement inferred: only ZenreNiaRoofAntiSag.3.vb uses it and it is the only file importing ASTHELPERLib
+    ' Passed to IsKindOf, so the kinds share AstSTEELAUTOMATIONLib.eClassType's numbers.
     Public Enum EstPartType
-        eBoltPart
-        eNutPart
-        eStraightBeam
-        eWasherPart
+        eBoltPart = 100
+        eNutPart = 101
+        eWasherPart = 102
+        eStraightBeam = 203
     End Enum
     ' placement inferred: as EstPartType
+    ' Passed where an eBodyContext goes, so its number lies outside eBodyContext's.
     Public Enum EAstBeamContext
-        eBeamCenter
+        eBeamCenter = 100
     End Enum
 End Namespace

@@ -22,9 +22,9 @@ Public Module Program
             Console.Error.WriteLine("usage: RunJoint <model-file>")
             Return 2
         End If
+        MessageBoxes.Watch()
         Dim model As Model = LoadModel(args(0))
         Dim rule As IRule = CreateRule(model.RuleProgId)
-        MessageBoxes.Watch()
         Dim joint As JointClass = PlaceJoint(rule, model)
         Console.WriteLine("Rule " & model.RuleProgId)
         Build(joint, model)

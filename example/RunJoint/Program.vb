@@ -19,7 +19,7 @@ Public Module Program
 
     Public Function Main(args As String()) As Integer
         If args.Length < 1 Then
-            Console.Error.WriteLine("usage: RunJoint <model-file>")
+            Console.Error.WriteLine("usage: RunJoint <model-file> [--pages]")
             Return 2
         End If
         MessageBoxes.Watch()
@@ -28,6 +28,13 @@ Public Module Program
         Dim joint As JointClass = PlaceJoint(rule, model)
         Console.WriteLine("Rule " & model.RuleProgId)
         Build(joint, model)
+        If args.Contains("--pages") Then
+            ' The user edits the joint in its dialog; the run ends when the dialog is closed.
+            System.Windows.Forms.Application.Run(OpenPages(rule))
+            PrintCreated(joint)
+            PrintSettings(joint, rule)
+            Return 0
+        End If
         PrintCreated(joint)
         PrintSettings(joint, rule)
         Console.WriteLine("After save and load into a new joint:")
@@ -182,6 +189,21 @@ Public Module Program
             Console.WriteLine("  " & Convert.ToString(entry.Key, CultureInfo.InvariantCulture) & " " & entry.Value.ToString())
         Next
     End Sub
+
+    ' The joint's dialog as the host shows it: one window, a tab per page the rule gives.
+    Public Function OpenPages(rule As IRule) As System.Windows.Forms.Form
+        Dim pages As New RulePageArrayClass
+        Dim sheet As New PropertySheetDataClass
+        rule.GetUserPages(pages, sheet)
+        Dim tabs As New System.Windows.Forms.TabControl With {.Dock = System.Windows.Forms.DockStyle.Fill}
+        For Each page As KeyValuePair(Of String, System.Windows.Forms.Control) In pages.Pages
+            tabs.TabPages.Add(New System.Windows.Forms.TabPage(page.Key))
+            tabs.TabPages(tabs.TabCount - 1).Controls.Add(page.Value)
+        Next
+        Dim dialog As New System.Windows.Forms.Form With {.Text = sheet.Title, .ClientSize = New System.Drawing.Size(540, 270)}
+        dialog.Controls.Add(tabs)
+        Return dialog
+    End Function
 
     Public Sub PrintSettings(joint As JointClass, rule As IRule)
         joint.SaveData(rule)

@@ -42,6 +42,13 @@ Namespace DSCODBCCOMLib
             m_Current = Nothing
         End Sub
 
+        ' Every record of the table, in file order (the dialog's lists show them all).
+        Public ReadOnly Property Rows As List(Of String())
+            Get
+                Return m_Rows
+            End Get
+        End Property
+
         Private Shared Function SplitFields(line As String) As String()
             Dim fields As New List(Of String)
             Dim field As New Text.StringBuilder

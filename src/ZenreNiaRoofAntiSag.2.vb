@@ -185,7 +185,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             If IsCantilever Then
                 ' On a cantilever, RigidFixStrut becomes NonRestrained. Any other cladding is
                 ' forced to Restrained with threaded bars.
-                If CladdingType = "RigidFixStrut" Then
+                If CantileverType = "RigidFixStrut" Then
                     CladdingType = "NonRestrained"
                 Else
                     CladdingType = "Restrained"
@@ -235,7 +235,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 totalBraceCount = 3
             End If
 
-            For i = 0 To NumberOfLowerEbCleats - 1
+            For i = 0 To totalBraceCount - 1
                 cad = LowerEavesBraceCleats.Item(i)
                 If IsNumeric((cad.Denotation)) Then
                     dblAdjsut = Double.Parse(cad.Denotation)
@@ -255,7 +255,7 @@ Partial Public Class ZenreNiaRoofAntiSag
 
 
             Dim m_sysCS As New CS3d
-            totalBraceCount = CInt(IIf(NumberOfLowerEbCleats > NumberOfUpperEbCleats, NumberOfLowerEbCleats, NumberOfUpperEbCleats))
+            totalBraceCount = Math.Min(3, CInt(IIf(NumberOfLowerEbCleats > NumberOfUpperEbCleats, NumberOfLowerEbCleats, NumberOfUpperEbCleats)))
             ' All four slots are compared, and unused slots stay 0. So when both sides have
             ' cleats, they must have the same count and the same spacings to the nearest unit, or
             ' the rule is cancelled.

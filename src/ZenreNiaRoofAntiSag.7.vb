@@ -234,7 +234,7 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
             .Note = RigidFixStrutOthers
             If RigidFixStrutCommodity <> "" Then .ItemNumber = RigidFixStrutCommodity
             .IsMainPart = True
-            .MainPartPrefix = RigidFixStrutOthers
+            .MainPartPrefix = RigidFixStrutPrefix
             .Assembly = LotOrPhase
         End With
         ' end corner piece attributes
@@ -408,15 +408,13 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
             End With
             m_StrutFixingBolts(m_RowCount, m_PurlinCount) = TwoPurlinsBolt
             ThisAos.Add(Purlins(m_PurlinCount))
-
+            ResultObjects.Add(TwoPurlinsBolt)
         Else
             TwoPurlinsBolt = m_StrutFixingBolts(m_RowCount, m_PurlinCount)
         End If
 
         ' This connect runs for both a new and a reused bolt.
         TwoPurlinsBolt.Connect(ThisAos, AstSTEELAUTOMATIONLib.eAssembleLocation.ASSLOC_OBJECTBASED)
-
-        ResultObjects.Add(TwoPurlinsBolt)
 
         ' Bullone tra i due arcarecci
         ThisCS.setFrom(SystemCS)

@@ -135,10 +135,10 @@ Partial Public Class ZenreNiaRoofAntiSag
 
     Public Property DiagonalBraceOthers() As String
         Get
-            Return CStr(MyBase.Item("DiagonalBraceModelRoleName").Value)
+            Return CStr(MyBase.Item("DiagonalBraceOthers").Value)
         End Get
         Set(ByVal value As String)
-            MyBase.Item("DiagonalBraceModelRoleName").Value = value
+            MyBase.Item("DiagonalBraceOthers").Value = value
         End Set
     End Property
 
@@ -202,10 +202,10 @@ Partial Public Class ZenreNiaRoofAntiSag
 
     Public Property DiagonalBraceHeaOthers() As String
         Get
-            Return CStr(MyBase.Item("DiagonalBrace(Heavy)ModelRoleName").Value)
+            Return CStr(MyBase.Item("DiagonalBrace(Heavy)Others").Value)
         End Get
         Set(ByVal value As String)
-            MyBase.Item("DiagonalBrace(Heavy)ModelRoleName").Value = value
+            MyBase.Item("DiagonalBrace(Heavy)Others").Value = value
         End Set
     End Property
 

@@ -187,6 +187,7 @@ Public Class RoofAntiSagBase1
     ''' beams and their cleats, and a fresh result set with the bolt and weld roles.
     ''' </summary>
     Public Overrides Sub CreateObjects()
+        MyBase.CreateObjects()
         Dim picked As New List(Of StraightBeam), others As New List(Of StraightBeam), cleats As New List(Of StraightBeam)
         Dim purlinSection As String = SectionOf(ThisJoint.InputObjects(0))
         For Each beam As StraightBeam In ThisJoint.InputObjects
@@ -210,9 +211,10 @@ Public Class RoofAntiSagBase1
         cs.Origin = origin
         SystemCS = cs
 
-        Purlins = New BeamCollection(sorted)
+        Purlins = New BeamCollection
+        Purlins.AddRange(sorted)
         NumberOfPurlins = sorted.Count
-        PurlinData = MemberSectionData.Read(purlinSection)
+        PurlinData = MemberSectionData.GetMemberSectionData(purlinSection)
         RoofSlope = 90 - SystemCS.YAxis.GetAngle(WorldUp()) * 180 / Math.PI
         RoofBaySpan = sorted(0).getSysCSStart().Origin.DistanceTo(sorted(0).getSysCSEnd().Origin)
 
@@ -223,7 +225,7 @@ Public Class RoofAntiSagBase1
         IsRidgeEavesBeam = RidgeEavesBeam IsNot Nothing
         m_EavesBrace = EavesBraceFor(EavesBeam)
         m_RidgeEaves = EavesBraceFor(RidgeEavesBeam)
-        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso MemberSectionData.Read(SectionOf(RidgeEavesBeam)) Is Nothing
+        IsRidgeHotRolled = IsRidgeEavesBeam AndAlso Not IsColdRolled(RidgeEavesBeam)
 
         ' Cleats on the eaves side are the lower ones; each side is ordered along the bay.
         LowerEavesBraceCleats = CleatsOf(cleats.Where(Function(c) LocalY(c) < (lowY + highY) / 2))
@@ -309,20 +311,23 @@ Public Class RoofAntiSagBase1
         Return result
     End Function
 
-    ' The eaves-tie data of an eaves or ridge-eaves beam: its section's key and gauges; a
-    ' hot-rolled beam (no cold-rolled section data) takes the purlins' key.
+    ' A cold-rolled member is one whose section the member-section table knows.
+    Private Shared Function IsColdRolled(beam As IStraightBeam) As Boolean
+        Return GeneralHelpers.DatabaseUtilities.FindRow("UK_SPT_CR_MemberSections", SectionOf(beam)) IsNot Nothing
+    End Function
+
+    ' The eaves-tie data of an eaves or ridge-eaves beam: its key ("ROOF_" and the section's
+    ' standard key) and gauges; a hot-rolled beam takes the purlins' key.
     Private Function EavesBraceFor(beam As IStraightBeam) As EavesBrace
-        Dim brace As New EavesBrace With {.KEY = PurlinData.StandardKEY}
-        If beam Is Nothing Then Return brace
-        Dim data As MemberSectionData = MemberSectionData.Read(SectionOf(beam))
-        If data Is Nothing Then Return brace
-        brace.KEY = data.StandardKEY
+        Dim brace As New EavesBrace With {.KEY = "ROOF_" & PurlinData.StandardKEY}
+        If beam Is Nothing OrElse Not IsColdRolled(beam) Then Return brace
+        Dim data As MemberSectionData = MemberSectionData.GetMemberSectionData(SectionOf(beam))
+        brace.KEY = "ROOF_" & data.StandardKEY
         brace.EavesBeamHeight = data.Height
         brace.EavesBeamThickness = data.Thickness
         brace.EavesBeamGaugeLines = data.GaugeLines
         brace.EavesBeamGaugeLine1 = data.GaugeLine1
         brace.EavesBeamGaugeLine2 = data.GaugeLine2
-        brace.EavesBeamGaugeLine3 = data.GaugeLine3
         Return brace
     End Function
 #End Region

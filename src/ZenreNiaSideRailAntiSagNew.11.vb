@@ -31,11 +31,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim outerLineBeam As StraightBeam
 
         If IsEavesStrut Then
-            innerLineBeam = Me.SideRails.Value(NumberOfRails - 1)
+            innerLineBeam = Me.SideRails.Item(NumberOfRails - 1)
             outerLineBeam = EavesBeam
         Else
-            innerLineBeam = Me.SideRails.Value(m_RailCount)
-            outerLineBeam = Me.SideRails.Value(m_RailCount + 1)
+            innerLineBeam = Me.SideRails.Item(m_RailCount)
+            outerLineBeam = Me.SideRails.Item(m_RailCount + 1)
         End If
 
         Dim outerPt As New Point3d

@@ -291,7 +291,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim lAltFaceCode As String
 
         '>>Create channel section if required
-        If Left(RailData.StandardKEY, 8) = "ZenreNia_C" Then
+        If Left(RailData.StandardKEY, 10) = "ZenreNia_C" Then
             IsCSection = True
         Else
             IsCSection = False

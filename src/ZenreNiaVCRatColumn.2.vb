@@ -190,7 +190,7 @@ Partial Public Class ZenreNiaVCRatColumn
     End Sub
     Private Sub ZenreNiaCreateVrObjects()
         'Check whether it is a C Section or Zed Section
-        If Left(CStr(m_RailData.StandardKEY), 8) = "ZenreNia_C" Then
+        If Left(CStr(m_RailData.StandardKEY), 10) = "ZenreNia_C" Then
             Me.IsCSection = True
         Else
             Me.IsCSection = False

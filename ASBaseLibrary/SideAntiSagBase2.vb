@@ -12,8 +12,6 @@ Public Class SideAntiSagBase2
     Public Shared Function GetRailThickness(rail As AstSTEELAUTOMATIONLib.IStraightBeam, manufacturer As String) As Double
         Return Nothing
     End Function
-    Public Sub CreateSideRailAngleStrut(startAt As Double, strut As ColdRolledStrut, flag As Boolean)
-    End Sub
     ' placement uncertain: used unqualified in ZenreNiaSideRailAntiSagNew.9.vb (could be a module constant)
     Public Const Pi As Double = System.Math.PI
     ' placement uncertain (as Pi)

@@ -555,6 +555,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         End If
         For m_RailCount = 0 To NumberOfRails - 2
             lAmIDiagonalBraceAddedAtLastOfRails = False
+            lStartOfStrut = m_SettingOut(0)
             For m_RowCount = 0 To lNumberOfLines - 1
 
                 lStartAt = lStartAt + m_SettingOut(m_RowCount)
@@ -622,7 +623,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     End If
 
                     '>>Set method to create sagrod/diagonal brace
-                    m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreateZenreNiaSideDiagonalBrace(lPreviousSpacingInY, lSpacingInY, lStartOfStrut, lFaceCode, False, False)
+                    m_IsDiagonalBrace(m_RailCount, m_RowCount) = CreateZenreNiaSideDiagonalBrace(lPreviousSpacingInY, lSpacingInY, lStartOfStrut, lFaceCodeConsider, False, False)
                     If m_IsDiagonalBrace(m_RailCount, m_RowCount) Then
                         lAmIDiagonalBraceAddedAtLastOfRails = True
                     End If

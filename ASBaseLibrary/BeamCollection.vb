@@ -1,21 +1,12 @@
-' [invented name] type of Purlins / SideRails / m_LeftSideRails / m_RightSideRails / ExistingItems
+''' <summary>
+''' Members of one kind (purlins, side rails, existing items), in the order the rule base puts
+''' them: 0-based, indexable (default, Item, Value), countable and enumerable.
+''' </summary>
 Public Class BeamCollection
-    Default Public ReadOnly Property Item(index As Integer) As AstSTEELAUTOMATIONLib.StraightBeam
-        Get
-            Return Nothing
-        End Get
-    End Property
+    Inherits List(Of AstSTEELAUTOMATIONLib.StraightBeam)
     Public ReadOnly Property Value(index As Integer) As AstSTEELAUTOMATIONLib.StraightBeam
         Get
-            Return Nothing
+            Return Me(index)
         End Get
     End Property
-    Public ReadOnly Property Count As Integer
-        Get
-            Return Nothing
-        End Get
-    End Property
-    Public Function GetEnumerator() As System.Collections.IEnumerator
-        Return Nothing
-    End Function
 End Class

@@ -6,6 +6,19 @@ Public Class MemberSectionData
     Public Property GaugeLine1 As Double
     Public Property GaugeLine2 As Double
     Public Property GaugeLines As Integer
+
+    ''' <summary>
+    ''' The data of a purlin or rail section, from AstorRules.UK_SPT_CR_MemberSections: 0 section
+    ''' name (as the profile names it), 1 StandardKEY (the section's key in the accessory tables;
+    ''' C sections start "ZenreNia_C"), 2 Height, 3 Thickness (sheet), 4 GaugeLine1 (first hole
+    ''' row, from the bottom edge), 5 GaugeLine2 (pitch to the second row), 6 GaugeLines (rows).
+    ''' A section the table lacks cancels the rule.
+    ''' </summary>
+    Public Shared Function GetMemberSectionData(sectionName As String) As MemberSectionData
+        Dim table As DSCODBCCOMLib.OdbcTable = GeneralHelpers.DatabaseUtilities.ReadRow("UK_SPT_CR_MemberSections", sectionName)
+        Return New MemberSectionData With {.StandardKEY = CStr(table.GetAt(1)), .Height = CDbl(table.GetAt(2)), .Thickness = CDbl(table.GetAt(3)),
+            .GaugeLine1 = CDbl(table.GetAt(4)), .GaugeLine2 = CDbl(table.GetAt(5)), .GaugeLines = CInt(table.GetAt(6))}
+    End Function
 End Class
 Public Class EavesBrace
     Public Property KEY As String
@@ -49,7 +62,7 @@ Public Class ColdRolledStrut
     Public Property RidgeCleatSectionName As String
     Public Property DroppedCleatClassName As String
     Public Property DroppedCleatSectionName As String
-    Public Property Cleat As CleatData
+    Public Property Cleat As New CleatData
     Public Property BoltDiameter As Double
     Public Property HolesPitch_X As Double
     Public Property HolesIn_X As Integer

@@ -1,6 +1,9 @@
 Public Module ConstructionHelpers
+    ''' <summary>A new vector (x, y, z).</summary>
     Public Function ConstructVector3d(x As Double, y As Double, z As Double) As DSCGEOMCOMLib.Vector3d
-        Return Nothing
+        Dim vector As New DSCGEOMCOMLib.Vector3d
+        vector.Create(x, y, z)
+        Return vector
     End Function
     Public Function ConstructRole(name As String, classType As AstSTEELAUTOMATIONLib.eClassType, Optional flag As Boolean = False) As AstSTEELAUTOMATIONLib.Role
         Return Nothing

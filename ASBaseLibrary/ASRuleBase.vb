@@ -162,37 +162,15 @@ Public Class ASRuleBase
     End Sub
     ''' <summary>
     ''' Fills strutData from the row of AstorRules.UK_SPT_CR_StrutData whose column 0 is the strut
-    ''' code. Columns: 1 ClassName, 2 SectionName (the strut profile), 3 BoltDiameter,
-    ''' 4 HolesPitch_X, 5 HolesIn_X, 6 HolesIn_Y, 7 NumberOfBolts_X, 8 NumberOfBolts_Y, 9 EndGap,
-    ''' 10 Offset, 11 CSRotation, 12 PointRefFactor, 13-17 the end cleat's ClassName, SectionName,
-    ''' Lenght, Offset, Rotation, 18-19 RidgeCleatClassName/SectionName, 20-21
-    ''' DroppedCleatClassName/SectionName. A code the table lacks cancels the rule.
+    ''' code; the columns after it hold the fields named below, in that order. A code the table
+    ''' lacks cancels the rule.
     ''' </summary>
     Public Shared Sub GetStrutData(code As String, ByRef strutData As ColdRolledStrut)
         Dim table As DSCODBCCOMLib.OdbcTable = GeneralHelpers.DatabaseUtilities.ReadRow("UK_SPT_CR_StrutData", code)
-        With strutData
-            .ClassName = CStr(table.GetAt(1))
-            .SectionName = CStr(table.GetAt(2))
-            .BoltDiameter = CDbl(table.GetAt(3))
-            .HolesPitch_X = CDbl(table.GetAt(4))
-            .HolesIn_X = CInt(table.GetAt(5))
-            .HolesIn_Y = CInt(table.GetAt(6))
-            .NumberOfBolts_X = CInt(table.GetAt(7))
-            .NumberOfBolts_Y = CInt(table.GetAt(8))
-            .EndGap = CDbl(table.GetAt(9))
-            .Offset = CDbl(table.GetAt(10))
-            .CSRotation = CDbl(table.GetAt(11))
-            .PointRefFactor = CDbl(table.GetAt(12))
-            .Cleat.ClassName = CStr(table.GetAt(13))
-            .Cleat.SectionName = CStr(table.GetAt(14))
-            .Cleat.Lenght = CDbl(table.GetAt(15))
-            .Cleat.Offset = CDbl(table.GetAt(16))
-            .Cleat.Rotation = CDbl(table.GetAt(17))
-            .RidgeCleatClassName = CStr(table.GetAt(18))
-            .RidgeCleatSectionName = CStr(table.GetAt(19))
-            .DroppedCleatClassName = CStr(table.GetAt(20))
-            .DroppedCleatSectionName = CStr(table.GetAt(21))
-        End With
+        GeneralHelpers.DatabaseUtilities.Fill(strutData, table, 1, "ClassName", "SectionName", "BoltDiameter", "HolesPitch_X", "HolesIn_X", "HolesIn_Y",
+            "NumberOfBolts_X", "NumberOfBolts_Y", "EndGap", "Offset", "CSRotation", "PointRefFactor")
+        GeneralHelpers.DatabaseUtilities.Fill(strutData.Cleat, table, 13, "ClassName", "SectionName", "Lenght", "Offset", "Rotation")
+        GeneralHelpers.DatabaseUtilities.Fill(strutData, table, 18, "RidgeCleatClassName", "RidgeCleatSectionName", "DroppedCleatClassName", "DroppedCleatSectionName")
     End Sub
     ''' <summary>
     ''' The common start of every build (rule bases call it first): the rule's first run in its joint

@@ -38,5 +38,12 @@ Public Class GeneralHelpers
             If table Is Nothing Then Throw New CancelRuleException("Support database not found for the selected cold rolled members (" & tableName & ": " & String.Join(", ", keys) & ")")
             Return table
         End Function
+
+        ''' <summary>Sets the named properties of target from the current row's columns, the first from firstColumn on.</summary>
+        Friend Shared Sub Fill(target As Object, table As DSCODBCCOMLib.OdbcTable, firstColumn As Integer, ParamArray names() As String)
+            For i As Integer = 0 To names.Length - 1
+                CallByName(target, names(i), CallType.Let, table.GetAt(firstColumn + i))
+            Next
+        End Sub
     End Class
 End Class

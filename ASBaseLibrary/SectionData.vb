@@ -8,16 +8,17 @@ Public Class MemberSectionData
     Public Property GaugeLines As Integer
 
     ''' <summary>
-    ''' The data of a purlin or rail section, from AstorRules.UK_SPT_CR_MemberSections: 0 section
-    ''' name (as the profile names it), 1 StandardKEY (the section's key in the accessory tables;
-    ''' C sections start "ZenreNia_C"), 2 Height, 3 Thickness (sheet), 4 GaugeLine1 (first hole
-    ''' row, from the bottom edge), 5 GaugeLine2 (pitch to the second row), 6 GaugeLines (rows).
-    ''' A section the table lacks cancels the rule.
+    ''' The data of a purlin or rail section, from the row of AstorRules.UK_SPT_CR_MemberSections
+    ''' whose column 0 is the section name (as the profile names it); then StandardKEY (the
+    ''' section's key in the accessory tables; C sections start "ZenreNia_C"), Height, Thickness
+    ''' (sheet), GaugeLine1 (first hole row, from the bottom edge), GaugeLine2 (pitch to the next
+    ''' row), GaugeLines (rows). A section the table lacks cancels the rule.
     ''' </summary>
     Public Shared Function GetMemberSectionData(sectionName As String) As MemberSectionData
-        Dim table As DSCODBCCOMLib.OdbcTable = GeneralHelpers.DatabaseUtilities.ReadRow("UK_SPT_CR_MemberSections", sectionName)
-        Return New MemberSectionData With {.StandardKEY = CStr(table.GetAt(1)), .Height = CDbl(table.GetAt(2)), .Thickness = CDbl(table.GetAt(3)),
-            .GaugeLine1 = CDbl(table.GetAt(4)), .GaugeLine2 = CDbl(table.GetAt(5)), .GaugeLines = CInt(table.GetAt(6))}
+        Dim data As New MemberSectionData
+        GeneralHelpers.DatabaseUtilities.Fill(data, GeneralHelpers.DatabaseUtilities.ReadRow("UK_SPT_CR_MemberSections", sectionName), 1,
+            "StandardKEY", "Height", "Thickness", "GaugeLine1", "GaugeLine2", "GaugeLines")
+        Return data
     End Function
 End Class
 Public Class EavesBrace

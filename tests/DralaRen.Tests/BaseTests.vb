@@ -18,7 +18,7 @@ Public Class BaseTests
     End Sub
 
     <Fact>
-    Public Sub ReadersResolveStrutCodeAndEavesBraceKeyWithType()
+    Public Sub ReadersResolveStrutCodeEavesBraceKeyWithTypeAndSection()
         Dim strut As New ColdRolledStrut
         ASRuleBase.GetStrutData("BASE_RS_Z20020", strut)
         Assert.Equal("C15016", strut.SectionName)
@@ -28,6 +28,10 @@ Public Class BaseTests
         RoofAntiSagBase1.GetEavesBraceData(brace, "Standard_2")
         Assert.Equal(60.0, brace.SetoutDistance)
         Assert.Equal("HIS EB24", brace.TopCleatSectoinName)
+
+        Dim rail As MemberSectionData = MemberSectionData.GetMemberSectionData("C20020")
+        Assert.Equal("ZenreNia_C20020", rail.StandardKEY)
+        Assert.Equal(2, rail.GaugeLines)
     End Sub
 
     ' The rules catch COMException and show its text only for ErrorCode 999999, so a missing record

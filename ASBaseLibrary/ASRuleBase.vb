@@ -8,6 +8,8 @@ Public Class ASRuleBase
 
     Private ReadOnly m_JointProperties As New JointPropertyCollection
     Private m_Joint As IJoint
+    ' A build has started in the current joint.
+    Private m_HasBuilt As Boolean
 
     Default Public ReadOnly Property Item(key As String) As JointPropertyItem
         Get
@@ -29,6 +31,7 @@ Public Class ASRuleBase
             Return m_Joint
         End Get
         Set(value As IJoint)
+            If value IsNot m_Joint Then m_HasBuilt = False
             m_Joint = value
         End Set
     End Property
@@ -37,7 +40,7 @@ Public Class ASRuleBase
             Return m_Joint
         End Get
         Set(value As IJoint)
-            m_Joint = value
+            Joint = value
         End Set
     End Property
     Public Property ResultObjects As AstObjectsArr
@@ -172,12 +175,10 @@ Public Class ASRuleBase
         GeneralHelpers.DatabaseUtilities.Fill(strutData.Cleat, table, 13, "ClassName", "SectionName", "Lenght", "Offset", "Rotation")
         GeneralHelpers.DatabaseUtilities.Fill(strutData, table, 18, "RidgeCleatClassName", "RidgeCleatSectionName", "DroppedCleatClassName", "DroppedCleatSectionName")
     End Sub
-    ''' <summary>
-    ''' The common start of every build (rule bases call it first): the rule's first run in its joint
-    ''' is the one that finds the joint holding no objects the rule created.
-    ''' </summary>
+    ''' <summary>The common start of every build (rule bases call it first): keeps Status.IsFirstRun.</summary>
     Public Overridable Sub CreateObjects() Implements IRule.CreateObjects
-        Status.IsFirstRun = ThisJoint.CreatedObjects Is Nothing OrElse ThisJoint.CreatedObjects.Count = 0
+        Status.IsFirstRun = Not m_HasBuilt
+        m_HasBuilt = True
     End Sub
     Public Overridable Sub Query(pAstUI As AstUI) Implements IRule.Query
     End Sub

@@ -5,8 +5,9 @@ Public Module ConstructionHelpers
         vector.Create(x, y, z)
         Return vector
     End Function
+    ''' <summary>A new role of that name (the host matches created objects across rebuilds by it) for objects of that class.</summary>
     Public Function ConstructRole(name As String, classType As AstSTEELAUTOMATIONLib.eClassType, Optional flag As Boolean = False) As AstSTEELAUTOMATIONLib.Role
-        Return Nothing
+        Return New AstSTEELAUTOMATIONLib.RoleClass(name) With {.ClassType = classType}
     End Function
     ' imported only (ZenreNiaRoofAntiSag.5.vb: Imports ASBaseLibrary.ConstructionHelpers.DetailingHelpers); nothing observed resolving through it
     Public Class DetailingHelpers

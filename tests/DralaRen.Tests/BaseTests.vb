@@ -27,7 +27,7 @@ Public Class BaseTests
         Dim brace As New EavesBrace With {.KEY = "BASE_EB_Z20020"}
         RoofAntiSagBase1.GetEavesBraceData(brace, "Standard_2")
         Assert.Equal(60.0, brace.SetoutDistance)
-        Assert.Equal("HIS EB24", brace.TopCleatSectoinName)
+        Assert.Equal("L75x50x6", brace.TopCleatSectoinName)
 
         Dim rail As MemberSectionData = MemberSectionData.GetMemberSectionData("C20020")
         Assert.Equal("ZenreNia_C20020", rail.StandardKEY)

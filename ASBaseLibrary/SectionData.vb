@@ -6,6 +6,20 @@ Public Class MemberSectionData
     Public Property GaugeLine1 As Double
     Public Property GaugeLine2 As Double
     Public Property GaugeLines As Integer
+
+    ''' <summary>
+    ''' The data of a purlin or rail section, from the row of AstorRules.UK_SPT_CR_MemberSections
+    ''' whose column 0 is the section name (as the profile names it); then StandardKEY (the
+    ''' section's key in the accessory tables; C sections start "ZenreNia_C"), Height, Thickness
+    ''' (sheet), GaugeLine1 (first hole row, from the bottom edge), GaugeLine2 (pitch to the next
+    ''' row), GaugeLines (rows). A section the table lacks cancels the rule.
+    ''' </summary>
+    Public Shared Function GetMemberSectionData(sectionName As String) As MemberSectionData
+        Dim data As New MemberSectionData
+        GeneralHelpers.DatabaseUtilities.Fill(data, GeneralHelpers.DatabaseUtilities.ReadRow("UK_SPT_CR_MemberSections", sectionName), 1,
+            "StandardKEY", "Height", "Thickness", "GaugeLine1", "GaugeLine2", "GaugeLines")
+        Return data
+    End Function
 End Class
 Public Class EavesBrace
     Public Property KEY As String
@@ -49,7 +63,7 @@ Public Class ColdRolledStrut
     Public Property RidgeCleatSectionName As String
     Public Property DroppedCleatClassName As String
     Public Property DroppedCleatSectionName As String
-    Public Property Cleat As CleatData
+    Public Property Cleat As New CleatData
     Public Property BoltDiameter As Double
     Public Property HolesPitch_X As Double
     Public Property HolesIn_X As Integer

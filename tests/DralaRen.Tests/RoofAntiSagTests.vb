@@ -1,0 +1,118 @@
+Imports System.IO
+Imports AstSTEELAUTOMATIONLib
+Imports Xunit
+
+' The roof anti-sag rule on the example models, built as the start builds them: the job, then the design
+' rule's brace levels, the set-outs, the strut mode, the eaves tie type, the hot-rolled ridge and the
+' existing eaves-brace cleats.
+Public Class RoofAntiSagTests
+
+    ' The example model with its text changed by the (old, new) pairs and the extra lines added, built.
+    Private Shared Function Build(name As String, changes As String(), ParamArray lines As String()) As JointClass
+        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until File.Exists(Path.Combine(folder, "DralaRen.sln"))
+            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
+        Loop
+        Dim text As String = File.ReadAllText(Path.Combine(folder, "example", name & ".model"))
+        For i As Integer = 0 To changes.Length - 1 Step 2
+            text = text.Replace(changes(i), changes(i + 1))
+        Next
+        Dim temp As String = Path.GetTempFileName()
+        File.WriteAllLines(temp, {text}.Concat(lines))
+        Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
+        File.Delete(temp)
+        RunJoint.MessageBoxes.Watch()
+        Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
+        RunJoint.Program.Build(joint, model)
+        Return joint
+    End Function
+
+    ' The created beams whose role name starts with the given one (and of the section, if given).
+    Private Shared Function Parts(joint As JointClass, role As String, Optional section As String = Nothing) As List(Of StraightBeamClass)
+        Return joint.CreatedObjects.OfType(Of StraightBeamClass).Where(Function(b) CType(b.Role, RoleClass).Name.StartsWith(role) AndAlso (section Is Nothing OrElse b.SectionName = section)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub StandardBayGetsASagBarInEveryGapOfEveryRowAndTiesAtEavesAndRidge()
+        Dim joint As JointClass = Build("RoofAntiSag", {})
+
+        ' 4 purlin gaps x 2 rows (9 m bay in thirds), role "#1" & gap & row
+        Assert.Equal((From p In Enumerable.Range(0, 4) From r In Enumerable.Range(0, 2) Select $"Cold_Rolled_Tie#1{p}{r}"),
+                     Parts(joint, "Cold_Rolled_Tie#1").Select(Function(b) CType(b.Role, RoleClass).Name).OrderBy(Function(n) n))
+        Assert.All(joint.CreatedObjects.OfType(Of StraightBeamClass).Where(Function(b) b.SectionName = "RD12"), Sub(b) Assert.Contains(b.StartPoint.x, {3000.0, 6000.0}))
+        ' an eaves and a ridge tie a row, each with stiffener, tie-end cleat and fixing bracket
+        For Each part As String In {"Cold_Rolled_Strut#3", "Cold_Rolled_Acc#6", "Cold_Rolled_Acc#4", "Cold_Rolled_Acc#7"}
+            Assert.Equal(4, Parts(joint, part).Count)
+        Next
+        Assert.Empty(Parts(joint, "Cold_Rolled_Diag_Tie"))
+
+        ' a page edit rebuilds from the joint's inputs, without a new pick
+        Dim count As Integer = joint.CreatedObjects.Count
+        joint.UpdateDrivenConstruction()
+        Assert.Equal(count, joint.CreatedObjects.Count)
+    End Sub
+
+    ' Over 18 m up the slope (6 m tiled) the design rule sets brace levels, balanced between eaves and ridge.
+    <Theory>
+    <InlineData("Standard", "6,", 2)>
+    <InlineData("Tiled", "11,-1,2,5,8,", 8)>
+    Public Sub DesignRuleSetsDiagonalBraceLevels(condition As String, levels As String, braces As Integer)
+        Dim joint As JointClass = Build("RoofAntiSagLongRoof", {}, "Set RoofCondition=" & condition)
+
+        Assert.Equal(levels, joint.Saved.ReadItem("DiagonalBracePurlinLevels"))
+        Assert.Equal(braces, Parts(joint, "Cold_Rolled_Diag_Tie#9").Count)
+    End Sub
+
+    ' Standard: 4600-7599 in halves, 7600-9999 in thirds, otherwise halves and UserDefined (with a message).
+    <Theory>
+    <InlineData("9000,", "Standard", "3000,3000,3000,0")>
+    <InlineData("6000,", "Standard", "3000,3000,0,0")>
+    <InlineData("12000,", "UserDefined", "6000,6000,0,0")>
+    Public Sub SetOutsFollowTheBaySpan(span As String, systemType As String, setOut As String)
+        Dim joint As JointClass = Build("RoofAntiSag", {"9000,", span})
+
+        Assert.Equal(systemType, joint.Saved.ReadItem("RoofSystemType"))
+        Assert.Equal(setOut, String.Join(",", Enumerable.Range(1, 4).Select(Function(i) joint.Saved.ReadItem("SettingOut" & i))))
+        Assert.Equal(4 * (setOut.Split(","c).Count(Function(s) s <> "0") - 1), Parts(joint, "Cold_Rolled_Tie#1").Count)
+    End Sub
+
+    ' The accessory row's mode: RS (restrained cladding) sag bars, NS (non-restrained) rigid struts with
+    ' two end cleats each and the rigid strut prefix the model sets.
+    <Theory>
+    <InlineData("Restrained", 8, 0)>
+    <InlineData("NonRestrained", 0, 8)>
+    Public Sub StrutModeComesFromTheTableRow(cladding As String, sagBars As Integer, rigidStruts As Integer)
+        Dim joint As JointClass = Build("RoofAntiSag", {}, "Set RoofCladdingType=" & cladding)
+
+        Assert.Equal(sagBars, Parts(joint, "Cold_Rolled_Tie#1").Count)
+        Assert.Equal(rigidStruts, Parts(joint, "Cold_Rolled_Strut#1").Count)
+        Assert.Equal(rigidStruts * 2, Parts(joint, "Cold_Rolled_Acc#8").Count)
+        Assert.All(joint.CreatedObjects.OfType(Of StraightBeamClass).Where(Function(b) b.SectionName = "C15016"), Sub(b) Assert.Equal("RS", b.MainPartPrefix))
+    End Sub
+
+    ' A standard eaves tie is held by a fixing bracket on the first purlin; a dropped one by a BW1 cleat
+    ' below it, and the first gap then has no eaves-side strut cleat.
+    <Theory>
+    <InlineData("Standard", 4, 0)>
+    <InlineData("DroppedEavesTie", 2, 2)>
+    Public Sub EavesTieTypeChoosesTheFixing(tieType As String, brackets As Integer, droppedCleats As Integer)
+        Dim joint As JointClass = Build("RoofAntiSag", {}, "Set EavesTieType=" & tieType)
+
+        Assert.Equal(brackets, Parts(joint, "Cold_Rolled_Acc#7").Count)
+        Assert.Equal(droppedCleats, Parts(joint, "Cold_Rolled_Acc#5", "L75x50x6").Count)
+        Assert.Equal(4, joint.CreatedObjects.OfType(Of StraightBeamClass).Count(Function(b) b.SectionName = "L50x50x5"))
+    End Sub
+
+    ' A hot-rolled ridge eaves beam gets high-eaves ties (a cleat on the last purlin and one on the beam)
+    ' instead of the cold-rolled eaves tie with stiffener and fixing bracket.
+    <Theory>
+    <InlineData("RoofAntiSag", 4, 4)>
+    <InlineData("RoofAntiSagHotRolledRidge", 2, 6)>
+    Public Sub HotRolledRidgeGetsHighEavesTies(name As String, stiffeners As Integer, cleats As Integer)
+        Dim joint As JointClass = Build(name, {})
+
+        Assert.Equal(stiffeners, Parts(joint, "Cold_Rolled_Acc#6").Count)
+        Assert.Equal(cleats, Parts(joint, "Cold_Rolled_Acc#4").Count)
+        Assert.Equal(4, Parts(joint, "Cold_Rolled_Strut#3").Count)
+    End Sub
+End Class

@@ -7,20 +7,21 @@ Imports Xunit
 ' existing eaves-brace cleats.
 Public Class RoofAntiSagTests
 
-    ' The example model with its text changed by the (old, new) pairs and the extra lines added, built.
-    Private Shared Function Build(name As String, changes As String(), ParamArray lines As String()) As JointClass
+    ' The example model with its text changed by the (old, new) pairs, a setting added and the model edited, built.
+    Private Shared Function Build(name As String, Optional changes As String() = Nothing, Optional setting As String = "", Optional edit As Action(Of RunJoint.Program.Model) = Nothing) As JointClass
         Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(folder, "DralaRen.sln"))
             folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
         Loop
         Dim text As String = File.ReadAllText(Path.Combine(folder, "example", name & ".model"))
-        For i As Integer = 0 To changes.Length - 1 Step 2
+        For i As Integer = 0 To If(changes, {}).Length - 1 Step 2
             text = text.Replace(changes(i), changes(i + 1))
         Next
         Dim temp As String = Path.GetTempFileName()
-        File.WriteAllLines(temp, {text}.Concat(lines))
+        File.WriteAllText(temp, text & If(setting = "", "", "Set " & setting))
         Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
         File.Delete(temp)
+        edit?.Invoke(model)
         RunJoint.MessageBoxes.Watch()
         Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
         RunJoint.Program.Build(joint, model)
@@ -34,7 +35,7 @@ Public Class RoofAntiSagTests
 
     <Fact>
     Public Sub StandardBayGetsASagBarInEveryGapOfEveryRowAndTiesAtEavesAndRidge()
-        Dim joint As JointClass = Build("RoofAntiSag", {})
+        Dim joint As JointClass = Build("RoofAntiSag")
 
         ' 4 purlin gaps x 2 rows (9 m bay in thirds), role "#1" & gap & row
         Assert.Equal((From p In Enumerable.Range(0, 4) From r In Enumerable.Range(0, 2) Select $"Cold_Rolled_Tie#1{p}{r}"),
@@ -57,7 +58,7 @@ Public Class RoofAntiSagTests
     <InlineData("Standard", "6,", 2)>
     <InlineData("Tiled", "11,-1,2,5,8,", 8)>
     Public Sub DesignRuleSetsDiagonalBraceLevels(condition As String, levels As String, braces As Integer)
-        Dim joint As JointClass = Build("RoofAntiSagLongRoof", {}, "Set RoofCondition=" & condition)
+        Dim joint As JointClass = Build("RoofAntiSagLongRoof", setting:="RoofCondition=" & condition)
 
         Assert.Equal(levels, joint.Saved.ReadItem("DiagonalBracePurlinLevels"))
         Assert.Equal(braces, Parts(joint, "Cold_Rolled_Diag_Tie#9").Count)
@@ -82,7 +83,7 @@ Public Class RoofAntiSagTests
     <InlineData("Restrained", 8, 0)>
     <InlineData("NonRestrained", 0, 8)>
     Public Sub StrutModeComesFromTheTableRow(cladding As String, sagBars As Integer, rigidStruts As Integer)
-        Dim joint As JointClass = Build("RoofAntiSag", {}, "Set RoofCladdingType=" & cladding)
+        Dim joint As JointClass = Build("RoofAntiSag", setting:="RoofCladdingType=" & cladding)
 
         Assert.Equal(sagBars, Parts(joint, "Cold_Rolled_Tie#1").Count)
         Assert.Equal(rigidStruts, Parts(joint, "Cold_Rolled_Strut#1").Count)
@@ -96,7 +97,7 @@ Public Class RoofAntiSagTests
     <InlineData("Standard", 4, 0)>
     <InlineData("DroppedEavesTie", 2, 2)>
     Public Sub EavesTieTypeChoosesTheFixing(tieType As String, brackets As Integer, droppedCleats As Integer)
-        Dim joint As JointClass = Build("RoofAntiSag", {}, "Set EavesTieType=" & tieType)
+        Dim joint As JointClass = Build("RoofAntiSag", setting:="EavesTieType=" & tieType)
 
         Assert.Equal(brackets, Parts(joint, "Cold_Rolled_Acc#7").Count)
         Assert.Equal(droppedCleats, Parts(joint, "Cold_Rolled_Acc#5", "L75x50x6").Count)
@@ -109,10 +110,51 @@ Public Class RoofAntiSagTests
     <InlineData("RoofAntiSag", 4, 4)>
     <InlineData("RoofAntiSagHotRolledRidge", 2, 6)>
     Public Sub HotRolledRidgeGetsHighEavesTies(name As String, stiffeners As Integer, cleats As Integer)
-        Dim joint As JointClass = Build(name, {})
+        Dim joint As JointClass = Build(name)
 
         Assert.Equal(stiffeners, Parts(joint, "Cold_Rolled_Acc#6").Count)
         Assert.Equal(cleats, Parts(joint, "Cold_Rolled_Acc#4").Count)
         Assert.Equal(4, Parts(joint, "Cold_Rolled_Strut#3").Count)
     End Sub
+
+    ' Existing eaves-brace cleats (HIS EB20, bolted through the beam's web) fix the set-outs: the rows
+    ' follow their bolts; spacings on the eaves and the ridge beam that differ cancel the rule.
+    <Theory>
+    <InlineData(5980.0, "2980,3000,3020,0", 4)>
+    <InlineData(5480.0, Nothing, 0)>
+    Public Sub EavesBraceCleatsSetTheRowsAndMustMatch(upperBoltX As Double, setOut As String, ties As Integer)
+        Dim joint As JointClass = Build("RoofAntiSag", edit:=Sub(model)
+                                                                 model.Picks(3) = Cleats(model, "EB", 2980, 5980)
+                                                                 model.Picks(4) = Cleats(model, "RB", 2980, upperBoltX)
+                                                             End Sub)
+
+        Assert.Equal(ties, Parts(joint, "Cold_Rolled_Strut#3").Count)
+        If setOut Is Nothing Then
+            Assert.Empty(joint.CreatedObjects)
+            Assert.Contains(ASBaseLibrary.GeneralHelpers.DatabaseUtilities.GetGUIString(83586), RunJoint.MessageBoxes.Texts)
+        Else
+            Assert.Equal("UserDefined", joint.Saved.ReadItem("RoofSystemType"))
+            Assert.Equal(setOut, String.Join(",", Enumerable.Range(1, 4).Select(Function(i) joint.Saved.ReadItem("SettingOut" & i))))
+        End If
+    End Sub
+
+    ' 100 long cleats beside the beam, each ending at a bolt whose axis crosses the beam's web.
+    Private Shared Function Cleats(model As RunJoint.Program.Model, beamName As String, ParamArray boltX As Double()) As AstObjectsArr
+        Dim beam As StraightBeamClass = CType(model.Objects(beamName), StraightBeamClass)
+        Dim result As New AstObjectsArrClass
+        For Each x As Double In boltX
+            Dim at As New DSCGEOMCOMLib.Point3dClass, start As New DSCGEOMCOMLib.Point3dClass, axis As New DSCGEOMCOMLib.Vector3dClass
+            at.Create(x, beam.StartPoint.y - 40, beam.StartPoint.z)
+            start.Create(x - 100, at.y, at.z)
+            axis.Create(0, 1, 0)
+            Dim cleat As New StraightBeamClass("ZenreNia Eaves Cleat", "HIS EB20", Nothing, start, at, Nothing)
+            Dim bolt As New BoltClass(Nothing, "", "", 0, 0, 1, 1, 12, New DSCGEOMCOMLib.CS3dClass With {.Origin = at, .XAxis = axis.CrossProduct(beam.getSysCSStart().ZAxis), .YAxis = beam.getSysCSStart().ZAxis, .ZAxis = axis})
+            Dim joined As New AstObjectsArrClass
+            joined.Add(beam)
+            joined.Add(cleat)
+            bolt.Connect(joined)
+            result.Add(cleat)
+        Next
+        Return result
+    End Function
 End Class

@@ -219,10 +219,7 @@ Public Class RoofAntiSagBase1
         Dim down As Vector3d = SystemCS.ZAxis
         down.Multiply(-sorted(0).getProfType().getGeometricalData(eProfCommonData.eProfDepth) / 2)
         origin.Add(down)
-        Dim cs As New CS3d
-        cs.setFrom(SystemCS)
-        cs.Origin = origin
-        SystemCS = cs
+        SystemCS.Origin = origin
 
         Purlins = New BeamCollection
         Purlins.AddRange(sorted)
@@ -341,6 +338,8 @@ Public Class RoofAntiSagBase1
         brace.EavesBeamGaugeLines = data.GaugeLines
         brace.EavesBeamGaugeLine1 = data.GaugeLine1
         brace.EavesBeamGaugeLine2 = data.GaugeLine2
+        ' The flange bolts of the beam sit on the middle of its flange.
+        brace.EavesBeamGaugeLine3 = beam.getProfType().getGeometricalData(eProfCommonData.eProfCommonW) / 2
         Return brace
     End Function
 #End Region

@@ -7,16 +7,10 @@ Imports Xunit
 ' existing eaves-brace cleats.
 Public Class RoofAntiSagTests
 
-    ' The example model with its text changed by the (old, new) pairs, a setting added and the model edited, built.
-    Private Shared Function Build(name As String, Optional changes As String() = Nothing, Optional setting As String = "", Optional edit As Action(Of RunJoint.Program.Model) = Nothing) As JointClass
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(folder, "DralaRen.sln"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Dim text As String = File.ReadAllText(Path.Combine(folder, "example", name & ".model"))
-        For i As Integer = 0 To If(changes, {}).Length - 1 Step 2
-            text = text.Replace(changes(i), changes(i + 1))
-        Next
+    ' The example model with a text replaced (old, new), a setting added and the model edited, built.
+    Private Shared Function Build(name As String, Optional change As String() = Nothing, Optional setting As String = "", Optional edit As Action(Of RunJoint.Program.Model) = Nothing) As JointClass
+        Dim text As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "example", name & ".model"))
+        If change IsNot Nothing Then text = text.Replace(change(0), change(1))
         Dim temp As String = Path.GetTempFileName()
         File.WriteAllText(temp, text & If(setting = "", "", "Set " & setting))
         Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)

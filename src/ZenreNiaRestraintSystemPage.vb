@@ -57,9 +57,11 @@ Public Class ZenreNiaRestraintSystemPage
         RestraintSagBarTypeList.stringKey = m_ThisRule.SagbarType
         SystemCladdingTypeList.stringKey = m_ThisRule.CladdingType
         ' Code to check  whether the edit is user editable or not  
+        ' With UserDefined the rule sets SettingOut3 to what the first two leave of the bay.
         If RestraintTypeList.stringKey = "UserDefined" Then
             SystemSettingOut1Edit.Enabled = True
             SystemSettingOut2Edit.Enabled = True
+            SystemSettingOut3Edit.Enabled = False
         Else
             SystemSettingOut1Edit.Enabled = False
             SystemSettingOut2Edit.Enabled = False

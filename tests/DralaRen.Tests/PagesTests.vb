@@ -85,10 +85,10 @@ Public Class PagesTests
             Assert.False(levels.Enabled)
             Tick(dialog, "DbDesignRuleCheck")
             Assert.True(levels.Enabled)
-            Dim header As Button = levels.Controls.OfType(Of Button)().Single()
-            header.PerformClick()
+            Dim header As CheckBox = levels.Controls.OfType(Of CheckBox)().Single()
+            header.Checked = True
             levels.Controls.OfType(Of CheckedListBox)().Single().SetItemChecked(1, True)
-            header.PerformClick()
+            header.Checked = False
             Assert.Equal("2,", joint.Saved.ReadItem("DiagonalBracePurlinLevels"))
 
             ' the eaves-tie picture follows the tie type
@@ -107,6 +107,45 @@ Public Class PagesTests
         Using dialog As Form = Open("RoofAntiSag", joint, "RoofCondition=Cantilever", "IsCantileverLeftStub=True")
             Assert.Empty(dialog.Controls.Find("RestraintTypeList", True))
             Assert.Equal({False}, Enabled(dialog, "CantiLeverPositionList"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SideRailPageEditRebuildsTheJoint()
+        Dim joint As JointClass = Nothing
+        Using dialog As Form = Open("SideRailAntiSagAlternate", joint)
+            Assert.Equal({2040.0}, Xs(joint, "Cold_Rolled_Tie#15"))
+            TypeIn(dialog, "SystemSettingOut1Edit", 2500)
+            Assert.Equal(2500.0, CDbl(joint.Saved.ReadItem("SettingOut1")))
+            Assert.Equal({2540.0}, Xs(joint, "Cold_Rolled_Tie#15"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SideRailPagesFollowTheChoices()
+        Dim joint As JointClass = Nothing
+        Using dialog As Form = Open("SideRailAntiSagAlternate", joint)
+            ' set-outs 1 to 3 are the user's with UserDefined only; 4 never is
+            Assert.Equal({True, True, True, False}, Enabled(dialog, "SystemSettingOut1Edit", "SystemSettingOut2Edit", "SystemSettingOut3Edit", "SystemSettingOut4Edit"))
+            Choose(dialog, "SystemTypeList", "Third span")
+            Assert.Equal({False, False, False, False}, Enabled(dialog, "SystemSettingOut1Edit", "SystemSettingOut2Edit", "SystemSettingOut3Edit", "SystemSettingOut4Edit"))
+            ' a bolt position is the user's with a non-standard cleat; equal sides take the right from the left
+            Assert.Equal({False, True}, Enabled(dialog, "BoltPositionXLeftEdit", "TopFixingRightList"))
+            Choose(dialog, "TopFixingLeftList", "Non-standard rail cleat")
+            Tick(dialog, "TopFixingEqualBothSidesCheck")
+            Assert.Equal({True, False, False}, Enabled(dialog, "BoltPositionXLeftEdit", "TopFixingRightList", "BoltPositionXRightEdit"))
+            ' the first type swaps only on alternate faces; sag bars have no vertical rails to set
+            Assert.Equal({True, False}, Enabled(dialog, "SwapFirstTypeCheck", "TopHatLowerProjectionEdit"))
+            Choose(dialog, "VerticalRailFixingFaceList", "Wide")
+            Assert.Equal({False, True}, Enabled(dialog, "SwapFirstTypeCheck", "UseTopHatCheck"))
+            Choose(dialog, "StrutTypeList", "Sag bar")
+            Assert.Equal({False, False}, Enabled(dialog, "VerticalRailFixingFaceList", "UseTopHatCheck"))
+        End Using
+        ' the eaves page (with an eaves beam): the cleat needs the hanger strut, the handing both
+        Using dialog As Form = Open("SideRailAntiSagTopHats", joint)
+            Assert.Equal({True, True}, Enabled(dialog, "EavesBraceCleatCheck", "ChangeHandingCheck"))
+            Tick(dialog, "EavesHangerStrutCheck")
+            Assert.Equal({False, False}, Enabled(dialog, "EavesBraceCleatCheck", "ChangeHandingCheck"))
         End Using
     End Sub
 End Class

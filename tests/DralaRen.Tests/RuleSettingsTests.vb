@@ -1,6 +1,9 @@
 Imports AstSTEELAUTOMATIONLib
 Imports Xunit
 
+' The rules show message boxes through one WinForms toolkit, which is not safe across threads: tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' Each rule, created by its ProgId and placed in a joint as the start does, holds the settings its
 ' constructor and SupplyProperties register.
 Public Class RuleSettingsTests

@@ -148,4 +148,23 @@ Public Class PagesTests
             Assert.Equal({False, False}, Enabled(dialog, "EavesBraceCleatCheck", "ChangeHandingCheck"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ApexPageEditRebuildsTheJoint()
+        Dim joint As JointClass = Nothing
+        Using dialog As Form = Open("RoofApexTie", joint)
+            Assert.Equal({False, False, False}, Enabled(dialog, "SettingOut1Edit", "SettingOut2Edit", "SettingOut3Edit"))
+            Choose(dialog, "ApexSystemTypeList", "User defined")
+            ' the first two set-outs are the user's; the rule gives the third the rest of the roof
+            Assert.Equal({True, True, False}, Enabled(dialog, "SettingOut1Edit", "SettingOut2Edit", "SettingOut3Edit"))
+            TypeIn(dialog, "SettingOut1Edit", 2000)
+            Assert.Equal(2000.0, CDbl(joint.Saved.ReadItem("SettingOut1")))
+            Assert.Equal({1975.0, 4975.0}, Xs(joint, "Cold_Rolled_Tie#3"))
+            Assert.Equal(4000.0, Find(Of AxAstUnitControl)(dialog, "SettingOut3Edit").DoubleValue)
+            ' mirrored, each tie lies on the other side of its set-out line
+            Tick(dialog, "MirrorCheck")
+            Assert.Equal(True, joint.Saved.ReadItem("MirrorApexTie"))
+            Assert.Equal({2025.0, 5025.0}, Xs(joint, "Cold_Rolled_Tie#3"))
+        End Using
+    End Sub
 End Class

@@ -86,7 +86,7 @@ Public Class VCRAtColumnBase1
         m_SystemCS.XAxis = yAxis.CrossProduct(zAxis)
         m_SystemCS.YAxis = yAxis
         m_SystemCS.ZAxis = zAxis
-        Dim origin As Point3d = LocalPoint(firstRail.StartPoint)
+        Dim origin As Point3d = MidPoint(firstRail)
         origin.Create(0, origin.y, origin.z)
         origin.TransformBy(m_SystemCS.Matrix3d)
         m_SystemCS.Origin = origin
@@ -118,18 +118,13 @@ Public Class VCRAtColumnBase1
         m_ResultObjects = ThisJoint.CreateObjectsArray()
     End Sub
 
-    ' The point in m_SystemCS coordinates.
-    Private Function LocalPoint(point As Point3d) As Point3d
-        Dim result As New Point3d
-        result.setFrom(point)
-        result.TransformBy(m_SystemCS.Matrix3d.Inverse)
-        Return result
-    End Function
-
+    ' The beam's middle in m_SystemCS coordinates.
     Private Function MidPoint(beam As StraightBeam) As Point3d
-        Dim result As Point3d = LocalPoint(beam.StartPoint)
-        Dim other As Point3d = LocalPoint(beam.EndPoint)
-        result.Create((result.x + other.x) / 2, (result.y + other.y) / 2, (result.z + other.z) / 2)
+        Dim result As Point3d = beam.StartPoint
+        Dim half As Vector3d = beam.EndPoint.Subtract(result)
+        half.Multiply(0.5)
+        result.Add(half)
+        result.TransformBy(m_SystemCS.Matrix3d.Inverse)
         Return result
     End Function
 

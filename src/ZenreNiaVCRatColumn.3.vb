@@ -12,7 +12,7 @@ Partial Public Class ZenreNiaVCRatColumn
     Inherits VCRAtColumnBase1
 
     Private Sub CalculateTopHats()
-
+        Erase m_TopHatLengths
         Dim EavesCRmember As StraightBeam = m_LeftEavesBeam
         Dim CRMembers As AstObjectsArr = ThisJoint.CreateObjectsArray
         CRMembers = m_LeftSideRails

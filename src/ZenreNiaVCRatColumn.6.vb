@@ -268,7 +268,7 @@ Partial Public Class ZenreNiaVCRatColumn
             cuts = ccutback.addBeamShortening(eBeamEnd.end_Start, pln)
             m_ResultObjects.Add(cuts)
 
-            If Not IsCSection Then
+            If Not IsCSection AndAlso VCRatColumnFixingFace = "Narrow" Then
                 'Notch if required
                 If Not CheckRailFlange(cs, leftRail, intersectPoint, -(m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1 - 5), 3) Then
 

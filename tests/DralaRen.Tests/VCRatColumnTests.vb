@@ -22,10 +22,17 @@ Public Class VCRatColumnTests
         Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
         File.Delete(temp)
         RunJoint.MessageBoxes.Watch()
-        RunJoint.MessageBoxes.Texts.Clear()
         Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
         RunJoint.Program.Build(joint, model)
         Return joint
+    End Function
+
+    ' How many message boxes so far told of missing rail-cleat bolts (all tests' boxes are kept together, a box
+    ' maybe more than once).
+    Private Shared Function FallbackMessages() As Integer
+        SyncLock RunJoint.MessageBoxes.Texts
+            Return RunJoint.MessageBoxes.Texts.Where(Function(t) t.StartsWith("Existing Rail Cleat bolts are not found")).Count()
+        End SyncLock
     End Function
 
     Private Shared Function Beams(joint As JointClass, section As String) As List(Of StraightBeamClass)
@@ -70,18 +77,20 @@ Public Class VCRatColumnTests
     <InlineData("Z_Purlin Z20025", 4, 0)>
     <InlineData("C_Section C15016", 0, 4)>
     Public Sub TheRailsStdsRowChoosesVcrStrutOrFinPlate(rail As String, cleats As Integer, plates As Integer)
+        Dim messages As Integer = FallbackMessages()
         Dim joint As JointClass = Build("VCRatColumn", {"Z_Purlin Z20025", rail})
 
         Assert.Equal(cleats, Beams(joint, "L75x50x6").Count)
         Assert.Equal(plates, joint.CreatedObjects.OfType(Of PlateClass).Count)
-        Assert.Empty(RunJoint.MessageBoxes.Texts)
+        Assert.Equal(messages, FallbackMessages())
     End Sub
 
     <Fact>
     Public Sub MissingRailCleatBoltFallsBackToFinPlates()
+        Dim messages As Integer = FallbackMessages()
         Dim joint As JointClass = Build("VCRatColumnMissingBolt", {})
 
-        Assert.Contains("Existing Rail Cleat bolts are not found", RunJoint.MessageBoxes.Texts.Single())
+        Assert.True(FallbackMessages() > messages)
         Assert.Equal("FinPlate", joint.Saved.ReadItem("VerticalRailatColumnFixingMethod"))
         Assert.Empty(Beams(joint, "L75x50x6"))
         Assert.Equal(4, joint.CreatedObjects.OfType(Of PlateClass).Count)

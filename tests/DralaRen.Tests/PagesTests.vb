@@ -167,4 +167,35 @@ Public Class PagesTests
             Assert.Equal({2025.0, 5025.0}, Xs(joint, "Cold_Rolled_Tie#3"))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub VCRPageEditRebuildsTheJoint()
+        Dim joint As JointClass = Nothing
+        Using dialog As Form = Open("VCRatColumn", joint)
+            Assert.Empty(joint.CreatedObjects.OfType(Of PlateClass)())
+            Assert.Equal({False, False}, Enabled(dialog, "OffsetEdit", "PlateThicknessEdit"))
+            Choose(dialog, "FixingMethodList", "Fin plate")
+            Assert.Equal("FinPlate", joint.Saved.ReadItem("VerticalRailatColumnFixingMethod"))
+            Assert.Equal(4, joint.CreatedObjects.OfType(Of PlateClass)().Count())
+            ' a fin plate has an offset and its own parameters
+            Assert.Equal({True, True}, Enabled(dialog, "OffsetEdit", "PlateThicknessEdit"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VCRPagesFollowTheChoices()
+        Dim joint As JointClass = Nothing
+        Using dialog As Form = Open("VCRatColumn", joint)
+            Assert.Equal(21050, Find(Of AxAstControls)(dialog, "Sheet1Bitmap").Key)
+            Assert.Equal({False, True, True}, Enabled(dialog, "TopHatLowerProjectionEdit", "ChangeHandingCheck", "FixingMethodList"))
+            ' on the narrow face the fixing method is not the user's
+            Choose(dialog, "VerticalRailFixingFaceList", "Narrow")
+            Assert.Equal({False}, Enabled(dialog, "FixingMethodList"))
+        End Using
+        ' a top hat: its projections, its picture and an offset; no handing, fixing method or fin-plate parameters
+        Using dialog As Form = Open("VCRatColumnTopHat", joint)
+            Assert.Equal(21051, Find(Of AxAstControls)(dialog, "Sheet1Bitmap").Key)
+            Assert.Equal({True, False, False, True, False}, Enabled(dialog, "TopHatLowerProjectionEdit", "ChangeHandingCheck", "FixingMethodList", "OffsetEdit", "PlateThicknessEdit"))
+        End Using
+    End Sub
 End Class

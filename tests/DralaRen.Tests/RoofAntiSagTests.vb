@@ -9,17 +9,7 @@ Public Class RoofAntiSagTests
 
     ' The example model with a text replaced (old, new), a setting added and the model edited, built.
     Private Shared Function Build(name As String, Optional change As String() = Nothing, Optional setting As String = "", Optional edit As Action(Of RunJoint.Program.Model) = Nothing) As JointClass
-        Dim text As String = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "example", name & ".model"))
-        If change IsNot Nothing Then text = text.Replace(change(0), change(1))
-        Dim temp As String = Path.GetTempFileName()
-        File.WriteAllText(temp, text & If(setting = "", "", "Set " & setting))
-        Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
-        File.Delete(temp)
-        edit?.Invoke(model)
-        RunJoint.MessageBoxes.Watch()
-        Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
-        RunJoint.Program.Build(joint, model)
-        Return joint
+        Return Examples.Build(name, change, If(setting = "", Nothing, {setting}), edit)
     End Function
 
     ' The created beams whose role name starts with the given one (and of the section, if given).

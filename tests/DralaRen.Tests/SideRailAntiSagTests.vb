@@ -9,22 +9,7 @@ Public Class SideRailAntiSagTests
 
     ' The example model, its text changed by the (old, new) pairs, built with the extra settings.
     Private Shared Function Build(name As String, Optional changes As String() = Nothing, Optional settings As String() = Nothing) As JointClass
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(folder, "DralaRen.sln"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Dim text As String = File.ReadAllText(Path.Combine(folder, "example", name & ".model"))
-        For i As Integer = 0 To If(changes, {}).Length - 1 Step 2
-            text = text.Replace(changes(i), changes(i + 1))
-        Next
-        Dim temp As String = Path.GetTempFileName()
-        File.WriteAllText(temp, text & String.Join("", If(settings, {}).Select(Function(s) vbLf & "Set " & s)))
-        Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
-        File.Delete(temp)
-        RunJoint.MessageBoxes.Watch()
-        Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
-        RunJoint.Program.Build(joint, model)
-        Return joint
+        Return Examples.Build(name, changes, settings)
     End Function
 
     ' The created beams whose role name starts with the given one (model role name and "#" number).

@@ -9,22 +9,7 @@ Public Class VCRatColumnTests
 
     ' The example model with its text changed by the (old, new) pairs, built with the settings given.
     Private Shared Function Build(name As String, changes As String(), ParamArray settings As String()) As JointClass
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(folder, "DralaRen.sln"))
-            folder = Path.GetDirectoryName(folder.TrimEnd(Path.DirectorySeparatorChar))
-        Loop
-        Dim text As String = File.ReadAllText(Path.Combine(folder, "example", name & ".model"))
-        For i As Integer = 0 To changes.Length - 1 Step 2
-            text = text.Replace(changes(i), changes(i + 1))
-        Next
-        Dim temp As String = Path.GetTempFileName()
-        File.WriteAllText(temp, text & String.Concat(settings.Select(Function(s) vbLf & "Set " & s)))
-        Dim model As RunJoint.Program.Model = RunJoint.Program.LoadModel(temp)
-        File.Delete(temp)
-        RunJoint.MessageBoxes.Watch()
-        Dim joint As JointClass = RunJoint.Program.PlaceJoint(RunJoint.Program.CreateRule(model.RuleProgId), model)
-        RunJoint.Program.Build(joint, model)
-        Return joint
+        Return Examples.Build(name, changes, settings)
     End Function
 
     ' How many message boxes so far told of missing rail-cleat bolts (all tests' boxes are kept together, a box

@@ -331,15 +331,8 @@ Public Class RoofAntiSagBase1
     Private Function EavesBraceFor(beam As IStraightBeam) As EavesBrace
         Dim brace As New EavesBrace With {.KEY = "ROOF_" & PurlinData.StandardKEY}
         If beam Is Nothing OrElse Not IsColdRolled(beam) Then Return brace
-        Dim data As MemberSectionData = MemberSectionData.GetMemberSectionData(SectionOf(beam))
-        brace.KEY = "ROOF_" & data.StandardKEY
-        brace.EavesBeamHeight = data.Height
-        brace.EavesBeamThickness = data.Thickness
-        brace.EavesBeamGaugeLines = data.GaugeLines
-        brace.EavesBeamGaugeLine1 = data.GaugeLine1
-        brace.EavesBeamGaugeLine2 = data.GaugeLine2
-        ' The flange bolts of the beam sit on the middle of its flange.
-        brace.EavesBeamGaugeLine3 = beam.getProfType().getGeometricalData(eProfCommonData.eProfCommonW) / 2
+        brace.SetEavesBeam(beam)
+        brace.KEY = "ROOF_" & brace.KEY
         Return brace
     End Function
 #End Region

@@ -55,6 +55,21 @@ Public Class EavesBrace
     Public Property StiffenerBottomGap As Double
     Public Property FlangeBoltsDiameter As Double
     Public Property WebBoltsDiameter As Double
+
+    ''' <summary>
+    ''' Takes the eaves beam's section data (KEY is its standard key) and its flange gauge.
+    ''' </summary>
+    Public Sub SetEavesBeam(beam As AstSTEELAUTOMATIONLib.IStraightBeam)
+        Dim data As MemberSectionData = MemberSectionData.GetMemberSectionData(beam.getProfType().getSectionName())
+        KEY = data.StandardKEY
+        EavesBeamHeight = data.Height
+        EavesBeamThickness = data.Thickness
+        EavesBeamGaugeLines = data.GaugeLines
+        EavesBeamGaugeLine1 = data.GaugeLine1
+        EavesBeamGaugeLine2 = data.GaugeLine2
+        ' The flange bolts of the eaves beam sit on the middle of its flange.
+        EavesBeamGaugeLine3 = beam.getProfType().getGeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eWdt) / 2
+    End Sub
 End Class
 Public Class ColdRolledStrut
     Public Property ClassName As String

@@ -94,19 +94,7 @@ Public Class SideAntiSagBase2
         BaySpan = first.DistanceTo(last)
 
         EavesBraceData = New EavesBrace
-        If IsEavesBeam Then
-            Dim eavesData As MemberSectionData = MemberSectionData.GetMemberSectionData(EavesBeam.getProfType.getSectionName)
-            With EavesBraceData
-                .KEY = eavesData.StandardKEY
-                .EavesBeamHeight = eavesData.Height
-                .EavesBeamThickness = eavesData.Thickness
-                .EavesBeamGaugeLines = eavesData.GaugeLines
-                .EavesBeamGaugeLine1 = eavesData.GaugeLine1
-                .EavesBeamGaugeLine2 = eavesData.GaugeLine2
-                ' The flange bolts of the eaves beam sit on the middle of its flange.
-                .EavesBeamGaugeLine3 = EavesBeam.getProfType.getGeometricalData(CType(2, eProfCommonData)) / 2
-            End With
-        End If
+        If IsEavesBeam Then EavesBraceData.SetEavesBeam(EavesBeam)
 
         ' Four set-out segments give at most three restraint lines.
         ReDim m_SettingOut(3)

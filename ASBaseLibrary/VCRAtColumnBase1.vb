@@ -107,14 +107,7 @@ Public Class VCRAtColumnBase1
 
         m_RailData = MemberSectionData.GetMemberSectionData(firstRail.getProfType.getSectionName)
         m_EavesBraceData = New EavesBrace
-        If IsEavesBeam Then
-            Dim eavesData As MemberSectionData = MemberSectionData.GetMemberSectionData(m_LeftEavesBeam.getProfType.getSectionName)
-            m_EavesBraceData.EavesBeamHeight = eavesData.Height
-            m_EavesBraceData.EavesBeamGaugeLine1 = eavesData.GaugeLine1
-            m_EavesBraceData.EavesBeamGaugeLine2 = eavesData.GaugeLine2
-            ' The flange bolts of the eaves beam sit on the middle of its flange.
-            m_EavesBraceData.EavesBeamGaugeLine3 = m_LeftEavesBeam.getProfType.getGeometricalData(eProfCommonData.eWdt) / 2
-        End If
+        If IsEavesBeam Then m_EavesBraceData.SetEavesBeam(m_LeftEavesBeam)
         m_ResultObjects = ThisJoint.CreateObjectsArray()
     End Sub
 

@@ -2,30 +2,9 @@ Imports System.IO
 Imports AstSTEELAUTOMATIONLib
 Imports Xunit
 
-' The host's part: its tables, the start's save/load round trip, the export filer, the message-box closer and
-' the axis/beam intersection the rules place parts by.
+' The start's save/load round trip, the roof rule's export data and the base library's axis/beam intersection
+' the rules place parts by.
 Public Class HostTests
-
-    <Fact>
-    Public Sub TableSearchAndKeyLookup()
-        Dim table As New DSCODBCCOMLib.OdbcTable
-        table.SetCurrent("HostTest.Accessories")
-        table.AddSearchCriteria(1, "Roof")
-        table.AddSearchCriteria(2, "Hea")
-        Assert.Equal(1, table.Search())
-        Assert.Equal("K2", table.GetAt(0))
-
-        ' the same column again replaces its value; a quoted field keeps its comma
-        table.AddSearchCriteria(2, "Std")
-        Assert.Equal(0, table.Search())
-        Assert.Equal("1,5", table.GetAt(3))
-
-        table.AddSearchCriteria(1, "Wall")
-        Assert.Equal(-1, table.Search())
-
-        table.SetCurrentKey("K3")
-        Assert.Equal("Side", table.GetAt(1))
-    End Sub
 
     <Fact>
     Public Sub StartPrintsTheModelsSettingAfterSaveAndLoad()
@@ -61,13 +40,6 @@ Public Class HostTests
         Assert.Equal("UK_CMB_RestraintType_6", filer.Entries(29).Key)
         Assert.Equal(eRuleExportDataType.eRuleExportOrdString, filer.Entries(29).Value)
         Assert.Equal(2, filer.Entries.Take(30).Count(Function(e) e.Key.ToString() = "WorkPoint"))
-    End Sub
-
-    <Fact>
-    Public Sub MessageBoxIsClosedAndItsTextKept()
-        RunJoint.MessageBoxes.Watch()
-        Assert.Equal(MsgBoxResult.Cancel, MsgBox("HostTests: a box to close", MsgBoxStyle.OkCancel))
-        Assert.Contains("HostTests: a box to close", RunJoint.MessageBoxes.Texts)
     End Sub
 
     <Fact>

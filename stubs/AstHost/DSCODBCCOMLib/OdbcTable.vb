@@ -1,8 +1,7 @@
 ' Stand-in for the CAD host's rules-database access (DSCODBCCOMLib): tables read from CSV files under data/.
 ' Not the host: a plain replacement that lets the rules' code run outside it.
 ' "DSN.Table" is the file <data>/DSN/Table.csv: a header row, then one record a line, column 0 the key, fields
-' double-quoted where they hold commas. <data> is the folder data/ beside this assembly, or the folder the
-' environment variable DRALAREN_DATA names.
+' double-quoted where they hold commas. <data> is the folder data/ beside this assembly.
 
 Namespace DSCODBCCOMLib
     Public Interface IOdbcTable
@@ -24,8 +23,6 @@ Namespace DSCODBCCOMLib
 
         Public Shared ReadOnly Property DataFolder As String
             Get
-                Dim setting As String = Environment.GetEnvironmentVariable("DRALAREN_DATA")
-                If Not String.IsNullOrEmpty(setting) Then Return setting
                 Return IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(OdbcTableClass).Assembly.CodeBase).LocalPath), "data")
             End Get
         End Property

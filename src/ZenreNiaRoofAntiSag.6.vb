@@ -183,7 +183,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ResultObjects.Add(BmShortening)
         Else
 
-            DirectionVector.Multiply(StrutData.EndGap)
+            DirectionVector.Multiply(-StrutData.EndGap)
             SettingPoint.setFrom(SysCS_Strut.Origin)
             SettingPoint.Add(DirectionVector)
             cutPlane.CreateFromPointAndNormal(SettingPoint, SysCS_Strut.XAxis)

@@ -270,7 +270,7 @@ Public Class ZenreNiaRoofApexTie
             Throw New CancelRuleException
         Catch e As Exception
             MsgBox(e.Message, MsgBoxStyle.Exclamation, ApplicationTitle)
-            Exit Sub
+            Throw New CancelRuleException
         End Try
 
     End Sub

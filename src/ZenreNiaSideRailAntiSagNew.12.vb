@@ -484,12 +484,12 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
         CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
 
-        ' At the top end the cut is −Offset with a clamp, else +EndGap with no rail thickness
+        ' At the top end the cut is −Offset with a clamp, else −EndGap with no rail thickness
         ' added.
         If bool_1 Then
             CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-strutData.Offset)
         Else
-            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.EndGap)
+            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-strutData.EndGap)
         End If
 
         CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_5)

@@ -574,9 +574,9 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ResultObjects.Add(cut)
 
         originVCR.setFrom(endPoint)
-        ' vertexVector still points along insertionCs.YAxis from the start cut above.
-        ' Re-normalising it and scaling by -offsetStrutFromRail2 puts the end plane that far
-        ' before endPoint, on the origin side.
+        ' Scaling insertionCs.YAxis by -offsetStrutFromRail2 puts the end plane that far before
+        ' endPoint, on the origin side.
+        vertexVector.setFrom(insertionCs.YAxis)
         vertexVector.Normalize()
         vertexVector.Multiply(-offsetStrutFromRail2)
         originVCR.Add(vertexVector)

@@ -109,8 +109,9 @@ Partial Public Class ZenreNiaVCRatColumn
                 If PrvRailDist > TopHatTh Then
                     If PrvRailDist - 210 >= TopHatTh Then
                         ' A full pitch is kept only when the joint is at least 210 clear of both
-                        ' the previous and the current rail.
-                        If m_RelativeRailDistances(Index - 1) + 210 <= TopHatTh Then
+                        ' the previous and the current rail; before the first entry is the base
+                        ' rail, at 0.
+                        If Index = 0 OrElse m_RelativeRailDistances(Index - 1) + 210 <= TopHatTh Then
                             ReDim Preserve m_TopHatLengths(TopHatIndex)
                             m_TopHatLengths(TopHatIndex) = TopHatMaxPitch
                             TopHatTh += TopHatMaxPitch

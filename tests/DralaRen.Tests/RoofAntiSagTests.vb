@@ -25,6 +25,9 @@ Public Class RoofAntiSagTests
         Assert.Equal((From p In Enumerable.Range(0, 4) From r In Enumerable.Range(0, 2) Select $"Cold_Rolled_Tie#1{p}{r}"),
                      Parts(joint, "Cold_Rolled_Tie#1").Select(Function(b) CType(b.Role, RoleClass).Name).OrderBy(Function(n) n))
         Assert.All(joint.CreatedObjects.OfType(Of StraightBeamClass).Where(Function(b) b.SectionName = "RD12"), Sub(b) Assert.Contains(b.StartPoint.x, {3000.0, 6000.0}))
+        ' both ends of a sag bar, Springfix (the default) or threaded, are cut back, clear of the purlins
+        Examples.AssertCutsWithin(joint, "Cold_Rolled_Tie#1")
+        Examples.AssertCutsWithin(Build("RoofAntiSag", setting:="SagBarType=Threaded"), "Cold_Rolled_Tie#1")
         ' an eaves and a ridge tie a row, each with stiffener, tie-end cleat and fixing bracket
         For Each part As String In {"Cold_Rolled_Strut#3", "Cold_Rolled_Acc#6", "Cold_Rolled_Acc#4", "Cold_Rolled_Acc#7"}
             Assert.Equal(4, Parts(joint, part).Count)

@@ -23,6 +23,8 @@ Public Class SideRailAntiSagTests
 
         ' 3 unbraced gaps x 2 lines x 2 bars; the braced gap gets an angle strut and a brace on each line
         Assert.Equal(12, Parts(joint, "Cold_Rolled_Tie#10").Count)
+        ' both ends of a sag bar are cut back, clear of the rails
+        Examples.AssertCutsWithin(joint, "Cold_Rolled_Tie#10")
         Assert.Equal(2, Parts(joint, "Cold_Rolled_Strut#9").Count)
         Assert.Equal(2, Parts(joint, "Cold_Rolled_Tie#4").Count)
         Assert.Equal(2, Parts(joint, "Cold_Rolled_Tie#7").Count)

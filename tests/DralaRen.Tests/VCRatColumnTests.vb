@@ -93,16 +93,19 @@ Public Class VCRatColumnTests
         Assert.All(Beams(joint, "L75x50x6"), Sub(c) Assert.Equal(x, c.StartPoint.x, 3))
     End Sub
 
-    ' The nominal joint at 4000 would fall 35 below the third rail (moved to 4600): it is kept 210 away.
-    <Fact>
-    Public Sub TopHatPiecesStayWithin4000AndAwayFromTheRails()
-        Dim joint As JointClass = Build("VCRatColumnTopHat", {",3800 ", ",4600 "})
+    ' The nominal joint at 4000 would fall 35 below the third rail (moved to 4600): it is kept 210 away. With
+    ' only the first and the last rail the first gap passes the 4000 pitch.
+    <Theory>
+    <InlineData(",3800 ", ",4600 ", "800,2300,4600,5300")>
+    <InlineData("Pick L1,L2,L3,L4", "Pick L1,L4", "800,5300")>
+    Public Sub TopHatPiecesStayWithin4000AndAwayFromTheRails(text As String, changed As String, rails As String)
+        Dim joint As JointClass = Build("VCRatColumnTopHat", {text, changed})
 
         Dim pieces As List(Of StraightBeamClass) = Beams(joint, "TH10050")
         Assert.True(pieces.Count >= 2)
         Assert.All(pieces, Sub(p) Assert.InRange(p.EndPoint.z - p.StartPoint.z, 1, 4000.001))
         For Each joinAt As Double In pieces.Skip(1).Select(Function(p) p.StartPoint.z)
-            Assert.All({800, 2300, 4600, 5300}, Sub(rail) Assert.True(Math.Abs(joinAt - (rail + 31.25)) >= 209.99, joinAt & " near " & rail))
+            Assert.All(rails.Split(","c).Select(AddressOf Double.Parse), Sub(rail) Assert.True(Math.Abs(joinAt - (rail + 31.25)) >= 209.99, joinAt & " near " & rail))
         Next
         Assert.Equal(pieces.Count - 1, Beams(joint, "THS11062").Count)
         Dim lengths As String = String.Join(",", pieces.Select(Function(p) p.EndPoint.z - p.StartPoint.z))

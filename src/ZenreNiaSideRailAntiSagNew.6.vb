@@ -310,10 +310,11 @@ AddTopHatJoints:
                 'Just to check something
                 If T > MaxAllowedLength Then
                     ' A segment ending at the limit still needs 210 of clearance from this rail.
-                    ' If even the rail's near side lies past the limit and the previous rail sits
-                    ' 210 inside it, a full 4000 length fits between them.
+                    ' If even the rail's near side lies past the limit and the previous rail (for
+                    ' the first entry, the origin rail at 0) sits 210 inside it, a full 4000
+                    ' length fits between them.
                     If T - 210.0# >= MaxAllowedLength Then
-                        If m_RelativeRailDistances(I - 1) + 210.0# <= MaxAllowedLength Then
+                        If I = 0 OrElse m_RelativeRailDistances(I - 1) + 210.0# <= MaxAllowedLength Then
                             ReDim Preserve m_TopHatLengths(0 To TopHatRows)
                             m_TopHatLengths(TopHatRows) = MaxBeamLength
                             MaxAllowedLength += MaxBeamLength

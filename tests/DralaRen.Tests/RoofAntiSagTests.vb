@@ -41,14 +41,16 @@ Public Class RoofAntiSagTests
     End Sub
 
     ' Over 18 m up the slope (6 m tiled) the design rule sets brace levels, balanced between eaves and ridge.
+    ' Standard and heavy braces each take their own "others" setting as their note.
     <Theory>
-    <InlineData("Standard", "6,", 2)>
-    <InlineData("Tiled", "11,-1,2,5,8,", 8)>
-    Public Sub DesignRuleSetsDiagonalBraceLevels(condition As String, levels As String, braces As Integer)
-        Dim joint As JointClass = Build("RoofAntiSagLongRoof", setting:="RoofCondition=" & condition)
+    <InlineData("Standard", "Standard", "6,", 2)>
+    <InlineData("Tiled", "Heavy", "11,-1,2,5,8,", 8)>
+    Public Sub DesignRuleSetsDiagonalBraceLevels(condition As String, braceType As String, levels As String, braces As Integer)
+        Dim joint As JointClass = Examples.Build("RoofAntiSagLongRoof", Nothing, {"RoofCondition=" & condition, "DiagonalBraceType=" & braceType, "DiagonalBraceOthers=Standard", "DiagonalBrace(Heavy)Others=Heavy"})
 
         Assert.Equal(levels, joint.Saved.ReadItem("DiagonalBracePurlinLevels"))
-        Assert.Equal(braces, Parts(joint, "Cold_Rolled_Diag_Tie#9").Count)
+        Assert.Equal(braces, Parts(joint, "Cold_Rolled_Diag_Tie#").Count)
+        Assert.All(Parts(joint, "Cold_Rolled_Diag_Tie#"), Sub(b) Assert.Equal(braceType, b.Note))
     End Sub
 
     ' Standard: 4600-7599 in halves, 7600-9999 in thirds, otherwise halves and UserDefined (with a message).

@@ -86,6 +86,7 @@ Public Class SideRailAntiSagTests
     End Sub
 
     ' Alternate fixing (WCP and VCR lines) with unequal set-outs: every rail's braces run out to the supports.
+    ' On C rails flush at both ends a brace's clamp plate takes its own line's face, as the strut's plate there.
     <Fact>
     Public Sub AlternateBracesReachTheSupportsOnEveryRail()
         Dim joint As JointClass = Build("SideRailAntiSagAlternate")
@@ -93,11 +94,18 @@ Public Class SideRailAntiSagTests
         Dim braces As List(Of StraightBeamClass) = Parts(joint, "Cold_Rolled_Tie#4")
         Assert.Equal(4, braces.Count)
         Assert.Equal({50.0, 5950.0}, braces.Select(Function(b) Math.Round(b.EndPoint.x)).Distinct().OrderBy(Function(x) x))
+
+        Dim plates As List(Of StraightBeamClass) = Parts(Build("SideRailAntiSagAlternate", {"Z_Purlin Z20020", "C_Section C20020"}, {"SideRailFlushWeb=Both"}), "Cold_Rolled_Tie#30")
+        Assert.Equal(4, plates.Count)
+        Assert.All(plates.GroupBy(Function(p) p.StartPoint.y), Sub(face) Assert.Equal(2, face.Count()))
     End Sub
 
-    <Fact>
-    Public Sub TopHatsAreSplitAtMost4000LongWithJointsClearOfTheRails()
-        Dim joint As JointClass = Build("SideRailAntiSagTopHats")
+    ' With only the first and the last two rails picked the first gap passes the 4000 length.
+    <Theory>
+    <InlineData("R1,R2,R3,R4,R5,EB")>
+    <InlineData("R1,R4,R5,EB")>
+    Public Sub TopHatsAreSplitAtMost4000LongWithJointsClearOfTheRails(pick As String)
+        Dim joint As JointClass = Build("SideRailAntiSagTopHats", {"R1,R2,R3,R4,R5,EB", pick})
 
         Dim topHats As List(Of StraightBeamClass) = Parts(joint, "Cold_Rolled_Tie#12")
         Assert.Equal(6, topHats.Count)

@@ -82,7 +82,8 @@ Public Class VCRatColumnTests
         Assert.Equal(4, joint.CreatedObjects.OfType(Of WeldClass).Count)
     End Sub
 
-    ' Changed handing builds on the right rails, their bolts at +35 from the column's axis.
+    ' Changed handing builds on the right rails, their bolts at +35 from the column's axis. Fin-plate struts on
+    ' the wide face are notched on neither side.
     <Theory>
     <InlineData("0", -35)>
     <InlineData("1", 35)>
@@ -91,6 +92,9 @@ Public Class VCRatColumnTests
 
         Assert.Equal(4, Beams(joint, "L75x50x6").Count)
         Assert.All(Beams(joint, "L75x50x6"), Sub(c) Assert.Equal(x, c.StartPoint.x, 3))
+        Dim finPlates As JointClass = Build("VCRatColumnMissingBolt", {"=RailCleat", "=FinPlate"}, "VerticalRailatColumnChangeHanding=" & handing)
+        Assert.Equal(4, finPlates.CreatedObjects.OfType(Of PlateClass).Count)
+        Assert.Empty(finPlates.CreatedObjects.OfType(Of BeamMultiContourNotchClass))
     End Sub
 
     ' The nominal joint at 4000 would fall 35 below the third rail (moved to 4600): it is kept 210 away. With

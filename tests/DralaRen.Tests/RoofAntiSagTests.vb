@@ -49,8 +49,9 @@ Public Class RoofAntiSagTests
         Dim joint As JointClass = Examples.Build("RoofAntiSagLongRoof", Nothing, {"RoofCondition=" & condition, "DiagonalBraceType=" & braceType, "DiagonalBraceOthers=Standard", "DiagonalBrace(Heavy)Others=Heavy"})
 
         Assert.Equal(levels, joint.Saved.ReadItem("DiagonalBracePurlinLevels"))
-        Assert.Equal(braces, Parts(joint, "Cold_Rolled_Diag_Tie#").Count)
-        Assert.All(Parts(joint, "Cold_Rolled_Diag_Tie#"), Sub(b) Assert.Equal(braceType, b.Note))
+        Dim braceParts As List(Of StraightBeamClass) = Parts(joint, "Cold_Rolled_Diag_Tie#")
+        Assert.Equal(braces, braceParts.Count)
+        Assert.All(braceParts, Sub(b) Assert.Equal(braceType, b.Note))
     End Sub
 
     ' Standard: 4600-7599 in halves, 7600-9999 in thirds, otherwise halves and UserDefined (with a message).

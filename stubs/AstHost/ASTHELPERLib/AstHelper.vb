@@ -2,7 +2,7 @@
 ' Not the host: a plain replacement that lets the rules' code run outside it.
 
 Namespace ASTHELPERLib
-    ' placement inferred: only ZenreNiaRoofAntiSag.3.vb uses it and it is the only file importing ASTHELPERLib
+    ' placement inferred: only ZenreNiaRoofAntiSag.DiagonalBrace.vb uses it and it is the only file importing ASTHELPERLib
     ' Passed to IsKindOf, so the kinds share AstSTEELAUTOMATIONLib.eClassType's numbers.
     Public Enum EstPartType
         eBoltPart = 100

@@ -27,7 +27,7 @@ Public Class Axis
     ' Where the line, both ways from the origin, meets the beam's body (the union of its profile's plates
     ' between its end points), the point nearest the origin; with ASTHELPERLib.EAstBeamContext.eBeamCenter where
     ' it meets the beam's centre plane (through its axis and its Z) within its length and height. False: no hit.
-    Public Function IntersectWithBeam(beam As AstSTEELAUTOMATIONLib.IAstObject, ByRef intersectionPoint As DSCGEOMCOMLib.Point3d, Optional context As AstSTEELAUTOMATIONLib.eBodyContext = CType(0, AstSTEELAUTOMATIONLib.eBodyContext), Optional flag1 As Boolean = True, Optional flag2 As Boolean = False) As Boolean
+    Public Function IntersectWithBeam(beam As AstSTEELAUTOMATIONLib.IAstObject, ByRef intersectionPoint As DSCGEOMCOMLib.Point3d, Optional context As AstSTEELAUTOMATIONLib.eBodyContext = AstSTEELAUTOMATIONLib.eBodyContext.kNormal, Optional flag1 As Boolean = True, Optional flag2 As Boolean = False) As Boolean
         Dim straight As IStraightBeam = CType(beam, IStraightBeam)
         Dim toLocal As IMatrix3d = straight.getSysCSStart().Matrix3d.Inverse()
         Dim o As New Point3dClass, d As New Vector3dClass

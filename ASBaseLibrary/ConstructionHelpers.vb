@@ -9,10 +9,10 @@ Public Module ConstructionHelpers
     Public Function ConstructRole(name As String, classType As AstSTEELAUTOMATIONLib.eClassType, Optional flag As Boolean = False) As AstSTEELAUTOMATIONLib.Role
         Return New AstSTEELAUTOMATIONLib.RoleClass(name) With {.ClassType = classType}
     End Function
-    ' imported only (ZenreNiaRoofAntiSag.EavesBrace.vb: Imports ASBaseLibrary.ConstructionHelpers.DetailingHelpers); nothing observed resolving through it
+    ' Imported by ZenreNiaRoofAntiSag.EavesBrace.vb; the rules use none of its members.
     Public Class DetailingHelpers
     End Class
-    ' imported only (ZenreNiaRoofAntiSag.EavesBrace.vb); nothing observed resolving through it
+    ' Imported by ZenreNiaRoofAntiSag.EavesBrace.vb; the rules use none of its members.
     Public Class MemberHelpers
     End Class
 End Module

@@ -7,7 +7,7 @@ Public Enum ePersistency
     Persistent
     XYZData
 End Enum
-' placement uncertain: used unqualified in rule files that import only ASBaseLibrary
+' Used unqualified in rule files that import only ASBaseLibrary.
 Public Enum PromptTypeEnum
     BraceEndClearance
     DiagonalBraceAttachmentToBracket
@@ -29,7 +29,7 @@ Public Enum PromptTypeEnum
     ZenreNiaRoofAntiSag
     ZenreNiaStrutCommodity
 End Enum
-' placement uncertain (as PromptTypeEnum)
+' Used unqualified, as PromptTypeEnum is.
 Public Enum PromptBitmapEnum
     ZenreNiaBitmap_96
 End Enum

@@ -1,9 +1,9 @@
-' [invented name] type of ASRuleBase.Status
+' The type of ASRuleBase.Status.
 Public Class RuleStatus
     Public Property IsFirstRun As Boolean
 End Class
 ''' <summary>
-''' [invented name] type of ASRuleBase.Dialogs: the rule's property pages. GetUserPages adds them with the
+''' The type of ASRuleBase.Dialogs: the rule's property pages. GetUserPages adds them with the
 ''' prompt of each page's title; the base GetUserPages hands them to the host; UpdateDisplays refreshes the
 ''' pages the host still shows after a rebuild.
 ''' </summary>

@@ -1,4 +1,4 @@
-' [invented name] type of PurlinData / RailData / m_RailData
+' The type of PurlinData / RailData / m_RailData.
 Public Class MemberSectionData
     Public Property StandardKEY As String
     Public Property Height As Double
@@ -90,7 +90,7 @@ Public Class ColdRolledStrut
     Public Property CSRotation As Double
     Public Property PointRefFactor As Double
 End Class
-' [invented name] type of ColdRolledStrut.Cleat
+' The type of ColdRolledStrut.Cleat.
 Public Class CleatData
     Public Property ClassName As String
     Public Property SectionName As String

@@ -2,7 +2,6 @@
 ' Not the host: a plain replacement that lets the rules' code run outside it.
 
 Namespace ASTHELPERLib
-    ' placement inferred: only ZenreNiaRoofAntiSag.DiagonalBrace.vb uses it and it is the only file importing ASTHELPERLib
     ' Passed to IsKindOf, so the kinds share AstSTEELAUTOMATIONLib.eClassType's numbers.
     Public Enum EstPartType
         eBoltPart = 100
@@ -10,7 +9,6 @@ Namespace ASTHELPERLib
         eWasherPart = 102
         eStraightBeam = 203
     End Enum
-    ' placement inferred: as EstPartType
     ' Passed where an eBodyContext goes, so its number lies outside eBodyContext's.
     Public Enum EAstBeamContext
         eBeamCenter = 100

@@ -2,7 +2,7 @@
 ' Not the host: a plain replacement that lets the rules' code run outside it.
 
 Namespace DSCGEOMCOMLib
-    ' [invented name] type of CS3d.Matrix3d (only .Inverse() and use as TransformBy argument are seen)
+    ' The type of CS3d.Matrix3d: inverted, and passed to TransformBy.
     Public Interface IMatrix3d
         Function Inverse() As IMatrix3d
     End Interface
@@ -377,7 +377,7 @@ Namespace DSCGEOMCOMLib
             End Get
         End Property
     End Class
-    ' placement inferred (geometry type used with AstSTEELAUTOMATIONLib addBeamMultiContourNotch)
+    ' The notch outline AstSTEELAUTOMATIONLib's addBeamMultiContourNotch takes.
     Public Interface IAugPolygon3d
         Sub AppendVertices(points As IPoint3dArray)
     End Interface

@@ -17,33 +17,33 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' Only the origin of this copy changes below, so plane_0 keeps the axes of SystemCS, and
         ' the code uses either set of axes interchangeably. Example: settingOut 1500 moves the
         ' origin 1500 along X.
-        CType(plane_0, DSCGEOMCOMLib.ICS3d).setFrom(Me.SystemCS)
+        plane_0.setFrom(Me.SystemCS)
 
         Dim vector3d_0 As DSCGEOMCOMLib.Vector3d = New DSCGEOMCOMLib.Vector3dClass()
         Dim point3d_2 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).XAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(settingOut)
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).Origin)
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        vector3d_0.setFrom(plane_0.XAxis)
+        vector3d_0.Normalize()
+        vector3d_0.Multiply(settingOut)
+        point3d_2.setFrom(plane_0.Origin)
+        point3d_2.Add(vector3d_0)
 
-        CType(plane_0, DSCGEOMCOMLib.ICS3d).Origin = point3d_2
+        plane_0.Origin = point3d_2
         Dim point3d_0 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass(), point3d_1 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
         ' Local Z is GaugeLine1 + GaugeLine2 / 2, halfway between Z GaugeLine1 and GaugeLine1 +
         ' GaugeLine2. Example: 40 and 60 give 70. The axis runs along plane Y, so both rail hits
         ' keep this X and Z.
         point3d_0.Create(0, -9999, Me.RailData.GaugeLine1 + Me.RailData.GaugeLine2 / 2)
-        CType(point3d_0, DSCGEOMCOMLib.IPoint3d).TransformBy(CType(plane_0, DSCGEOMCOMLib.ICS3d).Matrix3d)
+        point3d_0.TransformBy(plane_0.Matrix3d)
 
         Dim axis_0 As New Axis()
-        CType(axis_0.Direction, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-        CType(axis_0.Origin, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
+        axis_0.Direction.setFrom(plane_0.YAxis)
+        axis_0.Origin.setFrom(point3d_0)
 
         ' SideRails must hold an item at m_RailCount + 1.
-        Dim RailFirst As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.SideRails.Item(m_RailCount), AstSTEELAUTOMATIONLib.StraightBeam)
+        Dim RailFirst As AstSTEELAUTOMATIONLib.StraightBeam = Me.SideRails.Item(m_RailCount)
 
-        Dim RailSecond As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.SideRails.Item(m_RailCount + 1), AstSTEELAUTOMATIONLib.StraightBeam)
+        Dim RailSecond As AstSTEELAUTOMATIONLib.StraightBeam = Me.SideRails.Item(m_RailCount + 1)
 
         Dim dbl_1 As Double = GetRailThickness(RailFirst, Me.ManufacturerName)
         Dim dbl_3 As Double = GetRailThickness(RailSecond, Me.ManufacturerName)
@@ -51,18 +51,18 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim point3d_3 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
         ' Nothing has been added to ResultObjects yet in this call, so cancelling here leaves no
         ' partial output for this pair.
-        If Not axis_0.IntersectWithBeam(RailFirst, point3d_3, CType(0, AstSTEELAUTOMATIONLib.eBodyContext), True, False) Then
+        If Not axis_0.IntersectWithBeam(RailFirst, point3d_3, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False) Then
             Throw New CancelRuleException()
         End If
 
         ' Both intersections write into point3d_3, so the first hit must be copied out before the
         ' second call overwrites it.
-        CType(point3d_0, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_3)
-        If Not axis_0.IntersectWithBeam(RailSecond, point3d_3, CType(0, AstSTEELAUTOMATIONLib.eBodyContext), True, False) Then
+        point3d_0.setFrom(point3d_3)
+        If Not axis_0.IntersectWithBeam(RailSecond, point3d_3, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False) Then
             Throw New CancelRuleException()
         End If
 
-        CType(point3d_1, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_3)
+        point3d_1.setFrom(point3d_3)
 
         Dim cs3d_1 As DSCGEOMCOMLib.CS3d = New DSCGEOMCOMLib.CS3dClass()
         Dim point3d_4 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass(), point3d_5 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
@@ -93,144 +93,144 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
                 Else
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(CType(RailFirst, AstSTEELAUTOMATIONLib.IStraightBeam).ProfType.GeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonData_Height))
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(RailFirst.ProfType.GeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonData_Height))
                     ' Moves point3d_0 itself, not a copy, so the sag bar start and the clamp-plate
                     ' holes both begin from this raised point. Example: a profile height of 200
                     ' lifts it 200 along plane Y.
-                    CType(point3d_0, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
+                    point3d_0.Add(vector3d_0)
+                    point3d_4.setFrom(point3d_0)
+                    point3d_5.setFrom(point3d_0)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).ZAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+                    vector3d_0.setFrom(Me.SystemCS.ZAxis)
+                    vector3d_0.Normalize()
                     ' The same vector, reversed, gives the other end, so the plate is centred on
                     ' the raised point. Example: a Lenght of 120 puts the ends at +60 and −60
                     ' along Z.
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Cleat.Lenght / 2)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-1)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    vector3d_0.Multiply(strutData.Cleat.Lenght / 2)
+                    point3d_4.Add(vector3d_0)
+                    vector3d_0.Multiply(-1)
+                    point3d_5.Add(vector3d_0)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).XAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+                    vector3d_0.setFrom(Me.SystemCS.XAxis)
+                    vector3d_0.Normalize()
                     ' The stagger along X is m_StrutStaggerFact × HolesPitch_X / 2. Example: pitch
                     ' 60 and factor 1 give 30. The same shift at the holes and bars keeps plates,
                     ' bars and holes in line.
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
 
                     Dim point3d_7 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
 
                     ' Saved before the Y offsets, so the weld sits on the plate centre line at the
                     ' rail rather than on either plate.
-                    CType(point3d_7, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_4)
+                    point3d_7.setFrom(point3d_4)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
                     ' The plates end up on opposite sides: the first at +Offset/2, the second at
                     ' Offset/2 − (Offset + dbl_1). Example: Offset 10 and dbl_1 2 give +5 and −7.
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Offset / 2)
+                    vector3d_0.Multiply(strutData.Offset / 2)
 
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
 
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
+                    cs3d_1.setFrom(plane_0)
                     ' The order matters: rotating about Y and then X gives the plate frame.
                     ' Swapping the two rotations gives a different frame.
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundY(Math.PI / 2)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
+                    cs3d_1.RotateCSAroundY(Math.PI / 2)
+                    cs3d_1.RotateCSAroundX(Math.PI / 2)
 
-                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_ClampPlateRole)
-                    Dim SB_AntiSagBar As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Material = ClampPlateMaterial
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = ClampPlateCoating
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = ClampPlateName
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Note = ClampPlateOthers
+                    Dim SB_AntiSagBar As AstSTEELAUTOMATIONLib.StraightBeam = Me.ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, point3d_4, point3d_5, cs3d_1)
+                    SB_AntiSagBar.Material = ClampPlateMaterial
+                    SB_AntiSagBar.Coating = ClampPlateCoating
+                    SB_AntiSagBar.Denotation = ClampPlateName
+                    SB_AntiSagBar.Note = ClampPlateOthers
                     ' ItemNumber is assigned only when a commodity is given.
                     If ClampPlateCommodity <> "" Then
-                        CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = ClampPlateCommodity
+                        SB_AntiSagBar.ItemNumber = ClampPlateCommodity
                     End If
 
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IAstObject))
+                    Me.ResultObjects.Add(SB_AntiSagBar)
 
                     'Eaves Beam  Draw 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Offset + dbl_1)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-1)
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(strutData.Offset + dbl_1)
+                    vector3d_0.Multiply(-1)
 
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
+                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_ClampPlateRole)
 
-                    Dim sbAntiSag As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Material = ClampPlateMaterial
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = ClampPlateCoating
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = ClampPlateName
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Note = ClampPlateOthers
+                    Dim sbAntiSag As AstSTEELAUTOMATIONLib.StraightBeam = Me.ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, point3d_4, point3d_5, cs3d_1)
+                    sbAntiSag.Material = ClampPlateMaterial
+                    sbAntiSag.Coating = ClampPlateCoating
+                    sbAntiSag.Denotation = ClampPlateName
+                    sbAntiSag.Note = ClampPlateOthers
                     If ClampPlateCommodity <> "" Then
-                        CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = ClampPlateCommodity
+                        sbAntiSag.ItemNumber = ClampPlateCommodity
                     End If
 
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(sbAntiSag, AstSTEELAUTOMATIONLib.IAstObject))
+                    Me.ResultObjects.Add(sbAntiSag)
 
                     ' Resets cs3d_1, discarding the plate rotations, before the hole frame is
                     ' built.
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
+                    cs3d_1.setFrom(plane_0)
 
-                    Dim eaicRole As AstSTEELAUTOMATIONLib.Role = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateRole("Hole#11")
+                    Dim eaicRole As AstSTEELAUTOMATIONLib.Role = Me.ThisJoint.CreateRole("Hole#11")
 
-                    CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
+                    point3d_2.setFrom(point3d_0)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).XAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+                    vector3d_0.setFrom(Me.SystemCS.XAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
 
-                    CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_2
+                    point3d_2.Add(vector3d_0)
+                    cs3d_1.Origin = point3d_2
 
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
+                    cs3d_1.RotateCSAroundX(Math.PI / 2)
 
                     ' The hole diameter is BoltDiameter + 2; example: 12 gives 14. Both plates use
                     ' the same frame, so their holes line up.
-                    Dim hole As AstSTEELAUTOMATIONLib.Hole = CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(eaicRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
+                    Dim hole As AstSTEELAUTOMATIONLib.Hole = SB_AntiSagBar.CreateHolePattern(eaicRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
 
                     ' One column with zero X pitch, holding HolesIn_Y holes spaced GaugeLine2
                     ' apart.
-                    CType(hole, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole, AstSTEELAUTOMATIONLib.IAstObject))
+                    hole.SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
+                    Me.ResultObjects.Add(hole)
 
-                    Dim hole1 As AstSTEELAUTOMATIONLib.Hole = CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(eaicRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
+                    Dim hole1 As AstSTEELAUTOMATIONLib.Hole = sbAntiSag.CreateHolePattern(eaicRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
 
-                    CType(hole1, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole1, AstSTEELAUTOMATIONLib.IAstObject))
+                    hole1.SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
+                    Me.ResultObjects.Add(hole1)
 
                     'EavesBeam Welds Draw
                     Dim objWeld_EB As AstSTEELAUTOMATIONLib.Weld
                     Dim objectsArray_EB As AstSTEELAUTOMATIONLib.AstObjectsArr
 
-                    objectsArray_EB = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateObjectsArray()
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(RailFirst, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(sbAntiSag, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
+                    objectsArray_EB = Me.ThisJoint.CreateObjectsArray()
+                    objectsArray_EB.Add(SB_AntiSagBar)
+                    objectsArray_EB.Add(RailFirst)
+                    objectsArray_EB.Add(sbAntiSag)
+                    cs3d_1.setFrom(plane_0)
                     ' The weld frame is turned −90° about X here; the top end uses +90°.
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(-Math.PI / 2)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_7
-                    objWeld_EB = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateWeld(m_WeldsRole, UpperWeldType, strutData.Offset, CType(point3d_7, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_All, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, strutData.Offset, dbl_1)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_2nd, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, strutData.Offset, dbl_1)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).Connect(objectsArray_EB, AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(objWeld_EB, AstSTEELAUTOMATIONLib.IAstObject))
+                    cs3d_1.RotateCSAroundX(-Math.PI / 2)
+                    cs3d_1.Origin = point3d_7
+                    objWeld_EB = Me.ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, strutData.Offset, point3d_7, cs3d_1)
+                    objWeld_EB.AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1
+                    objWeld_EB.ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_All, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, strutData.Offset, dbl_1)
+                    objWeld_EB.ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_2nd, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, strutData.Offset, dbl_1)
+                    objWeld_EB.ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
+                    objWeld_EB.Connect(objectsArray_EB, AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1)
+                    Me.ResultObjects.Add(objWeld_EB)
 
                     bool_0 = True
                 End If
@@ -258,123 +258,123 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     End If
                 Else
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(CType(RailFirst, AstSTEELAUTOMATIONLib.IStraightBeam).ProfType.GeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonData_Height) - dbl_1)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-1)
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(RailFirst.ProfType.GeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonData_Height) - dbl_1)
+                    vector3d_0.Multiply(-1)
                     ' Moves point3d_1 itself, so the sag bar end follows it. The distance is
                     ' RailFirst's profile height less dbl_1. Example: height 200 and dbl_1 2 move
                     ' it 198 back along plane Y.
-                    CType(point3d_1, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_1)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_1)
+                    point3d_1.Add(vector3d_0)
+                    point3d_4.setFrom(point3d_1)
+                    point3d_5.setFrom(point3d_1)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).ZAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Cleat.Lenght / 2)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-1)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    vector3d_0.setFrom(Me.SystemCS.ZAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(strutData.Cleat.Lenght / 2)
+                    point3d_4.Add(vector3d_0)
+                    vector3d_0.Multiply(-1)
+                    point3d_5.Add(vector3d_0)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).XAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    vector3d_0.setFrom(Me.SystemCS.XAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
 
                     Dim point3d_7 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass()
 
-                    CType(point3d_7, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_4)
+                    point3d_7.setFrom(point3d_4)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
                     ' This mirrors the bottom end: the first plate at −Offset/2, the second moved
                     ' +(Offset + dbl_3). Example: Offset 10 and dbl_3 2 give −5 and +7.
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Offset / -2)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                    vector3d_0.Multiply(strutData.Offset / -2)
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
 
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundY(Math.PI / 2)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
+                    cs3d_1.setFrom(plane_0)
+                    cs3d_1.RotateCSAroundY(Math.PI / 2)
+                    cs3d_1.RotateCSAroundX(Math.PI / 2)
 
-                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_ClampPlateRole)
-                    Dim SB_AntiSagBar As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Material = ClampPlateMaterial
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = ClampPlateCoating
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = ClampPlateName
-                    CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).Note = ClampPlateOthers
+                    Dim SB_AntiSagBar As AstSTEELAUTOMATIONLib.StraightBeam = Me.ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, point3d_4, point3d_5, cs3d_1)
+                    SB_AntiSagBar.Material = ClampPlateMaterial
+                    SB_AntiSagBar.Coating = ClampPlateCoating
+                    SB_AntiSagBar.Denotation = ClampPlateName
+                    SB_AntiSagBar.Note = ClampPlateOthers
                     If ClampPlateCommodity <> "" Then
-                        CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = ClampPlateCommodity
+                        SB_AntiSagBar.ItemNumber = ClampPlateCommodity
                     End If
 
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IAstObject))
+                    Me.ResultObjects.Add(SB_AntiSagBar)
 
                     'Eaves Beam Draw 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Offset + dbl_3)
-                    CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+                    vector3d_0.setFrom(plane_0.YAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(strutData.Offset + dbl_3)
+                    point3d_4.Add(vector3d_0)
+                    point3d_5.Add(vector3d_0)
+                    m_ClampPlateRole = ConstructionHelpers.ConstructRole(ClampPlateRoleName & "#2" & m_RailCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
                     RoofAntiSagBase1.EnableBeamAttributes(m_ClampPlateRole)
-                    Dim sbAntiSag As AstSTEELAUTOMATIONLib.StraightBeam = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Material = ClampPlateMaterial
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = ClampPlateCoating
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = ClampPlateName
-                    CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).Note = ClampPlateOthers
+                    Dim sbAntiSag As AstSTEELAUTOMATIONLib.StraightBeam = Me.ThisJoint.CreateStraightBeam(strutData.RidgeCleatClassName, strutData.RidgeCleatSectionName, m_ClampPlateRole, point3d_4, point3d_5, cs3d_1)
+                    sbAntiSag.Material = ClampPlateMaterial
+                    sbAntiSag.Coating = ClampPlateCoating
+                    sbAntiSag.Denotation = ClampPlateName
+                    sbAntiSag.Note = ClampPlateOthers
                     If ClampPlateCommodity <> "" Then
-                        CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = ClampPlateCommodity
+                        sbAntiSag.ItemNumber = ClampPlateCommodity
                     End If
 
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(sbAntiSag, AstSTEELAUTOMATIONLib.IAstObject))
+                    Me.ResultObjects.Add(sbAntiSag)
 
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
+                    cs3d_1.setFrom(plane_0)
 
-                    Dim EAICRole As AstSTEELAUTOMATIONLib.Role = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateRole("Hole#11")
+                    Dim EAICRole As AstSTEELAUTOMATIONLib.Role = Me.ThisJoint.CreateRole("Hole#11")
 
-                    CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_1)
+                    point3d_2.setFrom(point3d_1)
 
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).XAxis)
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+                    vector3d_0.setFrom(Me.SystemCS.XAxis)
+                    vector3d_0.Normalize()
+                    vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
 
-                    CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_2
+                    point3d_2.Add(vector3d_0)
+                    cs3d_1.Origin = point3d_2
 
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
+                    cs3d_1.RotateCSAroundX(Math.PI / 2)
 
-                    Dim hole As AstSTEELAUTOMATIONLib.Hole = CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(EAICRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
+                    Dim hole As AstSTEELAUTOMATIONLib.Hole = SB_AntiSagBar.CreateHolePattern(EAICRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
 
-                    CType(hole, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole, AstSTEELAUTOMATIONLib.IAstObject))
+                    hole.SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
+                    Me.ResultObjects.Add(hole)
 
-                    Dim hole1 As AstSTEELAUTOMATIONLib.Hole = CType(sbAntiSag, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(EAICRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
+                    Dim hole1 As AstSTEELAUTOMATIONLib.Hole = sbAntiSag.CreateHolePattern(EAICRole, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
 
-                    CType(hole1, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole1, AstSTEELAUTOMATIONLib.IAstObject))
+                    hole1.SetRectangularArrangerInfo(0, Me.RailData.GaugeLine2, 1, strutData.HolesIn_Y)
+                    Me.ResultObjects.Add(hole1)
 
                     'EavesBeam Welds Draw
                     Dim objWeld_EB As AstSTEELAUTOMATIONLib.Weld
                     Dim objectsArray_EB As AstSTEELAUTOMATIONLib.AstObjectsArr
 
-                    objectsArray_EB = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateObjectsArray()
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_AntiSagBar, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(RailSecond, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(objectsArray_EB, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(sbAntiSag, AstSTEELAUTOMATIONLib.IAstObject))
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_7
-                    objWeld_EB = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateWeld(m_WeldsRole, UpperWeldType, strutData.Offset, CType(point3d_7, AstSTEELAUTOMATIONLib.IPoint3d), CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_All, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, strutData.Offset, dbl_3)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_2nd, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, strutData.Offset, dbl_3)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
-                    CType(objWeld_EB, AstSTEELAUTOMATIONLib.IWeld).Connect(objectsArray_EB, AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1)
-                    CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(objWeld_EB, AstSTEELAUTOMATIONLib.IAstObject))
+                    objectsArray_EB = Me.ThisJoint.CreateObjectsArray()
+                    objectsArray_EB.Add(SB_AntiSagBar)
+                    objectsArray_EB.Add(RailSecond)
+                    objectsArray_EB.Add(sbAntiSag)
+                    cs3d_1.setFrom(plane_0)
+                    cs3d_1.RotateCSAroundX(Math.PI / 2)
+                    cs3d_1.Origin = point3d_7
+                    objWeld_EB = Me.ThisJoint.CreateWeld(m_WeldsRole, UpperWeldType, strutData.Offset, point3d_7, cs3d_1)
+                    objWeld_EB.AssemblyLocation = AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1
+                    objWeld_EB.ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_All, UpperWeldType, UpperWeldSurfaceShape, UpperWeldPreparation, strutData.Offset, dbl_3)
+                    objWeld_EB.ChangeSeamType(AstSTEELAUTOMATIONLib.eWeldSeam.eSeam_2nd, LowerWeldType, LowerWeldSurfaceShape, LowerWeldPreparation, strutData.Offset, dbl_3)
+                    objWeld_EB.ChangeWeldInfos(WeldSingleLength, WeldContinuous, WeldText)
+                    objWeld_EB.Connect(objectsArray_EB, AstSTEELAUTOMATIONLib.eAssembleLocation.eAssemblyLoc_1)
+                    Me.ResultObjects.Add(objWeld_EB)
 
                     bool_1 = True
 
@@ -383,28 +383,28 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
         End If
 
-        CType(point3d_4, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
+        point3d_4.setFrom(point3d_0)
 
-        CType(point3d_5, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_1)
+        point3d_5.setFrom(point3d_1)
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).XAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
-        CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-        CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        vector3d_0.setFrom(Me.SystemCS.XAxis)
+        vector3d_0.Normalize()
+        vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+        point3d_4.Add(vector3d_0)
+        point3d_5.Add(vector3d_0)
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).ZAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+        vector3d_0.setFrom(Me.SystemCS.ZAxis)
+        vector3d_0.Normalize()
         ' Places the first bar GaugeLine2 / 2 above the hit line along Z; the second is then moved
         ' −GaugeLine2. Example: with GaugeLine1 40 and GaugeLine2 60 the bars sit at local Z 100
         ' and 40.
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(Me.RailData.GaugeLine2 / 2)
-        CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-        CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        vector3d_0.Multiply(Me.RailData.GaugeLine2 / 2)
+        point3d_4.Add(vector3d_0)
+        point3d_5.Add(vector3d_0)
 
         'Draw The Sagbar Strut
 
-        m_SagbarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#10" & m_RailCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+        m_SagbarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#10" & m_RailCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_SagbarRole)
 
         Dim SB_SagBarFirst As AstSTEELAUTOMATIONLib.StraightBeam
@@ -412,142 +412,142 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' Pre-diagonal braces, and post-diagonal ones with more than 2 rows, use the cleat
         ' section. The test for the second bar must match so both bars get the same section.
         If IsPreDiagonalBrace OrElse (IsPostDiagonalBrace AndAlso m_NumberOfRows > 2) Then
-            SB_SagBarFirst = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_SagbarRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(plane_0, AstSTEELAUTOMATIONLib.ICS3d))
+            SB_SagBarFirst = Me.ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_SagbarRole, point3d_4, point3d_5, plane_0)
         Else
-            SB_SagBarFirst = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_SagbarRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(plane_0, AstSTEELAUTOMATIONLib.ICS3d))
+            SB_SagBarFirst = Me.ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_SagbarRole, point3d_4, point3d_5, plane_0)
         End If
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).Material = SagbarMaterial
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = SagbarCoating
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = SagbarName
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).Note = SagbarOthers
+        SB_SagBarFirst.Material = SagbarMaterial
+        SB_SagBarFirst.Coating = SagbarCoating
+        SB_SagBarFirst.Denotation = SagbarName
+        SB_SagBarFirst.Note = SagbarOthers
         If SagbarCommodity <> "" Then
-            CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = SagbarCommodity
+            SB_SagBarFirst.ItemNumber = SagbarCommodity
         End If
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).IsMainPart = True
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).MainPartPrefix = SagbarPrefix
-        CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).Assembly = Me.LotOrPhase
-        CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IAstObject))
+        SB_SagBarFirst.IsMainPart = True
+        SB_SagBarFirst.MainPartPrefix = SagbarPrefix
+        SB_SagBarFirst.Assembly = Me.LotOrPhase
+        Me.ResultObjects.Add(SB_SagBarFirst)
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(Me.SystemCS, DSCGEOMCOMLib.ICS3d).ZAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(Me.RailData.GaugeLine2 * -1)
-        CType(point3d_4, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
-        CType(point3d_5, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        vector3d_0.setFrom(Me.SystemCS.ZAxis)
+        vector3d_0.Normalize()
+        vector3d_0.Multiply(Me.RailData.GaugeLine2 * -1)
+        point3d_4.Add(vector3d_0)
+        point3d_5.Add(vector3d_0)
 
         'Draw The Sagbar Strut
-        m_SagbarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#10" & m_RailCount & m_RowCount & m_RowCount, CType(203, AstSTEELAUTOMATIONLib.eClassType), False)
+        m_SagbarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#10" & m_RailCount & m_RowCount & m_RowCount, AstSTEELAUTOMATIONLib.eClassType.StraightBeamClass, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_SagbarRole)
 
         If IsPreDiagonalBrace OrElse (IsPostDiagonalBrace AndAlso m_NumberOfRows > 2) Then
-            SB_SagBarSecond = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_SagbarRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(plane_0, AstSTEELAUTOMATIONLib.ICS3d))
+            SB_SagBarSecond = Me.ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_SagbarRole, point3d_4, point3d_5, plane_0)
         Else
-            SB_SagBarSecond = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_SagbarRole, CType(point3d_4, AstSTEELAUTOMATIONLib.IPoint3d), CType(point3d_5, AstSTEELAUTOMATIONLib.IPoint3d), CType(plane_0, AstSTEELAUTOMATIONLib.ICS3d))
+            SB_SagBarSecond = Me.ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_SagbarRole, point3d_4, point3d_5, plane_0)
         End If
 
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).Material = SagbarMaterial
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).Coating = SagbarCoating
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).Denotation = SagbarName
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).Note = SagbarOthers
+        SB_SagBarSecond.Material = SagbarMaterial
+        SB_SagBarSecond.Coating = SagbarCoating
+        SB_SagBarSecond.Denotation = SagbarName
+        SB_SagBarSecond.Note = SagbarOthers
         If SagbarCommodity <> "" Then
-            CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).ItemNumber = SagbarCommodity
+            SB_SagBarSecond.ItemNumber = SagbarCommodity
         End If
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).IsMainPart = True
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).MainPartPrefix = SagbarPrefix
-        CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).Assembly = Me.LotOrPhase
-        CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IAstObject))
+        SB_SagBarSecond.IsMainPart = True
+        SB_SagBarSecond.MainPartPrefix = SagbarPrefix
+        SB_SagBarSecond.Assembly = Me.LotOrPhase
+        Me.ResultObjects.Add(SB_SagBarSecond)
 
         ' Despite its name, cs3d_2 is a plane, and it is reused for both cut planes.
         Dim cs3d_2 As DSCGEOMCOMLib.plane = New DSCGEOMCOMLib.planeClass()
-        CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
+        cs3d_1.setFrom(plane_0)
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+        vector3d_0.setFrom(plane_0.YAxis)
+        vector3d_0.Normalize()
         If bool_0 Then
-            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.Offset)
+            vector3d_0.Multiply(strutData.Offset)
         Else
-            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(strutData.EndGap + dbl_1)
+            vector3d_0.Multiply(strutData.EndGap + dbl_1)
         End If
 
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_4)
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        point3d_2.setFrom(point3d_4)
+        point3d_2.Add(vector3d_0)
         ' The plane is built from point3d_4, the second bar's start. The bars differ only along Z
         ' and the normal is plane Y, so one plane trims both. The cut is Offset with a clamp, else
         ' EndGap + dbl_1. Example: EndGap 10 and dbl_1 2 give a cut 12 from the start.
-        CType(cs3d_2, DSCGEOMCOMLib.IPlane).CreateFromPointAndNormal(point3d_2, CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
+        cs3d_2.CreateFromPointAndNormal(point3d_2, plane_0.YAxis)
 
-        Dim ObjBeamshortening As AstSTEELAUTOMATIONLib.BeamShortening = CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_2, AstSTEELAUTOMATIONLib.IPlane))
-        CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(ObjBeamshortening, AstSTEELAUTOMATIONLib.IAstObject))
+        Dim ObjBeamshortening As AstSTEELAUTOMATIONLib.BeamShortening = SB_SagBarFirst.addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_2)
+        Me.ResultObjects.Add(ObjBeamshortening)
 
-        ObjBeamshortening = CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_2, AstSTEELAUTOMATIONLib.IPlane))
-        CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(ObjBeamshortening, AstSTEELAUTOMATIONLib.IAstObject))
+        ObjBeamshortening = SB_SagBarSecond.addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_2)
+        Me.ResultObjects.Add(ObjBeamshortening)
 
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
-        CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
+        vector3d_0.setFrom(plane_0.YAxis)
+        vector3d_0.Normalize()
 
         ' At the top end the cut is −Offset with a clamp, else −EndGap with no rail thickness
         ' added.
         If bool_1 Then
-            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-strutData.Offset)
+            vector3d_0.Multiply(-strutData.Offset)
         Else
-            CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(-strutData.EndGap)
+            vector3d_0.Multiply(-strutData.EndGap)
         End If
 
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_5)
-        CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+        point3d_2.setFrom(point3d_5)
+        point3d_2.Add(vector3d_0)
 
         ' Length is a magnitude, so the end trim is skipped only when EndGap is 0 and there is no
         ' clamp; the bars then end where point3d_5 put them. With a clamp the trim runs even if
         ' Offset is 0.
-        If CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Length > 0 OrElse bool_1 Then
-            CType(cs3d_2, DSCGEOMCOMLib.IPlane).CreateFromPointAndNormal(point3d_2, CType(plane_0, DSCGEOMCOMLib.ICS3d).YAxis)
+        If vector3d_0.Length > 0 OrElse bool_1 Then
+            cs3d_2.CreateFromPointAndNormal(point3d_2, plane_0.YAxis)
 
-            ObjBeamshortening = CType(SB_SagBarFirst, AstSTEELAUTOMATIONLib.IStraightBeam).addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_End, CType(cs3d_2, AstSTEELAUTOMATIONLib.IPlane))
-            CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(ObjBeamshortening, AstSTEELAUTOMATIONLib.IAstObject))
+            ObjBeamshortening = SB_SagBarFirst.addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_End, cs3d_2)
+            Me.ResultObjects.Add(ObjBeamshortening)
 
-            ObjBeamshortening = CType(SB_SagBarSecond, AstSTEELAUTOMATIONLib.IStraightBeam).addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_End, CType(cs3d_2, AstSTEELAUTOMATIONLib.IPlane))
-            CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(ObjBeamshortening, AstSTEELAUTOMATIONLib.IAstObject))
+            ObjBeamshortening = SB_SagBarSecond.addBeamShortening(AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_End, cs3d_2)
+            Me.ResultObjects.Add(ObjBeamshortening)
         End If
 
         Dim hole_1 As AstSTEELAUTOMATIONLib.Hole
 
         Dim int_0 As Integer = strutData.HolesIn_X
 
-        Dim eaicRole1 As AstSTEELAUTOMATIONLib.Role = CType(Me.ThisJoint, AstSTEELAUTOMATIONLib.IJoint).CreateRole("Hole")
+        Dim eaicRole1 As AstSTEELAUTOMATIONLib.Role = Me.ThisJoint.CreateRole("Hole")
 
         ' With clamp plates at the start, their holes replace the rail holes, so RailFirst is
         ' punched only without them.
         If Not bool_0 Then
 
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
-            CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_0)
+            cs3d_1.setFrom(plane_0)
+            point3d_2.setFrom(point3d_0)
 
             ' A post-diagonal brace gets a single column shifted half a pitch, in line with the
             ' bar stagger.
             If IsPostDiagonalBrace Then
                 int_0 = 1
-                CType(vector3d_0, DSCGEOMCOMLib.IVector3d).setFrom(CType(plane_0, DSCGEOMCOMLib.ICS3d).XAxis)
-                CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Normalize()
-                CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
-                CType(point3d_2, DSCGEOMCOMLib.IPoint3d).Add(vector3d_0)
+                vector3d_0.setFrom(plane_0.XAxis)
+                vector3d_0.Normalize()
+                vector3d_0.Multiply(m_StrutStaggerFact * (strutData.HolesPitch_X / 2))
+                point3d_2.Add(vector3d_0)
             End If
 
 
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_2
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
-            hole_1 = CType(RailFirst, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(eaicRole1, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-            CType(hole_1, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(strutData.HolesPitch_X, Me.RailData.GaugeLine2, int_0, strutData.HolesIn_Y)
+            cs3d_1.Origin = point3d_2
+            cs3d_1.RotateCSAroundX(Math.PI / 2)
+            hole_1 = RailFirst.CreateHolePattern(eaicRole1, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                                      AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
+            hole_1.SetRectangularArrangerInfo(strutData.HolesPitch_X, Me.RailData.GaugeLine2, int_0, strutData.HolesIn_Y)
 
-            CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole_1, AstSTEELAUTOMATIONLib.IAstObject))
+            Me.ResultObjects.Add(hole_1)
 
         End If
 
         If Not bool_1 Then
 
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).setFrom(plane_0)
-            CType(point3d_2, DSCGEOMCOMLib.IPoint3d).setFrom(point3d_1)
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).Origin = point3d_2
-            CType(cs3d_1, DSCGEOMCOMLib.ICS3d).RotateCSAroundX(Math.PI / 2)
+            cs3d_1.setFrom(plane_0)
+            point3d_2.setFrom(point3d_1)
+            cs3d_1.Origin = point3d_2
+            cs3d_1.RotateCSAroundX(Math.PI / 2)
             ' Reset, because the RailFirst block may have set int_0 to 1.
             int_0 = strutData.HolesIn_X
 
@@ -560,15 +560,15 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     int_0 = 1
 
                     ' Example: pitch 60 and factor 1 shift the single column 30 along X.
-                    CType(vector3d_0, DSCGEOMCOMLib.IVector3d).Create(strutData.HolesPitch_X / 2 * m_StrutStaggerFact, 0, 0)
-                    CType(cs3d_1, DSCGEOMCOMLib.ICS3d).TranslateCS(vector3d_0)
+                    vector3d_0.Create(strutData.HolesPitch_X / 2 * m_StrutStaggerFact, 0, 0)
+                    cs3d_1.TranslateCS(vector3d_0)
                 End If
 
-                hole_1 = CType(RailSecond, AstSTEELAUTOMATIONLib.IStraightBeam).CreateHolePattern(eaicRole1, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
-                                                                                                                AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, CType(cs3d_1, AstSTEELAUTOMATIONLib.ICS3d))
-                CType(hole_1, AstSTEELAUTOMATIONLib.IHole).SetRectangularArrangerInfo(strutData.HolesPitch_X, Me.RailData.GaugeLine2, int_0, strutData.HolesIn_Y)
+                hole_1 = RailSecond.CreateHolePattern(eaicRole1, AstSTEELAUTOMATIONLib.eHoleType.eHoleCircular,
+                                                                                                                AstSTEELAUTOMATIONLib.ePatternArranger.eArr_Rectangular, strutData.BoltDiameter + 2, AstSTEELAUTOMATIONLib.eBeamEnd.eBEnd_Start, cs3d_1)
+                hole_1.SetRectangularArrangerInfo(strutData.HolesPitch_X, Me.RailData.GaugeLine2, int_0, strutData.HolesIn_Y)
 
-                CType(Me.ResultObjects, AstSTEELAUTOMATIONLib.IAstObjectsArr).Add(CType(hole_1, AstSTEELAUTOMATIONLib.IAstObject))
+                Me.ResultObjects.Add(hole_1)
             End If
 
         End If

@@ -38,26 +38,26 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             outerLineBeam = Me.SideRails.Item(m_RailCount + 1)
         End If
 
-        Dim outerPt As New Point3d
-        Dim innerPt As New Point3d
-        ' Start point on the setting-out line at height GaugeLine1 + GaugeLine2. Despite the
-        ' names, outerPt ends on innerLineBeam and innerPt ends on outerLineBeam.
-        outerPt.Create(0, 999999, RailData.GaugeLine1 + RailData.GaugeLine2)
-        outerPt.TransformBy(cs.Matrix3d)
+        Dim innerLinePt As New Point3d
+        Dim outerLinePt As New Point3d
+        ' Start point on the setting-out line at height GaugeLine1 + GaugeLine2. innerLinePt
+        ' ends on innerLineBeam and outerLinePt on outerLineBeam.
+        innerLinePt.Create(0, 999999, RailData.GaugeLine1 + RailData.GaugeLine2)
+        innerLinePt.TransformBy(cs.Matrix3d)
         ' If the axis misses either beam the rule is cancelled before anything has been added to
         ' ResultObjects.
-        If Not New Axis(cs.YAxis, outerPt).IntersectWithBeam(innerLineBeam, intersectPoint) Then Throw New CancelRuleException
-        outerPt.setFrom(intersectPoint)
-        If Not New Axis(cs.YAxis, outerPt).IntersectWithBeam(outerLineBeam, intersectPoint) Then Throw New CancelRuleException
-        innerPt.setFrom(intersectPoint)
+        If Not New Axis(cs.YAxis, innerLinePt).IntersectWithBeam(innerLineBeam, intersectPoint) Then Throw New CancelRuleException
+        innerLinePt.setFrom(intersectPoint)
+        If Not New Axis(cs.YAxis, innerLinePt).IntersectWithBeam(outerLineBeam, intersectPoint) Then Throw New CancelRuleException
+        outerLinePt.setFrom(intersectPoint)
 
         ' Drops both points by half of GaugeLine2, to midway between the gauge lines. Example:
         ' GaugeLine1 = 40 and GaugeLine2 = 60 puts them at 70 instead of 100.
         vector.setFrom(cs.ZAxis)
         vector.Normalize()
         vector.Multiply(RailData.GaugeLine2 / -2)
-        outerPt.Add(vector)
-        innerPt.Add(vector)
+        innerLinePt.Add(vector)
+        outerLinePt.Add(vector)
 
         Dim cleatOuterPt As New Point3d
         Dim cleatInnerPt As New Point3d
@@ -76,21 +76,21 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 ' A flange found here means no clamp plate on the bottom rail. SideRailFlushWeb is
                 ' then narrowed (Both to Top, Bottom to None). This changes the member itself, so
                 ' the top-rail check below and every later call see the narrowed value.
-                If CheckRailFlange(cs, innerLineBeam, innerPt, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.RailData.GaugeLine2 / 2), 3) Then
+                If CheckRailFlange(cs, innerLineBeam, outerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.RailData.GaugeLine2 / 2), 3) Then
                     If SideRailFlushWeb = "Both" Then
                         SideRailFlushWeb = "Top"
                     ElseIf SideRailFlushWeb = "Bottom" Then
                         SideRailFlushWeb = "None"
                     End If
                 Else
-                    ' This 10 shift of outerPt stays in effect for the rest of the method. The
+                    ' This 10 shift of innerLinePt stays in effect for the rest of the method. The
                     ' near end cleat, its bolt and the notch origin all start from the shifted
                     ' point.
                     vector.setFrom(cs.YAxis)
                     vector.Normalize()
                     vector.Multiply(10)
-                    outerPt.Add(vector)
-                    cleatOuterPt.setFrom(outerPt)
+                    innerLinePt.Add(vector)
+                    cleatOuterPt.setFrom(innerLinePt)
                     vector.setFrom(SystemCS.ZAxis)
                     vector.Normalize()
                     ' Clamp plate centre height above the point. Example: Height 200, GaugeLine1
@@ -137,7 +137,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             ' The narrowing below also persists: Both becomes Bottom and Top becomes None once the
             ' top rail needs no clamp plate.
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Top" Then
-                If (Me.IsEavesBeam AndAlso EavesHangerStrut) OrElse CheckRailFlange(cs, outerLineBeam, outerPt, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.RailData.GaugeLine2 / 2), 3) Then
+                If (Me.IsEavesBeam AndAlso EavesHangerStrut) OrElse CheckRailFlange(cs, outerLineBeam, innerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine1 + Me.RailData.GaugeLine2 / 2), 3) Then
                     If SideRailFlushWeb = "Both" Then
                         SideRailFlushWeb = "Bottom"
                     ElseIf SideRailFlushWeb = "Top" Then
@@ -147,10 +147,10 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     vector.setFrom(cs.YAxis)
                     vector.Normalize()
                     vector.Multiply(-10)
-                    ' The -10 shift of innerPt likewise carries into the far cleat, its bolt, the
+                    ' The -10 shift of outerLinePt likewise carries into the far cleat, its bolt, the
                     ' strut end and the far notches.
-                    innerPt.Add(vector)
-                    cleatOuterPt.setFrom(innerPt)
+                    outerLinePt.Add(vector)
+                    cleatOuterPt.setFrom(outerLinePt)
                     vector.setFrom(SystemCS.ZAxis)
                     vector.Normalize()
                     vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - (strutData.Cleat.Lenght - 25))
@@ -187,7 +187,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             End If
         End If
 
-        cleatInnerPt.setFrom(outerPt)
+        cleatInnerPt.setFrom(innerLinePt)
         vector.setFrom(cs.XAxis)
         vector.Normalize()
         vector.Multiply(strutData.Cleat.Offset)
@@ -195,7 +195,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         vector.setFrom(cs.ZAxis)
         vector.Normalize()
         ' With the same numbers, the top of the end cleat is 200 - 40 - 30 - 25 = 105 above
-        ' outerPt, and its other end is Cleat.Lenght lower at 5. This is the same span as the
+        ' innerLinePt, and its other end is Cleat.Lenght lower at 5. This is the same span as the
         ' clamp plate.
         vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 25)
         cleatInnerPt.Add(vector)
@@ -230,7 +230,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             cleatCs.setFrom(cs)
             cleatCs.RotateCSAroundX(Math.PI / 2)
             cleatCs.RotateCSAroundY(Math.PI)
-            origin.setFrom(outerPt)
+            origin.setFrom(innerLinePt)
             vector.setFrom(cs.ZAxis)
             vector.Normalize()
             ' The bolt origin is 75 below the Height - GaugeLine1 - GaugeLine2/2 level. That is 50
@@ -290,9 +290,9 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' cleats get distinct roles.
         m_StrutEndCleatRole = ConstructionHelpers.ConstructRole(StrutEndCleatRoleName & "#11" & m_RailCount & m_RowCount & m_RowCount, eClassType.BeamClass)
         RoofAntiSagBase1.EnableBeamAttributes(m_StrutEndCleatRole)
-        ' Projecting onto the plane through innerPt, normal to Y, moves the copied cleat points to
+        ' Projecting onto the plane through outerLinePt, normal to Y, moves the copied cleat points to
         ' the other beam. Their height and X offset are kept.
-        strutEndCleatPlane.CreateFromPointAndNormal(innerPt, cs.YAxis)
+        strutEndCleatPlane.CreateFromPointAndNormal(outerLinePt, cs.YAxis)
         cleatInnerPt.orthoProject(strutEndCleatPlane)
         cleatOuterPt.orthoProject(strutEndCleatPlane)
         cleatCs.setFrom(cs)
@@ -315,7 +315,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             cleatCs.setFrom(cs)
             cleatCs.RotateCSAroundX(Math.PI / 2)
             cleatCs.RotateCSAroundY(Math.PI)
-            origin.setFrom(innerPt)
+            origin.setFrom(outerLinePt)
             vector.setFrom(cs.ZAxis)
             vector.Normalize()
             ' At the eaves beam the bolt height comes from EavesBeamGaugeLine3 instead of the
@@ -349,7 +349,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             ResultObjects.Add(insideHole)
             Dim eavesStiffenerCs As New CS3d
             eavesStiffenerCs.setFrom(cs)
-            origin.setFrom(innerPt)
+            origin.setFrom(outerLinePt)
             ' Takes a point on the eaves beam's Y reference axis and projects it onto the
             ' setting-out plane (through cs.Origin, normal to X), so the stiffener lines up with
             ' this strut. vector is overwritten by this call.
@@ -404,11 +404,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             ' and the eaves beam, not the strut cleat.
             boltedBeams = ThisJoint.CreateObjectsArray
             If EavesBraceCleat Then
-                Dim eavesBeamThickness As Double = eavesStiffener.getProfType.getGeometricalData(eProfCommonData.ProfThickness)
+                Dim stiffenerThickness As Double = eavesStiffener.getProfType.getGeometricalData(eProfCommonData.ProfThickness)
                 cleatInnerPt.setFrom(eavesStiffenerCs.Origin)
                 vector.setFrom(eavesStiffenerCs.YAxis)
                 vector.Normalize()
-                vector.Multiply(eavesBeamThickness + 2.9)
+                vector.Multiply(stiffenerThickness + 2.9)
                 cleatInnerPt.Add(vector)
                 vector.setFrom(eavesStiffenerCs.ZAxis)
                 vector.Normalize()
@@ -486,7 +486,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             cleatCs.setFrom(cs)
             cleatCs.RotateCSAroundX(Math.PI / 2)
             cleatCs.RotateCSAroundY(Math.PI)
-            origin.setFrom(innerPt)
+            origin.setFrom(outerLinePt)
             vector.setFrom(cs.ZAxis)
             vector.Normalize()
             vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75)
@@ -531,7 +531,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             End If
         End If
 
-        cleatInnerPt.setFrom(outerPt)
+        cleatInnerPt.setFrom(innerLinePt)
         vector.setFrom(cs.XAxis)
         vector.Normalize()
         vector.Multiply(strutData.Cleat.Offset)
@@ -540,7 +540,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         vector.Normalize()
         vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2)
         cleatInnerPt.Add(vector)
-        ' Cancels the +10 given to outerPt for the inner clamp plate, so the strut end stays on
+        ' Cancels the +10 given to innerLinePt for the inner clamp plate, so the strut end stays on
         ' the original rail intersection while the cleat and bolt keep the shift.
         If bClampInner Then
             vector.setFrom(cs.YAxis)
@@ -550,9 +550,9 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         End If
 
         cleatOuterPt.setFrom(cleatInnerPt)
-        strutEndCleatPlane.CreateFromPointAndNormal(innerPt, cs.YAxis)
+        strutEndCleatPlane.CreateFromPointAndNormal(outerLinePt, cs.YAxis)
         cleatOuterPt.orthoProject(strutEndCleatPlane)
-        ' Cancels the -10 given to innerPt for the outer clamp plate, in the same way.
+        ' Cancels the -10 given to outerLinePt for the outer clamp plate, in the same way.
         If bClampOuter Then
             vector.setFrom(cs.YAxis)
             vector.Normalize()
@@ -584,7 +584,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' A flange found 5 below cleat level leaves this end full length. Otherwise EndPoint is
         ' pulled back by the rail thickness and a shortening is added below. InnerStrutLength only
         ' serves as a flag for that.
-        If CheckRailFlange(cs, innerLineBeam, innerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
+        If CheckRailFlange(cs, innerLineBeam, outerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
             InnerStrutLength = 0
         Else
             InnerStrutLength = strutData.EndGap
@@ -600,7 +600,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         If IsEavesStrut Then
             OuterStrutLength = 0
         Else
-            If CheckRailFlange(cs, outerLineBeam, outerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
+            If CheckRailFlange(cs, outerLineBeam, innerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
                 OuterStrutLength = 0
             Else
                 OuterStrutLength = strutData.EndGap
@@ -615,19 +615,19 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' Shortenings are added only when EndGap is positive. With EndGap zero the end point has
         ' still been moved, but no shortening is created.
         If OuterStrutLength > 0 Then
-            strutEndCleatPlane.CreateFromPointAndNormal(innerPt, cs.YAxis)
+            strutEndCleatPlane.CreateFromPointAndNormal(outerLinePt, cs.YAxis)
             Dim sb As BeamShortening = strutProfile.addBeamShortening(eBeamEnd.BEAMEND_START, strutEndCleatPlane)
             ResultObjects.Add(sb)
         End If
         If InnerStrutLength > 0 Then
-            strutEndCleatPlane.CreateFromPointAndNormal(outerPt, cs.YAxis)
+            strutEndCleatPlane.CreateFromPointAndNormal(innerLinePt, cs.YAxis)
             Dim sb As BeamShortening = strutProfile.addBeamShortening(eBeamEnd.BEAMEND_END, strutEndCleatPlane)
             ResultObjects.Add(sb)
         End If
 
         cleatCs.setFrom(cs)
         cleatCs.RotateCSAroundY(Math.PI / 2)
-        cleatCs.Origin = outerPt
+        cleatCs.Origin = innerLinePt
         cleatCs.TranslateCS(ConstructionHelpers.ConstructVector3d(-(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2), 0, strutData.Cleat.Offset))
 
         ' Each notch is a closed rectangle, 25 along the strut and notchOffsetY deep. The depth is
@@ -636,7 +636,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim notchOffsetX As Double = 25
         Dim notchPoints As New Point3dArray
         Dim notchOffsetY As Double
-        If CheckRailFlange(cs, innerLineBeam, innerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
+        If CheckRailFlange(cs, innerLineBeam, outerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
             notchOffsetY = 6
         Else
             notchOffsetY = strutData.EndGap
@@ -667,7 +667,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
         ' This flange check is made 148 below instead of 5, for the second notch 150 further
         ' along.
-        If CheckRailFlange(cs, innerLineBeam, innerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 148, 3) Then
+        If CheckRailFlange(cs, innerLineBeam, outerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 148, 3) Then
             notchOffsetY = 6
         Else
             notchOffsetY = strutData.EndGap
@@ -699,7 +699,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         If IsEavesStrut Then
             notchOffsetY = 6
         Else
-            If CheckRailFlange(cs, outerLineBeam, outerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
+            If CheckRailFlange(cs, outerLineBeam, innerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 5, 3) Then
                 notchOffsetY = 6
             Else
                 notchOffsetY = strutData.EndGap
@@ -707,7 +707,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         End If
         ' Only the origin is reset, and the axes keep the rotation from above. The far-end notches
         ' use negative Y so they cut on the opposite side.
-        cleatCs.Origin = innerPt
+        cleatCs.Origin = outerLinePt
         cleatCs.TranslateCS(ConstructionHelpers.ConstructVector3d(-(RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1)), 0, strutData.Cleat.Offset))
         notchPoints.Clear()
         notchOrigin.Create(0, 0, 0)
@@ -730,7 +730,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         If IsEavesStrut Then
             notchOffsetY = 6
         Else
-            If CheckRailFlange(cs, outerLineBeam, outerPt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 148, 3) Then
+            If CheckRailFlange(cs, outerLineBeam, innerLinePt, Me.RailData.Height - (Me.RailData.GaugeLine2 / 2 + Me.RailData.GaugeLine1) - 148, 3) Then
                 notchOffsetY = 6
             Else
                 notchOffsetY = strutData.EndGap

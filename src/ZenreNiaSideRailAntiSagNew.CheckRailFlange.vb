@@ -36,7 +36,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         'get the distance between the two points
 
         colAxis = New ASBaseLibrary.Axis(thisCS.YAxis, refPoint)
-        colAxis.IntersectWithBeam(CType(thisRail, AstSTEELAUTOMATIONLib.IBeam), ptColInt, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False)
+        colAxis.IntersectWithBeam(thisRail, ptColInt, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False)
         dist1 = refPoint.DistanceTo(ptColInt)
 
         ptRef.setFrom(refPoint)
@@ -48,7 +48,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ptRef.Add(v)
 
         colAxis = New ASBaseLibrary.Axis(thisCS.YAxis, ptRef)
-        colAxis.IntersectWithBeam(CType(thisRail, AstSTEELAUTOMATIONLib.IBeam), ptColInt, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False)
+        colAxis.IntersectWithBeam(thisRail, ptColInt, AstSTEELAUTOMATIONLib.eBodyContext.kNormal, True, False)
         dist2 = (ptRef.DistanceTo(ptColInt))
 
         ' Distances are unsigned, so only magnitudes are compared. The default EPS of 3.0 accepts

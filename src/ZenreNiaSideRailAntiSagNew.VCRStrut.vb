@@ -38,21 +38,21 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim targetRail As StraightBeam
 
         If IsEavesStrut Then
-            origRail = CType(SideRails.Item(NumberOfRails - 1), StraightBeam)
+            origRail = SideRails.Item(NumberOfRails - 1)
             targetRail = EavesBeam
         Else
-            origRail = CType(SideRails.Item(m_RailCount), StraightBeam)
-            targetRail = CType(SideRails.Item(m_RailCount + 1L), StraightBeam)
+            origRail = SideRails.Item(m_RailCount)
+            targetRail = SideRails.Item(m_RailCount + 1L)
 
         End If
 
-        Dim startPointRoofRail = New Point3d
-        Dim endPointNextRail = New Point3d
+        Dim origRailPoint = New Point3d
+        Dim targetRailPoint = New Point3d
         ' The axis runs along insertion Y, so only X and the Z height GaugeLine1 + GaugeLine2 fix
         ' the line tested against the rails.
-        startPointRoofRail.Create(0.0, 999999.0, RailData.GaugeLine1 + RailData.GaugeLine2)
-        startPointRoofRail.TransformBy(insertionCs.Matrix3d)
-        Dim strutAxis = New Axis(insertionCs.YAxis, startPointRoofRail)
+        origRailPoint.Create(0.0, 999999.0, RailData.GaugeLine1 + RailData.GaugeLine2)
+        origRailPoint.TransformBy(insertionCs.Matrix3d)
+        Dim strutAxis = New Axis(insertionCs.YAxis, origRailPoint)
         Dim railMid = New Point3d
 
         '----------------
@@ -62,14 +62,14 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             Throw New CancelRuleException()
         End If
         '----------------
-        startPointRoofRail.setFrom(railMid)
+        origRailPoint.setFrom(railMid)
 
         '----------------
-        If New Axis(insertionCs.YAxis, startPointRoofRail).IntersectWithBeam(targetRail, railMid, eBodyContext.kNormal, True, False) = False Then
+        If New Axis(insertionCs.YAxis, origRailPoint).IntersectWithBeam(targetRail, railMid, eBodyContext.kNormal, True, False) = False Then
             Throw New CancelRuleException()
         End If
         '----------------
-        endPointNextRail.setFrom(railMid)
+        targetRailPoint.setFrom(railMid)
 
         'Vertexpoint StrutVcr
         vertexVector.setFrom(insertionCs.ZAxis)
@@ -78,8 +78,8 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' of GaugeLine2 lands midway between the two gauge lines. Example: 40 and 70 give 75.
         vertexVector.Multiply(RailData.GaugeLine2 / -2.0)
 
-        startPointRoofRail.Add(vertexVector)
-        endPointNextRail.Add(vertexVector)
+        origRailPoint.Add(vertexVector)
+        targetRailPoint.Add(vertexVector)
 
         Dim startPoint As New Point3d
         Dim endPoint As New Point3d
@@ -103,7 +103,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 ' SideRailFlushWeb is used up: "Both" becomes "Top" and "Bottom" becomes "None".
                 ' The field keeps the new value. With only two rails, the side 2 check below reads
                 ' the reduced value in the same call.
-                If CheckRailFlange(insertionCs, origRail, endPointNextRail, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2)), 3.0) = True Then
+                If CheckRailFlange(insertionCs, origRail, targetRailPoint, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2)), 3.0) = True Then
                     If SideRailFlushWeb = "Both" Then
                         SideRailFlushWeb = "Top"
                     ElseIf SideRailFlushWeb = "Bottom" Then
@@ -113,11 +113,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     vertexVector.setFrom(insertionCs.YAxis)
                     vertexVector.Normalize()
                     vertexVector.Multiply(10.0)
-                    ' This moves startPointRoofRail itself 10 along Y. The end cleat, the rail
+                    ' This moves origRailPoint itself 10 along Y. The end cleat, the rail
                     ' bolts and the strut start below all inherit the move.
-                    startPointRoofRail.Add(vertexVector)
-                    startPoint.setFrom(startPointRoofRail)
-                    endPoint.setFrom(startPointRoofRail)
+                    origRailPoint.Add(vertexVector)
+                    startPoint.setFrom(origRailPoint)
+                    endPoint.setFrom(origRailPoint)
                     vertexVector.setFrom(SystemCS.ZAxis)
                     vertexVector.Normalize()
                     ' The plate spans GaugeLine2 + 50 centred on the gauge centre. Example:
@@ -163,7 +163,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 ' With an eaves beam and EavesHangerStrut set, the flange check is skipped.
                 ' SideRailFlushWeb is reduced as if the flange test had passed: "Both" becomes
                 ' "Bottom" and "Top" becomes "None".
-                If (IsEavesBeam AndAlso EavesHangerStrut) OrElse CheckRailFlange(insertionCs, targetRail, startPointRoofRail, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2)), 3.0) = True Then
+                If (IsEavesBeam AndAlso EavesHangerStrut) OrElse CheckRailFlange(insertionCs, targetRail, origRailPoint, (RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2)), 3.0) = True Then
                     If SideRailFlushWeb = "Both" Then
                         SideRailFlushWeb = "Bottom"
                     ElseIf SideRailFlushWeb = "Top" Then
@@ -174,11 +174,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     vertexVector.setFrom(insertionCs.YAxis)
                     vertexVector.Normalize()
                     vertexVector.Multiply(-10.0)
-                    ' This moves endPointNextRail itself 10 back along Y. The target cleat and the
+                    ' This moves targetRailPoint itself 10 back along Y. The target cleat and the
                     ' strut end inherit the move.
-                    endPointNextRail.Add(vertexVector)
-                    startPoint.setFrom(endPointNextRail)
-                    endPoint.setFrom(endPointNextRail)
+                    targetRailPoint.Add(vertexVector)
+                    startPoint.setFrom(targetRailPoint)
+                    endPoint.setFrom(targetRailPoint)
                     vertexVector.setFrom(SystemCS.ZAxis)
                     vertexVector.Normalize()
                     vertexVector.Multiply((RailData.GaugeLine2 + 50.0) / 2.0)
@@ -215,7 +215,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         '=====================================================================================
         'Adding StrutEndCleat From RidgetoRail
         '=====================================================================================
-        startPoint.setFrom(startPointRoofRail)
+        startPoint.setFrom(origRailPoint)
 
         vertexVector.setFrom(SystemCS.XAxis)
         vertexVector.Normalize()
@@ -244,19 +244,19 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         clampPlateCs.setFrom(insertionCs)
         clampPlateCs.RotateCSAroundZ(Math.PI / 2.0)
 
-        Dim cleatRoofBeam As StraightBeam
+        Dim origRailCleat As StraightBeam
 
         m_StrutEndCleatRole = ConstructionHelpers.ConstructRole(StrutEndCleatRoleName & "#11" & m_RailCount & m_RowCount, eClassType.StraightBeamClass, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_StrutEndCleatRole)
         'Returning Back the Strut A/c to ClampSide 1 Strut Type
-        cleatRoofBeam = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, startPoint, endPoint, clampPlateCs)
-        cleatRoofBeam.refAxis = eProfRefAxis.eProfRefAxisPymin
-        cleatRoofBeam.Material = StrutEndCleatMaterial
-        cleatRoofBeam.Coating = StrutEndCleatCoating
-        cleatRoofBeam.Denotation = StrutEndCleatName
-        cleatRoofBeam.Note = StrutEndCleatOthers
-        If StrutEndCleatCommodity <> "" Then cleatRoofBeam.ItemNumber = StrutEndCleatCommodity
-        ResultObjects.Add(cleatRoofBeam)
+        origRailCleat = ThisJoint.CreateStraightBeam(strutData.Cleat.ClassName, strutData.Cleat.SectionName, m_StrutEndCleatRole, startPoint, endPoint, clampPlateCs)
+        origRailCleat.refAxis = eProfRefAxis.eProfRefAxisPymin
+        origRailCleat.Material = StrutEndCleatMaterial
+        origRailCleat.Coating = StrutEndCleatCoating
+        origRailCleat.Denotation = StrutEndCleatName
+        origRailCleat.Note = StrutEndCleatOthers
+        If StrutEndCleatCommodity <> "" Then origRailCleat.ItemNumber = StrutEndCleatCommodity
+        ResultObjects.Add(origRailCleat)
 
         '=====================================================================================
         'Adding Fastners Roof Strut 2 Rail
@@ -272,7 +272,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
             clampPlateCs.setFrom(insertionCs)
             clampPlateCs.RotateCSAroundX(Math.PI / 2.0)
-            clampPlateCs.Origin = startPointRoofRail
+            clampPlateCs.Origin = origRailPoint
             clampPlateCs.RotateCSAroundY(Math.PI)
 
             If clampSide1 = True Then
@@ -289,10 +289,10 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 fasteners.SetHoleTolerance(2.0, True)
                 beamsArray.Add(clampPlateSide1)
                 beamsArray.Add(origRail)
-                beamsArray.Add(cleatRoofBeam)
+                beamsArray.Add(origRailCleat)
                 fasteners.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
                 Dim holeDefinition = ThisJoint.CreateBoltHoleParameter()
-                holeDefinition.HoleType = 6
+                holeDefinition.HoleType = eHoleType.SUNKEN_BOLT_HOLE
                 holeDefinition.HoleTolerance = 2.0
                 holeDefinition.HoleHeadDiameter = strutData.BoltDiameter * 2.0
                 ' Sunk depth works out to (d - 2) / 2 with a head of 2d. Example: d 12 gives a 24
@@ -301,7 +301,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 holeDefinition.HoleAlpha_e = 90.0
                 ' Holes are changed per connected part, so this follows Connect.
                 fasteners.ChangeHole(origRail, holeDefinition)
-                holeDefinition.HoleType = 1
+                holeDefinition.HoleType = eHoleType.SINGLE_HOLE
                 ' Diameter plus tolerance stays at 32 for any bolt size. Example: d 12 gives a
                 ' tolerance of 20.
                 holeDefinition.HoleTolerance = 32.0 - strutData.BoltDiameter
@@ -318,7 +318,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 fasteners.BoltSet = BoltsAssembly
                 fasteners.SetHoleTolerance(2.0, True)
                 beamsArray.Add(origRail)
-                beamsArray.Add(cleatRoofBeam)
+                beamsArray.Add(origRailCleat)
                 fasteners.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
                 ResultObjects.Add(fasteners)
                 m_StrutFixingBolts(m_RowCount, m_RailCount) = fasteners
@@ -328,7 +328,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             ' The reused group was already added to ResultObjects and had its holes set when it
             ' was created, so only the new cleat is connected here.
             fasteners = m_StrutFixingBolts(m_RowCount, m_RailCount)
-            beamsArray.Add(cleatRoofBeam)
+            beamsArray.Add(origRailCleat)
             fasteners.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
 
         End If
@@ -346,7 +346,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
         If IsEavesStrut Then
 
-            startPoint.setFrom(endPointNextRail)
+            startPoint.setFrom(targetRailPoint)
 
             vertexVector.setFrom(SystemCS.XAxis)
             vertexVector.Normalize()
@@ -388,7 +388,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
             ' startPoint and endPoint still hold the origin-rail cleat's points. Projecting them
             ' onto the target rail's plane repeats the same cleat position there.
-            assemblyPlane.CreateFromPointAndNormal(endPointNextRail, insertionCs.YAxis)
+            assemblyPlane.CreateFromPointAndNormal(targetRailPoint, insertionCs.YAxis)
             startPoint.orthoProject(assemblyPlane)
             endPoint.orthoProject(assemblyPlane)
 
@@ -409,11 +409,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             clampPlateCs.setFrom(insertionCs)
             clampPlateCs.RotateCSAroundX(Math.PI / 2.0)
 
-            clampPlateCs.Origin = endPointNextRail
+            clampPlateCs.Origin = targetRailPoint
 
             ' The target-rail bolts are turned over when the flange check with 5 less height
             ' fails.
-            If (CheckRailFlange(insertionCs, targetRail, startPointRoofRail, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = False) Then clampPlateCs.RotateCSAroundY(Math.PI)
+            If (CheckRailFlange(insertionCs, targetRail, origRailPoint, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = False) Then clampPlateCs.RotateCSAroundY(Math.PI)
 
             If clampSide2 = True Then
                 fasteners = ThisJoint.CreateBoltInfinitMid(clampPlateRole, BoltsGrade, "CSK", 0.0, RailData.GaugeLine2, 1.0, 2.0, strutData.BoltDiameter, clampPlateCs)
@@ -431,14 +431,14 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 beamsArray.Add(clampPlateSide2)
                 fasteners.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
                 Dim holeDefinition = ThisJoint.CreateBoltHoleParameter()
-                holeDefinition.HoleType = 6
+                holeDefinition.HoleType = eHoleType.SUNKEN_BOLT_HOLE
                 holeDefinition.HoleTolerance = 2.0
                 holeDefinition.HoleHeadDiameter = strutData.BoltDiameter * 2.0
                 holeDefinition.HoleSunkDepth = ((strutData.BoltDiameter * 2.0) - strutData.BoltDiameter - 2.0) / 2.0
                 holeDefinition.HoleAlpha_e = 90.0
 
                 fasteners.ChangeHole(targetRail, holeDefinition)
-                holeDefinition.HoleType = 1
+                holeDefinition.HoleType = eHoleType.SINGLE_HOLE
                 holeDefinition.HoleTolerance = 32.0 - strutData.BoltDiameter
                 fasteners.ChangeHole(clampPlateSide2, holeDefinition)
             Else
@@ -456,19 +456,19 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
         End If
 
-        Dim insulationThickness As Double
+        Dim cleatWebThickness As Double
         ' This is the end cleat's web thickness. The strut is set off by it along X from the cleat
         ' offset line.
-        insulationThickness = cleatRoofBeam.getProfType.getGeometricalData(eProfCommonData.eProfCommonTw)
+        cleatWebThickness = origRailCleat.getProfType.getGeometricalData(eProfCommonData.eProfCommonTw)
         '-----------------------------------------------------------------------------------------
         'Adding VCR
         '-----------------------------------------------------------------------------------------
 
-        startPoint.setFrom(startPointRoofRail)
+        startPoint.setFrom(origRailPoint)
 
         vertexVector.setFrom(insertionCs.XAxis)
         vertexVector.Normalize()
-        vertexVector.Multiply(-1.0 * strutData.Cleat.Offset + insulationThickness)
+        vertexVector.Multiply(-1.0 * strutData.Cleat.Offset + cleatWebThickness)
         startPoint.Add(vertexVector)
 
         vertexVector.setFrom(insertionCs.ZAxis)
@@ -478,7 +478,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         vertexVector.Multiply(RailData.GaugeLine2 / -2.0 - RailData.GaugeLine1 + RailData.Height)
         startPoint.Add(vertexVector)
 
-        ' This cancels the 10 added to startPointRoofRail for clamp plate 1, so the strut starts
+        ' This cancels the 10 added to origRailPoint for clamp plate 1, so the strut starts
         ' from the rail line again.
         If clampSide1 = True Then
             vertexVector.setFrom(insertionCs.YAxis)
@@ -487,13 +487,13 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             startPoint.Add(vertexVector)
         End If
 
-        assemblyPlane.CreateFromPointAndNormal(endPointNextRail, insertionCs.YAxis)
+        assemblyPlane.CreateFromPointAndNormal(targetRailPoint, insertionCs.YAxis)
         endPoint.setFrom(startPoint)
         ' The end point keeps the start's X and Z and lies on the target rail's plane, so the
         ' strut runs straight along insertion Y.
         endPoint.orthoProject(assemblyPlane)
 
-        ' This cancels the 10 taken off endPointNextRail for clamp plate 2.
+        ' This cancels the 10 taken off targetRailPoint for clamp plate 2.
         If clampSide2 = True Then
             vertexVector.setFrom(insertionCs.YAxis)
             vertexVector.Normalize()
@@ -524,7 +524,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' When the flange check passes, Cleat.Rotation is used as the start gap. Otherwise EndGap
         ' is used, plus 10 with a clamp plate, and the start is first drawn back by the rail
         ' thickness.
-        If CheckRailFlange(insertionCs, origRail, endPointNextRail, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = True Then
+        If CheckRailFlange(insertionCs, origRail, targetRailPoint, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = True Then
             offsetStrutFromRail1 = strutData.Cleat.Rotation
         Else
             If clampSide1 = True Then
@@ -546,7 +546,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         If IsEavesStrut Then
             offsetStrutFromRail2 = 6.0
         Else
-            If CheckRailFlange(insertionCs, targetRail, startPointRoofRail, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = True Then
+            If CheckRailFlange(insertionCs, targetRail, origRailPoint, RailData.Height - (RailData.GaugeLine2 / 2 + RailData.GaugeLine1) - 5, 3.0) = True Then
                 offsetStrutFromRail2 = strutData.Cleat.Rotation
             Else
                 If clampSide2 = True Then
@@ -588,11 +588,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ResultObjects.Add(cut)
 
 
-        Dim x As Double = cleatRoofBeam.getProfType().getGeometricalData(eProfCommonData.eProfCommonH1)
+        Dim x As Double = origRailCleat.getProfType().getGeometricalData(eProfCommonData.eProfCommonH1)
         '-----------------------------------------------------------------------------------------
         'Adding VcR Fixing Rail 1
         '-----------------------------------------------------------------------------------------
-        originVCR.setFrom(cleatRoofBeam.StartPoint)
+        originVCR.setFrom(origRailCleat.StartPoint)
         vertexVector.setFrom(insertionCs.YAxis)
         vertexVector.Normalize()
         ' Example: a cleat H1 of 100 puts the bolts 75 along Y from the cleat start.
@@ -618,7 +618,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         fasteners.SetHoleTolerance(2.0, True)
         ResultObjects.Add(fasteners)
         beamsArray = ThisJoint.CreateObjectsArray()
-        beamsArray.Add(cleatRoofBeam)
+        beamsArray.Add(origRailCleat)
         beamsArray.Add(vcr)
         fasteners.Connect(beamsArray, eAssembleLocation.eAssembleStartSide)
 
@@ -678,7 +678,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
             Dim eavesCS = New CS3d
             eavesCS.setFrom(insertionCs)
-            originVCR.setFrom(endPointNextRail)
+            originVCR.setFrom(targetRailPoint)
             ' The eaves beam's reference axis point is projected onto the strut's X plane and then
             ' moved one full hole pitch. Example: origin 1470 and pitch 60 give 1530, half a pitch
             ' past settingOut.
@@ -770,18 +770,18 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             originVCR.Add(vertexVector)
             clampPlateCs.Origin = originVCR
 
-            Dim fasterners2 As Bolt
-            fasterners2 = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0.0, 0.0, 1.0, 1.0, EavesBraceData.FlangeBoltsDiameter, clampPlateCs)
+            Dim fasteners2 As Bolt
+            fasteners2 = ThisJoint.CreateBoltInfinitMid(m_BoltsRole, BoltsGrade, BoltsType, 0.0, 0.0, 1.0, 1.0, EavesBraceData.FlangeBoltsDiameter, clampPlateCs)
 
-            fasterners2.AssemblyLocation = eAssembleLocation.eAssembleAllPoss
-            fasterners2.BoltSet = BoltsAssembly
-            fasterners2.SetHoleTolerance(2.0, True)
+            fasteners2.AssemblyLocation = eAssembleLocation.eAssembleAllPoss
+            fasteners2.BoltSet = BoltsAssembly
+            fasteners2.SetHoleTolerance(2.0, True)
             beamsArray = ThisJoint.CreateObjectsArray()
             beamsArray.Add(cleatEavesStrut)
             beamsArray.Add(EavesBeam)
             beamsArray.Add(eavesStiffener)
-            fasterners2.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
-            ResultObjects.Add(fasterners2)
+            fasteners2.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
+            ResultObjects.Add(fasteners2)
 
             ' A fresh array keeps the flange-bolt parts out of the web bolt group below.
             beamsArray = ThisJoint.CreateObjectsArray()
@@ -864,7 +864,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
             fasteners3.Connect(beamsArray, eAssembleLocation.eAssembleAllPoss)
             Dim holeDefinition = ThisJoint.CreateBoltHoleParameter()
-            holeDefinition.HoleType = 6
+            holeDefinition.HoleType = eHoleType.SUNKEN_BOLT_HOLE
             holeDefinition.HoleTolerance = 2.0
             holeDefinition.HoleHeadDiameter = EavesBraceData.WebBoltsDiameter * 2.0
             holeDefinition.HoleSunkDepth = 7.0

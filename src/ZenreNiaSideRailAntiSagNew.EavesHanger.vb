@@ -9,43 +9,43 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
     ''' SystemCS X. It throws CancelRuleException if the hanger axis misses the top rail or the
     ''' eaves beam.
     ''' </summary>
-    Private Sub CreageZenreNiaEavesHanger(ByVal settingOut As Double, ByVal MainStrutType As String)
+    Private Sub CreateZenreNiaEavesHanger(ByVal settingOut As Double, ByVal MainStrutType As String)
         'this method constructs the Hanger above the eaves, this hanger works as an anchorage for the upper sagbar
         Dim correctionFact As Integer = -1
         If MainStrutType = "SS" Then correctionFact = m_StrutStaggerFact
         Dim eavesHangerStrutAxis As Axis
-        Dim tmpCS3d As New CS3d
-        tmpCS3d.setFrom(SystemCS)
+        Dim settingOutCS As New CS3d
+        settingOutCS.setFrom(SystemCS)
         Dim tmpVec3d As New Vector3d
         Dim locPoint As New Point3d
         Dim tmpPoint As New Point3d
-        tmpVec3d.setFrom(tmpCS3d.XAxis)
+        tmpVec3d.setFrom(settingOutCS.XAxis)
         tmpVec3d.Normalize()
         tmpVec3d.Multiply(settingOut)
-        locPoint.setFrom(tmpCS3d.Origin)
+        locPoint.setFrom(settingOutCS.Origin)
         locPoint.Add(tmpVec3d)
-        tmpCS3d.Origin = locPoint
-        Dim tmpPoint1 As New Point3d
-        Dim tmpPoint2 As New Point3d
+        settingOutCS.Origin = locPoint
+        Dim topRailPoint As New Point3d
+        Dim eavesBeamPoint As New Point3d
         ' The axis runs along Y through this point, so only X and Z carry over. The intersection
         ' at 34 then supplies the real Y on the top rail.
-        tmpPoint1.Create(0.0#, 999999, RailData.GaugeLine1 + RailData.GaugeLine2)
-        tmpPoint1.TransformBy(tmpCS3d.Matrix3d)
-        eavesHangerStrutAxis = New Axis(tmpCS3d.YAxis, tmpPoint1)
+        topRailPoint.Create(0.0#, 999999, RailData.GaugeLine1 + RailData.GaugeLine2)
+        topRailPoint.TransformBy(settingOutCS.Matrix3d)
+        eavesHangerStrutAxis = New Axis(settingOutCS.YAxis, topRailPoint)
         Dim intersectionFoundPoint As New Point3d
         ' Nothing has been created yet, so cancelling here leaves no partial objects.
         If Not eavesHangerStrutAxis.IntersectWithBeam(SideRails.Item(NumberOfRails - 1), intersectionFoundPoint) Then
             Throw New CancelRuleException
         End If
-        tmpPoint1.setFrom(intersectionFoundPoint)
-        eavesHangerStrutAxis = New Axis(tmpCS3d.YAxis, tmpPoint1)
+        topRailPoint.setFrom(intersectionFoundPoint)
+        eavesHangerStrutAxis = New Axis(settingOutCS.YAxis, topRailPoint)
         If Not eavesHangerStrutAxis.IntersectWithBeam(EavesBeam, intersectionFoundPoint) Then
             Throw New CancelRuleException
         End If
-        tmpPoint2.setFrom(intersectionFoundPoint)
+        eavesBeamPoint.setFrom(intersectionFoundPoint)
         Dim originPoint As New Point3d
         Dim endPoint As New Point3d
-        originPoint.setFrom(tmpPoint1)
+        originPoint.setFrom(topRailPoint)
         tmpVec3d.setFrom(SystemCS.ZAxis)
         tmpVec3d.Normalize()
         ' Moves back by half GaugeLine2 from Z = GaugeLine1 + GaugeLine2, putting the cleat
@@ -73,7 +73,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         tmpVec3d.Multiply(m_EavesHangerData.Cleat.Lenght * (correctionFact))
         endPoint.Add(tmpVec3d)
         Dim tmpCS As New CS3d
-        tmpCS.setFrom(tmpCS3d)
+        tmpCS.setFrom(settingOutCS)
         tmpCS.RotateCSAroundY(PiHalf)
         tmpCS.RotateCSAroundX(-PiHalf)
         m_StrutEndCleatRole = ConstructRole(StrutEndCleatRoleName & "#11" & m_RailCount & m_RowCount, eClassType.MemBeam, False)
@@ -122,7 +122,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         objArr.Add(mainStrut)
         EavesHangerFixingBolts.Connect(objArr, 0)
 
-        Dim endCleatBottomShiftZ As Double = EavesHangerStrutEndCleat.getProfType.getGeometricalData(3)
+        Dim endCleatBottomShiftZ As Double = EavesHangerStrutEndCleat.getProfType.getGeometricalData(eProfCommonData.eProfCommonTw)
         tmpPoint = GeometryHelpers.RelativePoint(originPoint, endPoint, 0.5)
         tmpVec3d.setFrom(SystemCS.XAxis)
         tmpVec3d.Normalize()
@@ -142,7 +142,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim tmpPlane As New planeClass
         ' The plane passes through the eaves-beam intersection, so projecting onto it sets the
         ' strut length.
-        tmpPlane.CreateFromPointAndNormal(tmpPoint2, SystemCS.YAxis)
+        tmpPlane.CreateFromPointAndNormal(eavesBeamPoint, SystemCS.YAxis)
         endPoint.setFrom(originPoint)
         endPoint.orthoProject(tmpPlane)
 
@@ -151,7 +151,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         tmpVec3d.Multiply(-1)
         endPoint.Add(tmpVec3d)
 
-        tmpCS.setFrom(tmpCS3d)
+        tmpCS.setFrom(settingOutCS)
 
         tmpCS.RotateCSAroundY(-PiHalf)
         ' Any factor below 1 gets an extra quarter turn, which flips the strut section.
@@ -175,12 +175,12 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         End With
         ResultObjects.Add(EavesHangerStrut)
         Dim eavesBeamCentralSystemCS As New DSCGEOMCOMLib.CS3d
-        eavesBeamCentralSystemCS.setFrom(tmpCS3d)
+        eavesBeamCentralSystemCS.setFrom(settingOutCS)
 
         ' This projects the eaves beam reference point into the hanger's section plane at
         ' settingOut.
         EavesBeam.getRefAxisWCS(eProfRefAxis.Z_minus, tmpPoint, tmpVec3d)
-        tmpPlane.CreateFromPointAndNormal(tmpCS3d.Origin, tmpCS3d.XAxis)
+        tmpPlane.CreateFromPointAndNormal(settingOutCS.Origin, settingOutCS.XAxis)
         tmpPoint.orthoProject(tmpPlane)
         eavesBeamCentralSystemCS.RotateCSAroundX(-PiHalf)
 
@@ -263,7 +263,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         objArray.Add(EavesHangerStrut)
         objArray.Add(StrutEndCleat2)
 
-        tmpCS.setFrom(tmpCS3d)
+        tmpCS.setFrom(settingOutCS)
         tmpCS.Origin = connectionPoint
 
         Dim tmpWeld As AstSTEELAUTOMATIONLib.Weld
@@ -346,13 +346,13 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         objArray = ThisJoint.CreateObjectsArray
 
         If EavesBraceCleat Then
-            Dim stiffenerCleatLenght As Double
-            stiffenerCleatLenght = eavesStiffenerCleat.getProfType.getGeometricalData(3)
+            Dim stiffenerCleatThickness As Double
+            stiffenerCleatThickness = eavesStiffenerCleat.getProfType.getGeometricalData(eProfCommonData.eProfCommonTw)
 
             originPoint.setFrom(eavesBeamCentralSystemCS.Origin)
             tmpVec3d.setFrom(eavesBeamCentralSystemCS.YAxis)
             tmpVec3d.Normalize()
-            tmpVec3d.Multiply(stiffenerCleatLenght + 2.9)
+            tmpVec3d.Multiply(stiffenerCleatThickness + 2.9)
             originPoint.Add(tmpVec3d)
 
             tmpVec3d.setFrom(eavesBeamCentralSystemCS.ZAxis)

@@ -134,15 +134,15 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         lRailWidthEnd = 0
 
         lRailCentreStart = ASBaseLibrary.GeometryHelpers.CrossSectionCentre(SideRails(0), AstSTEELAUTOMATIONLib.eBeamEnd.kStart)
-        lRailWidthStart = SideRails(0).getProfType.getGeometricalData(CType(2, AstSTEELAUTOMATIONLib.eProfCommonData))
+        lRailWidthStart = SideRails(0).getProfType.getGeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonW)
 
         If IsEavesBeam = True AndAlso EavesHangerStrut = True Then
             lRailCentreEnd = ASBaseLibrary.GeometryHelpers.CrossSectionCentre(EavesBeam, AstSTEELAUTOMATIONLib.eBeamEnd.kStart)
-            lRailWidthEnd = EavesBeam.getProfType.getGeometricalData(CType(1, AstSTEELAUTOMATIONLib.eProfCommonData))
+            lRailWidthEnd = EavesBeam.getProfType.getGeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonH1)
         Else
 
             lRailCentreEnd = ASBaseLibrary.GeometryHelpers.CrossSectionCentre(SideRails(NumberOfRails - 1), AstSTEELAUTOMATIONLib.eBeamEnd.kStart)
-            lRailWidthEnd = SideRails(NumberOfRails - 1).getProfType.getGeometricalData(CType(2, AstSTEELAUTOMATIONLib.eProfCommonData))
+            lRailWidthEnd = SideRails(NumberOfRails - 1).getProfType.getGeometricalData(AstSTEELAUTOMATIONLib.eProfCommonData.eProfCommonW)
         End If
 
         lRailCentreStart.TransformBy(SystemCS.Matrix3d.Inverse)
@@ -218,9 +218,9 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 If lDiagonalBraceList.EndsWith(",") Then
                     lDiagonalBraceList = lDiagonalBraceList.Substring(0, lDiagonalBraceList.Length - 1)
                 End If
-                Dim lTemp() As String
+                Dim lBraceLevels() As String
                 If lDiagonalBraceList IsNot Nothing AndAlso lDiagonalBraceList <> "" Then
-                    lTemp = lDiagonalBraceList.Split(",")
+                    lBraceLevels = lDiagonalBraceList.Split(",")
                 End If
 
                 Dim lTopLevel As Integer
@@ -230,9 +230,9 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 Dim lBottomLevel As Integer
                 lBottomLevel = NumberOfRails - 1
 
-                If lTemp IsNot Nothing AndAlso lTemp.Length > 0 Then
-                    lTopLevel = CInt(lTemp(0))
-                    lBottomLevel = CInt(lTemp(lTemp.GetUpperBound(0)))
+                If lBraceLevels IsNot Nothing AndAlso lBraceLevels.Length > 0 Then
+                    lTopLevel = CInt(lBraceLevels(0))
+                    lBottomLevel = CInt(lBraceLevels(lBraceLevels.GetUpperBound(0)))
 
                 End If
                 If lStartTopDiagonalBraceBelowRoofRail = True Then
@@ -260,13 +260,13 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
                 'Working offset
                 lDiagonalBraceList = ""
-                If lTemp IsNot Nothing Then
-                    For lSectionStart = lTemp.GetLowerBound(0) To lTemp.GetUpperBound(0)
+                If lBraceLevels IsNot Nothing Then
+                    For lSectionStart = lBraceLevels.GetLowerBound(0) To lBraceLevels.GetUpperBound(0)
                         ' Shifts each level down by the offset so the braced gaps sit centred
                         ' between the top and bottom limits. For example, 9 rails with levels 4,8
                         ' and a sag bar start give limits 3 and -1, so the offset is 2 and the
                         ' levels become 2,6.
-                        lIndex = CInt(CDbl(lTemp(lSectionStart)) - lOffSet)
+                        lIndex = CInt(CDbl(lBraceLevels(lSectionStart)) - lOffSet)
                         lDiagonalBraceList = lDiagonalBraceList & CStr(lIndex & ",")
                     Next
                 End If
@@ -740,7 +740,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                         ' The eaves hanger is skipped when lUseBraceAtRailEnd is set; SV and SW
                         ' struts are still placed.
                         If lUseBraceAtRailEnd = False Then
-                            CreageZenreNiaEavesHanger(lStartAt, lFaceCodeConsider)
+                            CreateZenreNiaEavesHanger(lStartAt, lFaceCodeConsider)
                         End If
                     Case "SV"
                         CreateSideRailVCRStrut(lStartAt, lStrutToConsider, True)

@@ -38,14 +38,14 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim Pt1 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass
         Dim Pt2 As DSCGEOMCOMLib.Point3d = New DSCGEOMCOMLib.Point3dClass
         'Get the point on the rail web.  The strut needs to end on the web.  
-        Dim myBeam1, myBeam2 As AstSTEELAUTOMATIONLib.StraightBeam
+        Dim bottomRail, topRail As AstSTEELAUTOMATIONLib.StraightBeam
         If forEaves Then
-            myBeam1 = Me.SideRails.Item(Me.SideRails.Count - 1)
-            myBeam2 = Me.EavesBeam
+            bottomRail = Me.SideRails.Item(Me.SideRails.Count - 1)
+            topRail = Me.EavesBeam
         Else
             ' m_RailCount + 1 must still be a valid rail index.
-            myBeam1 = Me.SideRails.Item(m_RailCount)
-            myBeam2 = Me.SideRails.Item(m_RailCount + 1)
+            bottomRail = Me.SideRails.Item(m_RailCount)
+            topRail = Me.SideRails.Item(m_RailCount + 1)
         End If
 
         'Calculate the point to build the strut from.  This is based on the row web.
@@ -56,7 +56,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         vAxis.Origin.setFrom(Pt1)
         Dim endPoint As DSCGEOMCOMLib.Point3d = New Point3dClass
         ' If there is no web intersection, the whole brace is cancelled.
-        If vAxis.IntersectWithBeam(myBeam1, endPoint, 0, True, False) = False Then
+        If vAxis.IntersectWithBeam(bottomRail, endPoint, AstSTEELAUTOMATIONLib.eBodyContext.kNormalBody, True, False) = False Then
             ' Cancel creation
             Throw New CancelRuleException
         End If
@@ -75,7 +75,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' The second search runs opposite to the first, toward the other beam.
         vAxis.Direction.Multiply(-1)
         vAxis.Origin.setFrom(Pt2)
-        If vAxis.IntersectWithBeam(myBeam2, endPoint, 0, True, False) = False Then
+        If vAxis.IntersectWithBeam(topRail, endPoint, AstSTEELAUTOMATIONLib.eBodyContext.kNormalBody, True, False) = False Then
             ' Cancel creation
             Throw New CancelRuleException
         End If
@@ -103,7 +103,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             End If
         End If
 
-        Dim prawcutPlane1 As Boolean = False
+        Dim isQuarterMid As Boolean = False
 
         Dim prestrutCreated As Boolean = False
         Dim poststrutCreated As Boolean = False
@@ -113,18 +113,18 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' get only the post brace. With 4 rows the midpoint is 2.5, so no row gets both.
         If m_RowCount + 1 < (m_NumberOfRows + 1) / 2 Then
 
-            prestrutCreated = CreateSingleZenreNiaBrace(-1, PreSettingOut, Pt1, Pt2, strutType, False, myBeam1, myBeam2, forEaves, IsTest)
+            prestrutCreated = CreateSingleZenreNiaBrace(-1, PreSettingOut, Pt1, Pt2, strutType, False, bottomRail, topRail, forEaves, IsTest)
         ElseIf m_RowCount + 1 > (m_NumberOfRows + 1) / 2 Then
 
-            poststrutCreated = CreateSingleZenreNiaBrace(1, PostSettingOut, Pt1, Pt2, strutType, False, myBeam1, myBeam2, forEaves, IsTest)
+            poststrutCreated = CreateSingleZenreNiaBrace(1, PostSettingOut, Pt1, Pt2, strutType, False, bottomRail, topRail, forEaves, IsTest)
 
 
         Else 'Row in the middle
             ' The middle-row flag is set only when there are more than two rows, so a single row
             ' gets both braces with the flag off.
-            If m_NumberOfRows > 2 Then prawcutPlane1 = True
-            prestrutCreated = CreateSingleZenreNiaBrace(-1, PreSettingOut, Pt1, Pt2, strutType, prawcutPlane1, myBeam1, myBeam2, forEaves, IsTest)
-            poststrutCreated = CreateSingleZenreNiaBrace(1, PostSettingOut, Pt1, Pt2, strutType, prawcutPlane1, myBeam1, myBeam2, forEaves, IsTest)
+            If m_NumberOfRows > 2 Then isQuarterMid = True
+            prestrutCreated = CreateSingleZenreNiaBrace(-1, PreSettingOut, Pt1, Pt2, strutType, isQuarterMid, bottomRail, topRail, forEaves, IsTest)
+            poststrutCreated = CreateSingleZenreNiaBrace(1, PostSettingOut, Pt1, Pt2, strutType, isQuarterMid, bottomRail, topRail, forEaves, IsTest)
 
         End If
 

@@ -29,7 +29,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
 
         Dim BottomClampPlate As StraightBeam = Nothing, TopClampPlate As StraightBeam = Nothing
         Dim res = True
-        Dim vectorZ As Vector3d = New Vector3dClass(),
+        Dim vector As Vector3d = New Vector3dClass(),
             CS As CS3d = New CS3dClass()
         CS.setFrom(SystemCS)
 
@@ -57,48 +57,48 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             End If
             BraceRole = m_DiagonalBraceHeaRole
         End If
-        vectorZ.setFrom(CS.XAxis)
-        vectorZ.Normalize()
-        vectorZ.Multiply(m_DiagonalBrace.HolesPitchX * multiFactor)
+        vector.setFrom(CS.XAxis)
+        vector.Normalize()
+        vector.Multiply(m_DiagonalBrace.HolesPitchX * multiFactor)
         point1.setFrom(BottomPoint)
-        point1.Add(vectorZ)
+        point1.Add(vector)
         ' Normalizing keeps the sign that multiFactor gave, so with a negative multiFactor the
         ' settingOut offset below also runs toward -X and both brace ends shift to the same side.
-        vectorZ.Normalize()
+        vector.Normalize()
 
         If IsQuarterMid Then
-            ' If a fixing value matches none of the three cleat types, vectorZ stays a unit vector
+            ' If a fixing value matches none of the three cleat types, vector stays a unit vector
             ' and point2 moves by only one unit.
-            vectorZ.Multiply(settingOut - m_DiagonalBrace.HolesPitchX)
+            vector.Multiply(settingOut - m_DiagonalBrace.HolesPitchX)
         Else
             If multiFactor < 0 Then
                 If SideDiagonalBraceTopFixingLeft = "RailCleatStandard" Then
-                    vectorZ.Multiply(settingOut - m_StrutData.HolesPitch_X / 2)
+                    vector.Multiply(settingOut - m_StrutData.HolesPitch_X / 2)
                 ElseIf SideDiagonalBraceTopFixingLeft = "RailCleatNonStandard" Then
-                    vectorZ.Multiply(settingOut - SideDiagonalBraceBoltPositionXLeft)
+                    vector.Multiply(settingOut - SideDiagonalBraceBoltPositionXLeft)
                 ElseIf SideDiagonalBraceTopFixingLeft = "RailCleatFirewall" Then
-                    vectorZ.Multiply(settingOut - 55)
+                    vector.Multiply(settingOut - 55)
                 End If
             Else
                 If SideDiagonalBraceTopFixingRight = "RailCleatStandard" Then
-                    vectorZ.Multiply(settingOut - m_StrutData.HolesPitch_X / 2)
+                    vector.Multiply(settingOut - m_StrutData.HolesPitch_X / 2)
                 ElseIf SideDiagonalBraceTopFixingRight = "RailCleatNonStandard" Then
-                    vectorZ.Multiply(settingOut - SideDiagonalBraceBoltPositionXRight)
+                    vector.Multiply(settingOut - SideDiagonalBraceBoltPositionXRight)
                 ElseIf SideDiagonalBraceTopFixingRight = "RailCleatFirewall" Then
-                    vectorZ.Multiply(settingOut - 55)
+                    vector.Multiply(settingOut - 55)
                 End If
             End If
         End If
 
         point2.setFrom(TopPoint)
-        point2.Add(vectorZ)
+        point2.Add(vector)
         Dim dAngleOfDiagonalBrace As Double = 0
         Dim strDiagonalBraceClassName = m_DiagonalBrace.ClassName
         Dim strDiagonalBraceSectionName = m_DiagonalBrace.SectionName
         ' Eaves braces skip the angle check and always keep res True.
         If Not forEaves Then
-            vectorZ = point2.Subtract(point1)
-            dAngleOfDiagonalBrace = vectorZ.GetAngle(SystemCS.XAxis)
+            vector = point2.Subtract(point1)
+            dAngleOfDiagonalBrace = vector.GetAngle(SystemCS.XAxis)
             dAngleOfDiagonalBrace = dAngleOfDiagonalBrace * 180 / Math.PI
             ' Folds the angle from global X into 0..90, so left- and right-leaning braces are
             ' checked alike, e.g. 130 becomes 50.
@@ -125,54 +125,54 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim BoltRole = ConstructRole("Bolt#99", eClassType.eBolt, False)
         RoofAntiSagBase1.EnableBoltAttributes(BoltRole)
 
-        Dim P1 As Point3d = New Point3d
-        Dim P2 As Point3d = New Point3d
+        Dim plateStart As Point3d = New Point3d
+        Dim plateEnd As Point3d = New Point3d
         ' A bottom clamp plate is added only at the first rail of a C-section, when the flush-web
         ' setting covers the bottom and CheckRailFlange returns False.
         If m_RailCount = 0 AndAlso IsCSection Then
             If SideRailFlushWeb = "Both" OrElse SideRailFlushWeb = "Bottom" Then
                 If CheckRailFlange(CS, bottomRail, TopPoint, RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2),
                                        3) = False Then
-                    vectorZ.setFrom(CS.YAxis)
-                    vectorZ.Normalize()
+                    vector.setFrom(CS.YAxis)
+                    vector.Normalize()
                     ' This moves the brace start itself, not only the plate, because the brace,
                     ' the shortening planes and the bottom bolts are all built from point1
                     ' afterwards.
-                    vectorZ.Multiply(10)
-                    point1.Add(vectorZ)
+                    vector.Multiply(10)
+                    point1.Add(vector)
 
-                    P1.setFrom(point1)
-                    P2.setFrom(point1)
+                    plateStart.setFrom(point1)
+                    plateEnd.setFrom(point1)
 
-                    vectorZ.setFrom(SystemCS.ZAxis)
-                    vectorZ.Normalize()
+                    vector.setFrom(SystemCS.ZAxis)
+                    vector.Normalize()
                     If strutType = "SW" Then
                         ' SW plate: its centre is raised by Height - GaugeLine1 - GaugeLine2/2 -
                         ' 75 and it spans ±50, so it is 100 long. Otherwise it spans ±(GaugeLine2
                         ' + 50)/2, e.g. GaugeLine2 = 60 gives a 110 long plate.
-                        vectorZ.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75)
-                        P1.Add(vectorZ)
-                        P2.setFrom(P1)
+                        vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75)
+                        plateStart.Add(vector)
+                        plateEnd.setFrom(plateStart)
 
-                        vectorZ.setFrom(SystemCS.ZAxis)
-                        vectorZ.Normalize()
-                        vectorZ.Multiply(50)
+                        vector.setFrom(SystemCS.ZAxis)
+                        vector.Normalize()
+                        vector.Multiply(50)
                     Else
-                        vectorZ.Multiply((RailData.GaugeLine2 + 50) / 2)
+                        vector.Multiply((RailData.GaugeLine2 + 50) / 2)
                     End If
-                    P1.Add(vectorZ)
+                    plateStart.Add(vector)
 
-                    ' Reversing the vector makes P2 the mirror of P1 about the plate centre.
-                    vectorZ.Multiply(-1)
-                    P2.Add(vectorZ)
+                    ' Reversing the vector makes plateEnd the mirror of plateStart about the plate centre.
+                    vector.Multiply(-1)
+                    plateEnd.Add(vector)
 
-                    vectorZ.setFrom(CS.YAxis)
-                    vectorZ.Normalize()
+                    vector.setFrom(CS.YAxis)
+                    vector.Normalize()
                     ' Steps the plate back 5 of the 10 the brace end was moved along Y. The top
                     ' plate uses the opposite signs.
-                    vectorZ.Multiply(-5)
-                    P1.Add(vectorZ)
-                    P2.Add(vectorZ)
+                    vector.Multiply(-5)
+                    plateStart.Add(vector)
+                    plateEnd.Add(vector)
 
                     CSForBolt.setFrom(CS)
                     CSForBolt.RotateCSAroundY(90 * Math.PI / 180)
@@ -181,7 +181,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     RoofAntiSagBase1.EnableBeamAttributes(m_CounterFormPlateRole)
                     BottomClampPlate = ThisJoint.CreateStraightBeam(m_DBStrutData.RidgeCleatClassName, m_DBStrutData.RidgeCleatSectionName,
                                                                   m_CounterFormPlateRole,
-                                                                  P1, P2, CSForBolt)
+                                                                  plateStart, plateEnd, CSForBolt)
                     BottomClampPlate.Material = ClampPlateMaterial
                     BottomClampPlate.Coating = ClampPlateCoating
                     BottomClampPlate.Denotation = ClampPlateName
@@ -205,36 +205,36 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 Else
                     If CheckRailFlange(CS, topRail, BottomPoint, RailData.Height - (RailData.GaugeLine1 + RailData.GaugeLine2 / 2),
                                        3) = False Then
-                        vectorZ.setFrom(CS.YAxis)
-                        vectorZ.Normalize()
-                        vectorZ.Multiply(-10)
-                        point2.Add(vectorZ)
+                        vector.setFrom(CS.YAxis)
+                        vector.Normalize()
+                        vector.Multiply(-10)
+                        point2.Add(vector)
 
-                        P1.setFrom(point2)
-                        P2.setFrom(point2)
-                        vectorZ.setFrom(SystemCS.ZAxis)
-                        vectorZ.Normalize()
+                        plateStart.setFrom(point2)
+                        plateEnd.setFrom(point2)
+                        vector.setFrom(SystemCS.ZAxis)
+                        vector.Normalize()
                         If strutType = "SW" Then
-                            vectorZ.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75)
-                            P1.Add(vectorZ)
-                            P2.setFrom(P1)
+                            vector.Multiply(RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75)
+                            plateStart.Add(vector)
+                            plateEnd.setFrom(plateStart)
 
-                            vectorZ.setFrom(SystemCS.ZAxis)
-                            vectorZ.Normalize()
-                            vectorZ.Multiply(50)
+                            vector.setFrom(SystemCS.ZAxis)
+                            vector.Normalize()
+                            vector.Multiply(50)
                         Else
-                            vectorZ.Multiply((RailData.GaugeLine2 + 50) / 2)
+                            vector.Multiply((RailData.GaugeLine2 + 50) / 2)
                         End If
-                        P1.Add(vectorZ)
+                        plateStart.Add(vector)
 
-                        vectorZ.Multiply(-1)
-                        P2.Add(vectorZ)
+                        vector.Multiply(-1)
+                        plateEnd.Add(vector)
 
-                        vectorZ.setFrom(CS.YAxis)
-                        vectorZ.Normalize()
-                        vectorZ.Multiply(5)
-                        P1.Add(vectorZ)
-                        P2.Add(vectorZ)
+                        vector.setFrom(CS.YAxis)
+                        vector.Normalize()
+                        vector.Multiply(5)
+                        plateStart.Add(vector)
+                        plateEnd.Add(vector)
 
                         CSForBolt.setFrom(CS)
                         CSForBolt.RotateCSAroundY(90 * Math.PI / 180)
@@ -244,7 +244,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                         RoofAntiSagBase1.EnableBeamAttributes(m_CounterFormPlateRole)
                         TopClampPlate = ThisJoint.CreateStraightBeam(m_DBStrutData.RidgeCleatClassName, m_DBStrutData.RidgeCleatSectionName,
                                                                       m_CounterFormPlateRole,
-                                                                      P1, P2, CSForBolt)
+                                                                      plateStart, plateEnd, CSForBolt)
                         TopClampPlate.Material = ClampPlateMaterial
                         TopClampPlate.Coating = ClampPlateCoating
                         TopClampPlate.Denotation = ClampPlateName
@@ -289,26 +289,26 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ResultObjects.Add(brace)
 
         'first brace shortening
-        vectorZ.setFrom(point2.Subtract(point1))
-        vectorZ.Normalize()
+        vector.setFrom(point2.Subtract(point1))
+        vector.Normalize()
         ' The start cut plane lies ShortenAtStart in from point1 and faces toward point2.
-        vectorZ.Multiply(m_DiagonalBrace.ShortenAtStart)
+        vector.Multiply(m_DiagonalBrace.ShortenAtStart)
         Dim point As Point3d = New Point3dClass()
         point.setFrom(point1)
-        point.Add(vectorZ)
+        point.Add(vector)
 
         Dim plane As plane = New planeClass()
-        plane.CreateFromPointAndNormal(point, vectorZ)
+        plane.CreateFromPointAndNormal(point, vector)
         Dim shortening1 = brace.addBeamShortening(eBeamEnd.eBeamEnd1, plane)
         ResultObjects.Add(shortening1)
 
         'second brace shortening
-        vectorZ.Normalize()
-        vectorZ.Multiply(-1 * m_DiagonalBrace.ShortenAtEnd)
+        vector.Normalize()
+        vector.Multiply(-1 * m_DiagonalBrace.ShortenAtEnd)
         point.setFrom(point2)
-        point.Add(vectorZ)
+        point.Add(vector)
 
-        plane.CreateFromPointAndNormal(point, vectorZ)
+        plane.CreateFromPointAndNormal(point, vector)
         Dim shortening2 = brace.addBeamShortening(eBeamEnd.eBeamEnd2, plane)
         ResultObjects.Add(shortening2)
 
@@ -318,10 +318,10 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         ' bottom end only.
         If IsQuarterMid Then
             point.setFrom(point2)
-            vectorZ.setFrom(CS.ZAxis)
-            vectorZ.Normalize()
-            vectorZ.Multiply(-1 * m_DiagonalBrace.OffsetZ)
-            point.Add(vectorZ)
+            vector.setFrom(CS.ZAxis)
+            vector.Normalize()
+            vector.Multiply(-1 * m_DiagonalBrace.OffsetZ)
+            point.Add(vector)
             CSForBolt.setFrom(CS)
             CSForBolt.Origin = point
             ' The rotation is -90 at the top end and +90 at the bottom end, so the two bolt
@@ -329,16 +329,16 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             CSForBolt.RotateCSAroundX(-90 * Math.PI / 180)
             If bAddForTopRail Then
                 If strutType = "SW" Then
-                    vectorZ.Create(0, -m_DiagonalBrace.OffsetZ, 0)
-                    CSForBolt.TranslateCS(vectorZ)
+                    vector.Create(0, -m_DiagonalBrace.OffsetZ, 0)
+                    CSForBolt.TranslateCS(vector)
                     ' This undoes the plate lift from the SW branch above, so the bolt group lines
                     ' up with the top clamp plate.
-                    vectorZ.Create(0, -RailData.Height + RailData.GaugeLine1 + RailData.GaugeLine2 / 2 + 75, 0)
-                    CSForBolt.TranslateCS(vectorZ)
+                    vector.Create(0, -RailData.Height + RailData.GaugeLine1 + RailData.GaugeLine2 / 2 + 75, 0)
+                    CSForBolt.TranslateCS(vector)
                     Bolt = ThisJoint.CreateBoltInfinitMid(BoltRole, BoltsGrade, "CSK", 0, 50, 1, 2, m_DiagonalBrace.BoltsDiameter, CSForBolt)
                 Else
-                    vectorZ.Create(0, RailData.GaugeLine2 / -2, 0)
-                    CSForBolt.TranslateCS(vectorZ)
+                    vector.Create(0, RailData.GaugeLine2 / -2, 0)
+                    CSForBolt.TranslateCS(vector)
                     Bolt = ThisJoint.CreateBoltInfinitMid(BoltRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, CSForBolt)
                 End If
 
@@ -402,25 +402,25 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         End If
 
         point.setFrom(point1)
-        vectorZ.setFrom(CS.ZAxis)
-        vectorZ.Normalize()
-        vectorZ.Multiply(-1 * m_DiagonalBrace.OffsetZ)
-        point.Add(vectorZ)
+        vector.setFrom(CS.ZAxis)
+        vector.Normalize()
+        vector.Multiply(-1 * m_DiagonalBrace.OffsetZ)
+        point.Add(vector)
         CSForBolt.setFrom(CS)
         CSForBolt.Origin = point
         CSForBolt.RotateCSAroundX(90 * Math.PI / 180)
         If bAddForBottomRail Then
             If strutType = "SW" Then
-                vectorZ.Create(0, m_DiagonalBrace.OffsetZ, 0)
-                CSForBolt.TranslateCS(vectorZ)
+                vector.Create(0, m_DiagonalBrace.OffsetZ, 0)
+                CSForBolt.TranslateCS(vector)
                 ' This mirrors the top-end offsets with opposite signs to line up with the bottom
                 ' clamp plate.
-                vectorZ.Create(0, RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75, 0)
-                CSForBolt.TranslateCS(vectorZ)
+                vector.Create(0, RailData.Height - RailData.GaugeLine1 - RailData.GaugeLine2 / 2 - 75, 0)
+                CSForBolt.TranslateCS(vector)
                 Bolt2 = ThisJoint.CreateBoltInfinitMid(BoltRole, BoltsGrade, "CSK", 0, 50, 1, 2, m_DiagonalBrace.BoltsDiameter, CSForBolt)
             Else
-                vectorZ.Create(0, RailData.GaugeLine2 / 2, 0)
-                CSForBolt.TranslateCS(vectorZ)
+                vector.Create(0, RailData.GaugeLine2 / 2, 0)
+                CSForBolt.TranslateCS(vector)
                 Bolt2 = ThisJoint.CreateBoltInfinitMid(BoltRole, BoltsGrade, "CSK", 0, RailData.GaugeLine2, 1, 2, m_DiagonalBrace.BoltsDiameter, CSForBolt)
             End If
             Bolt2.AssemblyLocation = eAssembleLocation.eLocationInside

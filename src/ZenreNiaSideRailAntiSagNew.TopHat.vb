@@ -55,13 +55,13 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         TmpVector.Normalize()
         TmpVector.Multiply(-TopHatLowerProjection)
         TopRefPoint.Add(TmpVector)
-        Dim TmpPoint1 As New Point3d, TopHatGapsPoint As New Point3d
+        Dim TopHatStartPoint As New Point3d, TopHatGapsPoint As New Point3d
         TopHatGapsPoint.setFrom(TopRefPoint)
-        Dim TmpObjectsArray As AstObjectsArr = ThisJoint.CreateObjectsArray()
+        Dim TopHatBeams As AstObjectsArr = ThisJoint.CreateObjectsArray()
         Dim TmpCS As New CS3d
         'Create Top Hat rows at specific locations
         For L As Integer = m_TopHatLengths.GetLowerBound(0) To m_TopHatLengths.GetUpperBound(0)
-            TmpPoint1.setFrom(TopHatGapsPoint)
+            TopHatStartPoint.setFrom(TopHatGapsPoint)
             TmpVector.setFrom(ThisCS.YAxis)
             TmpVector.Normalize()
             TmpVector.Multiply(m_TopHatLengths(L))
@@ -76,33 +76,33 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
             m_TopHatSleeveRole = ConstructionHelpers.ConstructRole(TopHatSleeveRoleName + "#13" & m_RowCount & L, eClassType.CLASS_BEAM, False)
             RoofAntiSagBase1.EnableBeamAttributes(m_TopHatSleeveRole)
             'Create Top Hat (member)
-            Dim TmpStraightBeam As StraightBeam = ThisJoint.CreateStraightBeam(tophatData.ClassName, tophatData.SectionName, m_TopHatRole, TmpPoint1, TopHatGapsPoint, TmpCS)
-            TmpStraightBeam.SetBeamRefAxis(eProfRefAxis.eLeft)
-            TmpStraightBeam.Material = TopHatMaterial
-            TmpStraightBeam.Coating = TopHatCoating
-            TmpStraightBeam.Denotation = TopHatName
-            TmpStraightBeam.Note = TopHatOthers
+            Dim TopHatBeam As StraightBeam = ThisJoint.CreateStraightBeam(tophatData.ClassName, tophatData.SectionName, m_TopHatRole, TopHatStartPoint, TopHatGapsPoint, TmpCS)
+            TopHatBeam.SetBeamRefAxis(eProfRefAxis.eLeft)
+            TopHatBeam.Material = TopHatMaterial
+            TopHatBeam.Coating = TopHatCoating
+            TopHatBeam.Denotation = TopHatName
+            TopHatBeam.Note = TopHatOthers
             If TopHatCommodity <> "" Then
-                TmpStraightBeam.ItemNumber = TopHatCommodity
+                TopHatBeam.ItemNumber = TopHatCommodity
             End If
-            TmpStraightBeam.IsMainPart = True
-            TmpStraightBeam.MainPartPrefix = TopHatPrefix
-            TmpStraightBeam.Assembly = LotOrPhase
-            ResultObjects.Add(TmpStraightBeam) 'Preserve results
+            TopHatBeam.IsMainPart = True
+            TopHatBeam.MainPartPrefix = TopHatPrefix
+            TopHatBeam.Assembly = LotOrPhase
+            ResultObjects.Add(TopHatBeam) 'Preserve results
             'Collect "real top hats" in reference array for deleting
-            TmpObjectsArray.Add(TmpStraightBeam)
+            TopHatBeams.Add(TopHatBeam)
             ' A sleeve joins each segment to the one before it. Item L - 1 is the previous segment
             ' because both arrays start at 0.
             If L > m_TopHatLengths.GetLowerBound(0) Then
-                CreateZenreNiaTopHatSleeve(TmpObjectsArray.Item(L - 1), TmpStraightBeam, tophatData)
+                CreateZenreNiaTopHatSleeve(TopHatBeams.Item(L - 1), TopHatBeam, tophatData)
             End If
         Next
         'Recalculate relative top hat distances
-        Dim TmpValue(0 To m_TopHatLengths.GetUpperBound(0)) As Double
+        Dim TopHatEnds(0 To m_TopHatLengths.GetUpperBound(0)) As Double
         Dim J As Integer = 0
         For K As Integer = m_TopHatLengths.GetLowerBound(0) To m_TopHatLengths.GetUpperBound(0)
             For J = 0 To K
-                TmpValue(K) += m_TopHatLengths(J)
+                TopHatEnds(K) += m_TopHatLengths(J)
             Next
         Next
         TmpVector.setFrom(SystemCS.YAxis)
@@ -144,7 +144,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 'Create a parallel in the web of the side rail (first beam)
                 TmpCS.Origin = BtmRefPoint
                 ConnectObjectsArray.Add(SideRails(I))
-                ConnectObjectsArray.Add(TmpObjectsArray.Item(0)) 'First "real top hat" has the lowest location
+                ConnectObjectsArray.Add(TopHatBeams.Item(0)) 'First "real top hat" has the lowest location
             ElseIf I = NumberOfRails AndAlso Me.IsEavesBeam AndAlso Me.EavesHangerStrut Then
                 'Add the address and the top hat upper projection
                 TmpVector.Normalize()
@@ -155,7 +155,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                 ConnectObjectsArray = ThisJoint.CreateObjectsArray()
                 'First beam of the array is the eaves beam
                 ConnectObjectsArray.Add(Me.EavesBeam)
-                ConnectObjectsArray.Add(TmpObjectsArray.Item(TmpObjectsArray.Count - 1)) 'Last "real top hat" has the highest location
+                ConnectObjectsArray.Add(TopHatBeams.Item(TopHatBeams.Count - 1)) 'Last "real top hat" has the highest location
             Else
                 'Side rail
                 If I = NumberOfRails - 1 Then
@@ -181,7 +181,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
                     TmpCS.Origin = BtmRefPoint
                     ConnectObjectsArray.Add(SideRails(I))
                     'Find and add the top hat in array respectivelly
-                    ConnectObjectsArray.Add(TmpObjectsArray.Item(TmpObjectsArray.Count - 1)) 'Last "real top hat" has the highest location
+                    ConnectObjectsArray.Add(TopHatBeams.Item(TopHatBeams.Count - 1)) 'Last "real top hat" has the highest location
                 Else
 AddTopHatJoints:
                     'Add the address 
@@ -192,12 +192,12 @@ AddTopHatJoints:
                     TmpCS.Origin = BtmRefPoint
                     ConnectObjectsArray.Add(SideRails(I))
                     'Find and add the top hat in array respectivelly
-                    For J = 0 To TmpValue.GetUpperBound(0)
+                    For J = 0 To TopHatEnds.GetUpperBound(0)
                         ' This takes the first segment whose cumulative end lies beyond this rail.
                         ' Since segments end 210 short of rails, each central rail falls inside
                         ' one.
-                        If m_RelativeRailDistances(I - 1) < TmpValue(J) Then
-                            ConnectObjectsArray.Add(TmpObjectsArray.Item(J))
+                        If m_RelativeRailDistances(I - 1) < TopHatEnds(J) Then
+                            ConnectObjectsArray.Add(TopHatBeams.Item(J))
                             Exit For
                         End If
                     Next
@@ -254,10 +254,10 @@ AddTopHatJoints:
         'Beam of study
         Dim StraightBeam As StraightBeam
         Dim FlangeDistance As Double
-        Dim TmpPoint1 As New Point3d
-        TmpPoint1.setFrom(RefPoint)
+        Dim LocalOriginPoint As New Point3d
+        LocalOriginPoint.setFrom(RefPoint)
         ' Distances are local y differences, measured only along the system Y axis.
-        TmpPoint1.TransformBy(SystemCS.Matrix3d.Inverse)
+        LocalOriginPoint.TransformBy(SystemCS.Matrix3d.Inverse)
         Dim I As Integer
         For I = 1 To NumberOfRails - 1
             StraightBeam = SideRails(I)
@@ -273,7 +273,7 @@ AddTopHatJoints:
             ' The array grows by one per rail. SideRails(0) is the origin, so entry 0 belongs to
             ' rail 1.
             ReDim Preserve m_RelativeRailDistances(0 To I - 1)
-            m_RelativeRailDistances(I - 1) = RefPoint1.y - TmpPoint1.y
+            m_RelativeRailDistances(I - 1) = RefPoint1.y - LocalOriginPoint.y
         Next
         If Me.IsEavesBeam AndAlso Me.EavesHangerStrut Then
             StraightBeam = EavesBeam
@@ -283,7 +283,7 @@ AddTopHatJoints:
             Else
                 RefPoint1.TransformBy(SystemCS.Matrix3d.Inverse)
                 ReDim Preserve m_RelativeRailDistances(0 To I - 1)
-                m_RelativeRailDistances(I - 1) = RefPoint1.y - TmpPoint1.y
+                m_RelativeRailDistances(I - 1) = RefPoint1.y - LocalOriginPoint.y
 
             End If
             ' The last entry becomes the whole run: the eaves beam hit plus its height and the

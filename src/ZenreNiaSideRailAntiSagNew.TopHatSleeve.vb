@@ -47,21 +47,21 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         sleevePointEnd.Add(tempVector)
 
         createCS.setFrom(sleevecs)
-        Dim toptHatSleeve As StraightBeam = ThisJoint.CreateStraightBeam(tophatData.Cleat.ClassName, tophatData.Cleat.SectionName, m_TopHatSleeveRole, sleevePointStart, sleevePointEnd, createCS)
-        toptHatSleeve.SetBeamRefAxis(eProfRefAxis.eMiddleLeft)
-        toptHatSleeve.Material = TopHatSleeveMaterial
-        toptHatSleeve.Coating = TopHatSleeveCoating
-        toptHatSleeve.Denotation = TopHatSleeveName
-        toptHatSleeve.Note = TopHatSleeveOthers
+        Dim topHatSleeve As StraightBeam = ThisJoint.CreateStraightBeam(tophatData.Cleat.ClassName, tophatData.Cleat.SectionName, m_TopHatSleeveRole, sleevePointStart, sleevePointEnd, createCS)
+        topHatSleeve.SetBeamRefAxis(eProfRefAxis.eMiddleLeft)
+        topHatSleeve.Material = TopHatSleeveMaterial
+        topHatSleeve.Coating = TopHatSleeveCoating
+        topHatSleeve.Denotation = TopHatSleeveName
+        topHatSleeve.Note = TopHatSleeveOthers
         ' An empty commodity leaves the item number unchanged.
         If TopHatSleeveCommodity <> "" Then
-            toptHatSleeve.ItemNumber = TopHatSleeveCommodity
+            topHatSleeve.ItemNumber = TopHatSleeveCommodity
         End If
-        toptHatSleeve.IsMainPart = True
-        toptHatSleeve.MainPartPrefix = TopHatSleevePrefix
-        toptHatSleeve.Assembly = LotOrPhase
+        topHatSleeve.IsMainPart = True
+        topHatSleeve.MainPartPrefix = TopHatSleevePrefix
+        topHatSleeve.Assembly = LotOrPhase
 
-        ResultObjects.Add(toptHatSleeve)
+        ResultObjects.Add(topHatSleeve)
 
         ' ' Cortamos las tophats con la sleeve
         Dim cutPlane As New Plane
@@ -98,7 +98,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt1.SetHoleTolerance(2, True)
         Dim boltList As AstObjectsArr = ThisJoint.CreateObjectsArray
         boltList.Add(tophat1)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt1.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt1)
 
@@ -112,7 +112,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt2.SetHoleTolerance(2, True)
         boltList = ThisJoint.CreateObjectsArray
         boltList.Add(tophat2)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt2.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt2)
 
@@ -127,16 +127,16 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         Dim tempAxis = New Axis
         tempAxis.Direction.setFrom(tempVector)
         tempAxis.Origin.setFrom(tempPoint)
-        Dim myPoint As New Point3d
+        Dim sleeveHitPoint As New Point3d
         ' If the probe axis misses the sleeve there is no bolt position, so the rule is cancelled.
-        If Not tempAxis.IntersectWithBeam(toptHatSleeve, myPoint, eBodyContext.eNormal, True, False) Then
+        If Not tempAxis.IntersectWithBeam(topHatSleeve, sleeveHitPoint, eBodyContext.eNormal, True, False) Then
             Throw New CancelRuleException
         End If
 
         ' The frame is reset to the system CS here. The second vertical pair below does not reset
         ' it.
         createCS.setFrom(SystemCS)
-        createCS.Origin = myPoint
+        createCS.Origin = sleeveHitPoint
 
         createCS.RotateCSAroundY(Math.PI / 2)
         createCS.RotateCSAroundY(-0.1739382042568159)
@@ -148,7 +148,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt1sleeve.SetHoleTolerance(2, True)
         boltList = ThisJoint.CreateObjectsArray
         boltList.Add(tophat1)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt1sleeve.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt1sleeve)
 
@@ -160,7 +160,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt2sleeve.SetHoleTolerance(2, True)
         boltList = ThisJoint.CreateObjectsArray
         boltList.Add(tophat2)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt2sleeve.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt2sleeve)
 
@@ -173,11 +173,11 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         tempAxis.Direction.setFrom(tempVector)
         tempAxis.Origin.setFrom(tempPoint)
 
-        If Not tempAxis.IntersectWithBeam(toptHatSleeve, myPoint, eBodyContext.eNormal, True, False) Then
+        If Not tempAxis.IntersectWithBeam(topHatSleeve, sleeveHitPoint, eBodyContext.eNormal, True, False) Then
             Throw New CancelRuleException
         End If
 
-        createCS.Origin = myPoint
+        createCS.Origin = sleeveHitPoint
         ' This rotation is added to the orientation left by the first vertical pair, so changing
         ' those rotations also changes this pair.
         createCS.RotateCSAroundY(-2.7937162450761615)
@@ -188,7 +188,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt1sleeveB.SetHoleTolerance(2, True)
         boltList = ThisJoint.CreateObjectsArray
         boltList.Add(tophat1)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt1sleeveB.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt1sleeveB)
 
@@ -200,7 +200,7 @@ Partial Public Class ZenreNiaSideRailAntiSagNew
         bolt2sleeveB.SetHoleTolerance(2, True)
         boltList = ThisJoint.CreateObjectsArray
         boltList.Add(tophat2)
-        boltList.Add(toptHatSleeve)
+        boltList.Add(topHatSleeve)
         bolt2sleeveB.Connect(boltList, eAssembleLocation.eAssembleTop)
         ResultObjects.Add(bolt2sleeveB)
 

@@ -15,29 +15,29 @@ Partial Public Class ZenreNiaRoofAntiSag
         Try
             MyBase.CreateObjects()
 
-            Dim EavesBeamDepth As Double
-            Dim StrutCount As Integer
+            Dim SlopeLength As Double
+            Dim BraceLevelCount As Integer
             Dim i As Integer
             Dim diagonalBraceLevel As String = ""
             Dim maxSpace As Double = 0
 
             Dim StartCentre As New Point3d
             Dim EndCentre As New Point3d
-            Dim StartX As Double
+            Dim StartDepth As Double
             If IsEavesBeam Then
                 StartCentre = GeometryHelpers.CrossSectionCentre(EavesBeam, eBeamEnd.eEnd)
-                StartX = CType(EavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                StartDepth = CType(EavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             Else
                 StartCentre = GeometryHelpers.CrossSectionCentre(Purlins(0), eBeamEnd.eEnd)
-                StartX = Purlins(0).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                StartDepth = Purlins(0).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             End If
-            Dim EndX As Double
+            Dim EndDepth As Double
             If IsRidgeEavesBeam Then
                 EndCentre = GeometryHelpers.CrossSectionCentre(RidgeEavesBeam, eBeamEnd.eEnd)
-                EndX = CType(RidgeEavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                EndDepth = CType(RidgeEavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             Else
                 EndCentre = GeometryHelpers.CrossSectionCentre(Purlins(NumberOfPurlins - 1), eBeamEnd.eEnd)
-                EndX = Purlins(NumberOfPurlins - 1).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                EndDepth = Purlins(NumberOfPurlins - 1).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             End If
 
             ' Both centres are moved into the rule's system CS so that their y difference is
@@ -48,7 +48,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ' Outer-face to outer-face length up the slope: the centre gap along the system y plus
             ' half the profile depth at each end. Example: centres at y 0 and 20000 with 200 deep
             ' sections give 20200.
-            EavesBeamDepth = EndCentre.y - StartCentre.y + StartX / 2 + EndX / 2
+            SlopeLength = EndCentre.y - StartCentre.y + StartDepth / 2 + EndDepth / 2
 
             'calculate how many diagonal brace rules to place				
             If DiagonaBraceDesingRule Then
@@ -75,25 +75,25 @@ Partial Public Class ZenreNiaRoofAntiSag
 
                         End If
                 End Select
-                If EavesBeamDepth > maxSpace Then
+                If SlopeLength > maxSpace Then
                     Dim m As Double
-                    m = EavesBeamDepth / maxSpace
+                    m = SlopeLength / maxSpace
                     ' Assigning a Double to an Integer rounds to the nearest whole number.
                     ' Example: 40000 / 18000 = 2.22 gives 2 groups. This branch only runs when the
                     ' length exceeds maxSpace, so the count is at least 1 and the division below
                     ' cannot be by zero.
-                    StrutCount = EavesBeamDepth / maxSpace
-                    If m + 0.5 < StrutCount Then
-                        StrutCount -= 1
+                    BraceLevelCount = SlopeLength / maxSpace
+                    If m + 0.5 < BraceLevelCount Then
+                        BraceLevelCount -= 1
                     End If
                     Dim interval As Integer
-                    If StrutCount > 0 Then
+                    If BraceLevelCount > 0 Then
                         ' Integer assignment rounds half to even. Example: 10 purlins and 2 groups
                         ' give 9 / 2 = 4.5, which becomes 4, so the levels are 4 and 8.
-                        interval = (Purlins.Count - 1) / StrutCount
+                        interval = (Purlins.Count - 1) / BraceLevelCount
                     End If
                     Dim stringPurlinLevel As String = ""
-                    For i = 1 To StrutCount
+                    For i = 1 To BraceLevelCount
                         stringPurlinLevel += (interval * i).ToString + ","
                     Next
                     If stringPurlinLevel.EndsWith(",") Then
@@ -171,10 +171,10 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             ' The roof condition overrides the sag bar and cladding types for this run. Both are
             ' restored before SaveData, so the stored settings keep the user's choice.
-            Dim bsagSave As String
-            Dim bcladdingSave As String
-            bsagSave = SagbarType
-            bcladdingSave = CladdingType
+            Dim savedSagbarType As String
+            Dim savedCladdingType As String
+            savedSagbarType = SagbarType
+            savedCladdingType = CladdingType
             If RoofCondition <> "Standard" Then
                 SagbarType = "Threaded"
             End If
@@ -194,13 +194,13 @@ Partial Public Class ZenreNiaRoofAntiSag
             End If
 
 
-            Dim sideRail(3) As Double
+            Dim settingOuts(3) As Double
             Dim lowerDiff(3) As Double
             Dim diff(3) As Double
 
             Dim dblDistance As Double = 0
-            Dim cad As StraightBeam
-            Dim dblAdjsut As Double = 0
+            Dim cleat As StraightBeam
+            Dim dblAdjust As Double = 0
             Dim totalBraceCount As Integer = NumberOfUpperEbCleats
             ' Only the first three upper cleats are read. The spacing arrays have four slots,
             ' indices 0 to 3.
@@ -209,9 +209,9 @@ Partial Public Class ZenreNiaRoofAntiSag
             End If
 
             For i = 0 To totalBraceCount - 1
-                cad = UpperEavesBraceCleats.Item(i)
-                If IsNumeric((cad.Denotation)) Then
-                    dblAdjsut = Double.Parse(cad.Denotation)
+                cleat = UpperEavesBraceCleats.Item(i)
+                If IsNumeric((cleat.Denotation)) Then
+                    dblAdjust = Double.Parse(cleat.Denotation)
                 End If
 
 
@@ -219,42 +219,42 @@ Partial Public Class ZenreNiaRoofAntiSag
                 ' previous cleat. Example: cleats at 3000 and 6000 give 3000, 3000. A numeric
                 ' denotation is added as an offset. It is reset each pass, so a non-numeric
                 ' denotation counts as 0.
-                diff(i) = GetSideRailCleatDistToSysCS(UpperEavesBraceCleats.Item(i), RidgeEavesBeam) - dblDistance + dblAdjsut
+                diff(i) = GetSideRailCleatDistToSysCS(UpperEavesBraceCleats.Item(i), RidgeEavesBeam) - dblDistance + dblAdjust
                 dblDistance += diff(i)
-                sideRail(i) = diff(i)
+                settingOuts(i) = diff(i)
 
 
-                dblAdjsut = 0
+                dblAdjust = 0
             Next i
 
 
             dblDistance = 0
             totalBraceCount = NumberOfLowerEbCleats
-            dblAdjsut = 0
+            dblAdjust = 0
             If totalBraceCount > 3 Then
                 totalBraceCount = 3
             End If
 
             For i = 0 To totalBraceCount - 1
-                cad = LowerEavesBraceCleats.Item(i)
-                If IsNumeric((cad.Denotation)) Then
-                    dblAdjsut = Double.Parse(cad.Denotation)
+                cleat = LowerEavesBraceCleats.Item(i)
+                If IsNumeric((cleat.Denotation)) Then
+                    dblAdjust = Double.Parse(cleat.Denotation)
                 End If
 
 
                 ' Lower cleats subtract their denotation offset, where upper cleats add it. Their
-                ' spacings overwrite sideRail, so the lower side sets the rows when both sides
+                ' spacings overwrite settingOuts, so the lower side sets the rows when both sides
                 ' exist.
-                lowerDiff(i) = GetSideRailCleatDistToSysCS(LowerEavesBraceCleats.Item(i), EavesBeam) - dblDistance - dblAdjsut
+                lowerDiff(i) = GetSideRailCleatDistToSysCS(LowerEavesBraceCleats.Item(i), EavesBeam) - dblDistance - dblAdjust
                 dblDistance += lowerDiff(i)
-                sideRail(i) = lowerDiff(i)
+                settingOuts(i) = lowerDiff(i)
 
 
-                dblAdjsut = 0
+                dblAdjust = 0
             Next i
 
 
-            Dim m_sysCS As New CS3d
+            Dim cleatCS As New CS3d
             totalBraceCount = Math.Min(3, CInt(IIf(NumberOfLowerEbCleats > NumberOfUpperEbCleats, NumberOfLowerEbCleats, NumberOfUpperEbCleats)))
             ' All four slots are compared, and unused slots stay 0. So when both sides have
             ' cleats, they must have the same count and the same spacings to the nearest unit, or
@@ -272,29 +272,29 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             dblDistance = 0
             For i = 0 To totalBraceCount - 1
-                dblDistance = dblDistance + sideRail(i)
+                dblDistance = dblDistance + settingOuts(i)
 
-                Dim upperschifting As Double
-                Dim lowerschifting As Double
+                Dim lowerCleatX As Double
+                Dim upperCleatX As Double
 
 
                 ' for LowerEbCleat
                 If i < NumberOfLowerEbCleats Then
-                    m_sysCS = (CType(LowerEavesBraceCleats.Item(i), IStraightBeam).getSysCSMid)
-                    EndCentre.setFrom(m_sysCS.Origin)
+                    cleatCS = (CType(LowerEavesBraceCleats.Item(i), IStraightBeam).getSysCSMid)
+                    EndCentre.setFrom(cleatCS.Origin)
                     EndCentre.TransformBy(SystemCS.Matrix3d.Inverse())
-                    upperschifting = Math.Round(EndCentre.x, 0)
-                    dblAdjsut = 0
-                    cad = LowerEavesBraceCleats.Item(i)
-                    If IsNumeric((cad.Denotation)) Then
-                        dblAdjsut = Double.Parse(cad.Denotation)
+                    lowerCleatX = Math.Round(EndCentre.x, 0)
+                    dblAdjust = 0
+                    cleat = LowerEavesBraceCleats.Item(i)
+                    If IsNumeric((cleat.Denotation)) Then
+                        dblAdjust = Double.Parse(cleat.Denotation)
                     End If
 
 
-                    upperschifting -= dblAdjsut
+                    lowerCleatX -= dblAdjust
                     ' Each cleat's rounded x, corrected by its offset, must lie strictly below the
                     ' running total of spacings up to that cleat.
-                    If Not (upperschifting < dblDistance) Then 'Fix for TS-8424
+                    If Not (lowerCleatX < dblDistance) Then 'Fix for TS-8424
                         MsgBox(GeneralHelpers.DatabaseUtilities.GetGUIString(83588), MsgBoxStyle.Exclamation, ApplicationTitle)
                         Throw New CancelRuleException
                     End If
@@ -302,19 +302,19 @@ Partial Public Class ZenreNiaRoofAntiSag
 
                 If i < NumberOfUpperEbCleats Then
 
-                    m_sysCS = (CType(UpperEavesBraceCleats.Item(i), IStraightBeam).getSysCSMid)
-                    EndCentre.setFrom(m_sysCS.Origin)
+                    cleatCS = (CType(UpperEavesBraceCleats.Item(i), IStraightBeam).getSysCSMid)
+                    EndCentre.setFrom(cleatCS.Origin)
                     EndCentre.TransformBy(SystemCS.Matrix3d.Inverse())
-                    lowerschifting = Math.Round(EndCentre.x, 0)
-                    dblAdjsut = 0
-                    cad = UpperEavesBraceCleats.Item(i)
-                    If IsNumeric((cad.Denotation)) Then
-                        dblAdjsut = Double.Parse(cad.Denotation)
+                    upperCleatX = Math.Round(EndCentre.x, 0)
+                    dblAdjust = 0
+                    cleat = UpperEavesBraceCleats.Item(i)
+                    If IsNumeric((cleat.Denotation)) Then
+                        dblAdjust = Double.Parse(cleat.Denotation)
                     End If
 
 
-                    lowerschifting += dblAdjsut
-                    If Not (lowerschifting < dblDistance) Then 'fix for TS-8424
+                    upperCleatX += dblAdjust
+                    If Not (upperCleatX < dblDistance) Then 'fix for TS-8424
                         MsgBox(GeneralHelpers.DatabaseUtilities.GetGUIString(83589), MsgBoxStyle.Exclamation, ApplicationTitle)
                         Throw New CancelRuleException
                     End If
@@ -324,7 +324,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 If i < NumberOfLowerEbCleats AndAlso i < NumberOfUpperEbCleats Then
                     ' Where both sides have a cleat at this index, their corrected positions must
                     ' match exactly.
-                    If upperschifting <> lowerschifting Then
+                    If lowerCleatX <> upperCleatX Then
                         MsgBox(GeneralHelpers.DatabaseUtilities.GetGUIString(83586), MsgBoxStyle.Exclamation, ApplicationTitle)
                         Throw New CancelRuleException
                     End If
@@ -333,10 +333,10 @@ Partial Public Class ZenreNiaRoofAntiSag
             Next i
 
             'set the setting out
-            If sideRail(0) > 0 Then SettingOut1 = sideRail(0)
-            If sideRail(1) > 0 Then SettingOut2 = sideRail(1)
-            If sideRail(2) > 0 Then SettingOut3 = sideRail(2)
-            If sideRail(3) > 0 Then SettingOut4 = sideRail(3)
+            If settingOuts(0) > 0 Then SettingOut1 = settingOuts(0)
+            If settingOuts(1) > 0 Then SettingOut2 = settingOuts(1)
+            If settingOuts(2) > 0 Then SettingOut3 = settingOuts(2)
+            If settingOuts(3) > 0 Then SettingOut4 = settingOuts(3)
 
             Select Case RoofSystemType
                 Case "Standard"
@@ -371,18 +371,18 @@ Partial Public Class ZenreNiaRoofAntiSag
             SettingOut4 = 0
 
 
-            sideRail(0) = SettingOut1
-            sideRail(1) = SettingOut2
-            sideRail(2) = SettingOut3
-            sideRail(3) = SettingOut4
+            settingOuts(0) = SettingOut1
+            settingOuts(1) = SettingOut2
+            settingOuts(2) = SettingOut3
+            settingOuts(3) = SettingOut4
 
             Dim index As Integer = -1
             Dim i1 As Integer = 0
             ' Positive setting-outs are packed to the front of m_SettingOut. index ends as their
             ' count minus one. Example: 3000,3000,0,0 gives index 1.
             For i = 0 To 3
-                If sideRail(i) > 0 Then
-                    m_SettingOut(i1) = sideRail(i)
+                If settingOuts(i) > 0 Then
+                    m_SettingOut(i1) = settingOuts(i)
                     i1 += 1
                     index += 1
                 End If
@@ -390,11 +390,11 @@ Partial Public Class ZenreNiaRoofAntiSag
             m_NumberOfRows = index
 
             'Get Current Sagbar Data
-            Dim i_arg As New Object
+            Dim roofConditionKey As New Object
             Dim iCladdingType As New Object
             Dim iSagbarType As New Object
 
-            i_arg = "Roof_" + RoofCondition
+            roofConditionKey = "Roof_" + RoofCondition
             iCladdingType = CladdingType
             If SagbarType = "Springfix" Then
                 iSagbarType = 1
@@ -410,7 +410,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ' type and the sag bar code. The code is 1 for Springfix and 2 for anything else.
             StrutTable.SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
             StrutTable.AddSearchCriteria(1, PurlinData.StandardKEY)
-            StrutTable.AddSearchCriteria(2, i_arg)
+            StrutTable.AddSearchCriteria(2, roofConditionKey)
             StrutTable.AddSearchCriteria(3, iCladdingType)
             StrutTable.AddSearchCriteria(4, iSagbarType)
 
@@ -418,16 +418,16 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             Dim strCode As New String("")
             Dim strDBCode As New String("")
-            Dim diagCode As New String("")
+            Dim strAdjDBCode As New String("")
 
 
             ' Columns 5, 6 and 12 give the strut codes for a normal gap, a diagonal-brace gap and
             ' a gap next to it. Column 9 gives the strut mode, one of NS, RS or TS.
             strCode = (CType(StrutTable.GetAt(5), String))
             strDBCode = CType(StrutTable.GetAt(6), String)
-            diagCode = CType(StrutTable.GetAt(12), String)
-            Dim nonceiledStrutData As String
-            nonceiledStrutData = CType(StrutTable.GetAt(9), String)
+            strAdjDBCode = CType(StrutTable.GetAt(12), String)
+            Dim strutMode As String
+            strutMode = CType(StrutTable.GetAt(9), String)
             Dim diagStrutCode As String
             diagStrutCode = CType(StrutTable.GetAt(10), String)
             Dim extraStrutCode As String
@@ -440,7 +440,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             m_DBStrutData = New ColdRolledStrut
             RoofAntiSagBase1.GetStrutData(strDBCode, m_DBStrutData)
             m_AdjDbStrutData = New ColdRolledStrut
-            RoofAntiSagBase1.GetStrutData(diagCode, m_AdjDbStrutData)
+            RoofAntiSagBase1.GetStrutData(strAdjDBCode, m_AdjDbStrutData)
 
             StrutTable.SetCurrent("AstorRules.UK_SPT_CR_Accessories_DiagBrace")
 
@@ -551,7 +551,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                     sumSettingout = sumSettingout + m_SettingOut(m_RowCount)
                     If m_IsDiagonalBrace(m_PurlinCount, index) Then
                         'create diagonal brace strut
-                        CreateZenreNiaNonRestrainedStrut(sumSettingout, m_DBStrutData, nonceiledStrutData)
+                        CreateZenreNiaNonRestrainedStrut(sumSettingout, m_DBStrutData, strutMode)
                     Else
                         If CladdingType = "Restrained" Then
 
@@ -572,9 +572,9 @@ Partial Public Class ZenreNiaRoofAntiSag
                         End If
                         'Fix for TS-10982 End
 
-                        Select Case nonceiledStrutData
+                        Select Case strutMode
                             Case "NS"
-                                CreateZenreNiaNonRestrainedStrut(sumSettingout, m_StrutData, nonceiledStrutData)
+                                CreateZenreNiaNonRestrainedStrut(sumSettingout, m_StrutData, strutMode)
 
                             Case "RS"
                                 CreateZenreNiaRestrainedStrut(sumSettingout, SagbarType, m_StrutData)
@@ -589,21 +589,21 @@ Partial Public Class ZenreNiaRoofAntiSag
 
 
             sumSettingout = 0
-            Dim tempStr As String = EavesTieType
+            Dim eavesBraceKey As String = EavesTieType
             If IsEavesBeam Then
                 If EavesTieType = "Standard" Then
                     If RoofSlope > 15 Then
                         ' The eaves brace record key gets "_2" for slopes over 15 and "_1"
                         ' otherwise, but only for the Standard tie type. Example: "Standard_2".
-                        tempStr += "_2"
+                        eavesBraceKey += "_2"
                     Else
-                        tempStr += "_1"
+                        eavesBraceKey += "_1"
                     End If
 
                 End If
 
                 'Get the EavesBrace record from the eaves table based on eavestietype
-                GetEavesBraceData(m_EavesBrace, tempStr)
+                GetEavesBraceData(m_EavesBrace, eavesBraceKey)
                 For m_RowCount = 0 To index - 1
                     sumSettingout = sumSettingout + m_SettingOut(m_RowCount)
                     If EavesTieType = "DroppedEavesTie" Then
@@ -620,15 +620,15 @@ Partial Public Class ZenreNiaRoofAntiSag
             If IsRidgeEavesBeam Then
                 ' The ridge always uses the Standard record, suffixed by slope the same way as the
                 ' eaves.
-                tempStr = "Standard"
+                eavesBraceKey = "Standard"
 
 
                 If RoofSlope > 15 Then
-                    tempStr = tempStr + "_2"
+                    eavesBraceKey = eavesBraceKey + "_2"
                 Else
-                    tempStr = tempStr + "_1"
+                    eavesBraceKey = eavesBraceKey + "_1"
                 End If
-                GetEavesBraceData(m_RidgeEaves, tempStr)
+                GetEavesBraceData(m_RidgeEaves, eavesBraceKey)
                 For m_RowCount = 0 To index - 1
                     sumSettingout = sumSettingout + m_SettingOut(m_RowCount)
                     ' A hot-rolled ridge gets high-eaves parts instead of an eaves brace.
@@ -649,8 +649,8 @@ Partial Public Class ZenreNiaRoofAntiSag
             Next
             DiagonalBracePurlinLevels = strDiagonalBracePurlinLevels
 
-            SagbarType = bsagSave
-            CladdingType = bcladdingSave
+            SagbarType = savedSagbarType
+            CladdingType = savedCladdingType
             ThisJoint.CreatedObjects = ResultObjects
             ThisJoint.SaveData(Me)
             Dialogs.UpdateDisplays()

@@ -33,7 +33,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         Dim ThisBrace As StraightBeam
         Dim Cleats As AstObjectsArr
         Dim Bolts As Bolt
-        Dim BraceReversed As Boolean
+        Dim HasAdjBrace As Boolean
         Dim IsSDTie As Boolean
         Dim iCleat As StraightBeam
         Dim TieEndCleat As StraightBeam
@@ -63,7 +63,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ThisBrace = Me.RidgeEavesBeam
             If NumberOfUpperEbCleats > 0 Then AdjBrace = UpperEavesBraceCleats(m_RowCount)
         End If
-        BraceReversed = False
+        HasAdjBrace = False
         IsSDTie = False
         BeamCS.setFrom(ThisBrace.getSysCSStart)
 
@@ -71,7 +71,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         ' skewed when its X axis is not parallel to this beam's X. A numeric Denotation is read as
         ' its thickness; otherwise AdjTieThk stays 0.
         If AdjBrace IsNot Nothing Then
-            BraceReversed = True
+            HasAdjBrace = True
             If AdjBrace.getSysCSStart.XAxis.IsParallelWith(BeamCS.XAxis) = False Then
                 IsSDTie = True
             End If
@@ -114,7 +114,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         Dim s1 As New Point3d
         Dim e1 As New Point3d
         Cleats = Me.ThisJoint.CreateObjectsArray
-        If BraceReversed Then
+        If HasAdjBrace Then
             ' For a skewed adjacent cleat iCleat stays Nothing. Later code reads iCleat only when
             ' IsSDTie is False.
             If Not IsSDTie Then iCleat = AdjBrace
@@ -290,16 +290,16 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             ' Countersunk holes for the flange pair: the beam gets a head of 2×d and depth 7, the
             ' cleat 2×d + 2 and depth 8. A 12 bolt gives 24/7 and 26/8.
-            Dim ClH As BoltHoleDefinition = Me.ThisJoint.CreateBoltHoleParameter()
-            ClH.HoleType = 6
-            ClH.HoleTolerance = 2    ' tolerance only from purlin side.
-            ClH.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2
-            ClH.HoleSunkDepth = 7
-            ClH.HoleAlpha_e = 90
-            Bolts.ChangeHole(ThisBrace, ClH)
-            ClH.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2 + 2
-            ClH.HoleSunkDepth = 8
-            Bolts.ChangeHole(iCleat, ClH)
+            Dim CountersunkHole As BoltHoleDefinition = Me.ThisJoint.CreateBoltHoleParameter()
+            CountersunkHole.HoleType = 6
+            CountersunkHole.HoleTolerance = 2    ' tolerance only from purlin side.
+            CountersunkHole.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2
+            CountersunkHole.HoleSunkDepth = 7
+            CountersunkHole.HoleAlpha_e = 90
+            Bolts.ChangeHole(ThisBrace, CountersunkHole)
+            CountersunkHole.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2 + 2
+            CountersunkHole.HoleSunkDepth = 8
+            Bolts.ChangeHole(iCleat, CountersunkHole)
 
         End If
 
@@ -355,18 +355,18 @@ Partial Public Class ZenreNiaRoofAntiSag
         iPoint.TransformBy(Me.SystemCS.Matrix3d)
         iAxis.Origin.setFrom(iPoint)
 
-        Dim InterP As Boolean = False
+        Dim Intersected As Boolean = False
         Dim bPoint As New Point3d
         If IsRidge Then
             ' Ridge ties meet the last purlin and eaves ties the first, so Purlins must not be
             ' empty.
-            InterP = iAxis.IntersectWithBeam(Me.Purlins.Item(Me.Purlins.Count - 1), bPoint, eBodyContext.eNear, True, False)
+            Intersected = iAxis.IntersectWithBeam(Me.Purlins.Item(Me.Purlins.Count - 1), bPoint, eBodyContext.eNear, True, False)
         Else
-            InterP = iAxis.IntersectWithBeam(Me.Purlins.Item(0), bPoint, eBodyContext.eNear, True, False)
+            Intersected = iAxis.IntersectWithBeam(Me.Purlins.Item(0), bPoint, eBodyContext.eNear, True, False)
         End If
 
         ' A miss cancels the rule without a message, unlike the missing web bolt above.
-        If Not InterP Then
+        If Not Intersected Then
             Throw New CancelRuleException()
         End If
 
@@ -647,15 +647,15 @@ Partial Public Class ZenreNiaRoofAntiSag
             Me.ResultObjects.Add(FBCleat)
 
             Dim ExistingPurlinBolt As AstObjectsArr = Me.ThisJoint.CreateObjectsArray
-            Dim PurlingIndex As Integer = 0
+            Dim PurlinIndex As Integer = 0
 
             If IsRidge Then
-                PurlingIndex = Me.Purlins.Count - 1
+                PurlinIndex = Me.Purlins.Count - 1
             End If
             ' If a fixing bolt already exists, its connected parts are handed to a new bolt at the
             ' hit point, and the bracket is added to that same set.
-            If m_StrutFixingBolts(m_RowCount, PurlingIndex) IsNot Nothing Then
-                ExistingPurlinBolt = m_StrutFixingBolts(m_RowCount, PurlingIndex).GetConnectedObjects()
+            If m_StrutFixingBolts(m_RowCount, PurlinIndex) IsNot Nothing Then
+                ExistingPurlinBolt = m_StrutFixingBolts(m_RowCount, PurlinIndex).GetConnectedObjects()
             Else
                 If IsRidge Then
                     ExistingPurlinBolt.Add(Me.Purlins.Item(Me.Purlins.Count - 1))
@@ -669,9 +669,9 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             CleatCS.Origin = bPoint
             ' Add Fixing Bold to Brace End and Existing Purlin Bolt
-            Dim rl As Role = ConstructRole(BoltRoleName & "#99", eClassType.classtype_FittingDetail, False)
-            EnableBoltAttributes(rl)
-            Dim iBolt As Bolt = Me.ThisJoint.CreateBoltInfinitMid(rl, BoltGrade, BoltType, 0, 0, 1, 1, m_StrutData.BoltDiameter, CleatCS)
+            Dim FixingBoltRole As Role = ConstructRole(BoltRoleName & "#99", eClassType.classtype_FittingDetail, False)
+            EnableBoltAttributes(FixingBoltRole)
+            Dim iBolt As Bolt = Me.ThisJoint.CreateBoltInfinitMid(FixingBoltRole, BoltGrade, BoltType, 0, 0, 1, 1, m_StrutData.BoltDiameter, CleatCS)
             iBolt.AssemblyLocation = eAssembleLocation.eUpstream
             iBolt.BoltSet = BoltAssembly
 
@@ -808,14 +808,14 @@ Partial Public Class ZenreNiaRoofAntiSag
         Else
             CleatCS.RotateCSAroundZ(PI / 12)
         End If
-        Dim HR As Role = Me.ThisJoint.CreateRole("Hole")
-        Dim H8 As Hole = TieEndCleat.CreateHolePattern(HR, eHoleType.eSLOT_HOLE, ePatternArranger.eCircularArranger, eBrace.BottomBoltsDiameter + 2, eBeamEnd.eEndStart, CleatCS)
-        H8.SetCircularArrangerInfo(eBrace.BottomHolesPitch, 1)
+        Dim SlotHoleRole As Role = Me.ThisJoint.CreateRole("Hole")
+        Dim SlotHole As Hole = TieEndCleat.CreateHolePattern(SlotHoleRole, eHoleType.eSLOT_HOLE, ePatternArranger.eCircularArranger, eBrace.BottomBoltsDiameter + 2, eBeamEnd.eEndStart, CleatCS)
+        SlotHole.SetCircularArrangerInfo(eBrace.BottomHolesPitch, 1)
         ' The slot length is a 30° arc (2π/12) on a radius of BottomHolesPitch, plus the hole
         ' width. Pitch 60 and bolt 12 give about 31.4 + 14 = 45.4.
-        H8.SetHoleSlotLength(eBrace.BottomHolesPitch * PI * 2 / 12 + eBrace.BottomBoltsDiameter + 2)
+        SlotHole.SetHoleSlotLength(eBrace.BottomHolesPitch * PI * 2 / 12 + eBrace.BottomBoltsDiameter + 2)
 
-        Me.ResultObjects.Add(H8)
+        Me.ResultObjects.Add(SlotHole)
 
         Dim AngleEaves As Weld
         AngleEaves = Me.ThisJoint.CreateWeld(m_WeldRole, eWeldType.eFillet_Weld, UpperWeldSize, TieEndPoint, Me.SystemCS)

@@ -52,19 +52,19 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
         GlobalCornerPoint1.Create(0, 999999999, PurlinData.GaugeLine1 + PurlinData.GaugeLine2 / 2)
         GlobalCornerPoint1.TransformBy(ThisCS.Matrix3d) ' Rotates to ThisCS
 
-        Dim TestObj As Axis
-        TestObj = New Axis
-        TestObj.Direction.setFrom(ThisCS.YAxis)
-        TestObj.Direction.Multiply(-1)
-        TestObj.Origin.setFrom(GlobalCornerPoint1)
+        Dim ProbeAxis As Axis
+        ProbeAxis = New Axis
+        ProbeAxis.Direction.setFrom(ThisCS.YAxis)
+        ProbeAxis.Direction.Multiply(-1)
+        ProbeAxis.Origin.setFrom(GlobalCornerPoint1)
 
         Dim ThisPoint1 As New Point3d
         ' Any missed intersection cancels the whole rule rather than placing parts at an undefined
         ' point.
-        If TestObj.IntersectWithBeam(Purlins(m_PurlinCount), ThisPoint1,, True) = False Then Throw New CancelRuleException
+        If ProbeAxis.IntersectWithBeam(Purlins(m_PurlinCount), ThisPoint1,, True) = False Then Throw New CancelRuleException
         GlobalCornerPoint1.setFrom(ThisPoint1)
 
-        If TestObj.IntersectWithBeam(Purlins(m_PurlinCount + 1), ThisPoint1,, True) = False Then Throw New CancelRuleException
+        If ProbeAxis.IntersectWithBeam(Purlins(m_PurlinCount + 1), ThisPoint1,, True) = False Then Throw New CancelRuleException
         GlobalCornerPoint2.setFrom(ThisPoint1)
 
         ' Create solution for the rigid beam from end cleat to end cleat
@@ -144,11 +144,11 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
         ' Reversing the ray and restarting it from each cleat centre moves both points onto the
         ' next purlin at the same X and Z. This is why ClEaveDest sits on purlin m_PurlinCount +
         ' 1.
-        TestObj.Direction.Multiply(-1)
-        TestObj.Origin.setFrom(CornerCleatP1)
-        If TestObj.IntersectWithBeam(Purlins(m_PurlinCount + 1), CornerCleatP1,, True) = False Then Throw New CancelRuleException
-        TestObj.Origin.setFrom(CornerCleatP2)
-        If TestObj.IntersectWithBeam(Purlins(m_PurlinCount + 1), CornerCleatP2,, True) = False Then Throw New CancelRuleException
+        ProbeAxis.Direction.Multiply(-1)
+        ProbeAxis.Origin.setFrom(CornerCleatP1)
+        If ProbeAxis.IntersectWithBeam(Purlins(m_PurlinCount + 1), CornerCleatP1,, True) = False Then Throw New CancelRuleException
+        ProbeAxis.Origin.setFrom(CornerCleatP2)
+        If ProbeAxis.IntersectWithBeam(Purlins(m_PurlinCount + 1), CornerCleatP2,, True) = False Then Throw New CancelRuleException
 
         CornerCleatCS1.setFrom(ThisCS)
         CornerCleatCS1.RotateCSAroundX(Math.PI / 2)
@@ -248,22 +248,22 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
 
 
         ' Shortening on the web of the purlin on the wall side
-        Dim CornerPieceShorteningCS As New plane
+        Dim CornerPieceShorteningPlane As New plane
 
-        CornerPieceShorteningCS.CreateFromPointAndNormal(GlobalCornerPoint1, ThisCS.YAxis)
-        CornerPieceShorteningCS.Translate(StrutData.EndGap)
+        CornerPieceShorteningPlane.CreateFromPointAndNormal(GlobalCornerPoint1, ThisCS.YAxis)
+        CornerPieceShorteningPlane.Translate(StrutData.EndGap)
 
-        Dim CornerShortening As BeamShortening = CornerBeam.addBeamShortening(eBeamEnd.eEndStart, CornerPieceShorteningCS)
+        Dim CornerShortening As BeamShortening = CornerBeam.addBeamShortening(eBeamEnd.eEndStart, CornerPieceShorteningPlane)
         ResultObjects.Add(CornerShortening)
 
 
         ' Shortening on the web of the sub purlin
-        CornerPieceShorteningCS.CreateFromPointAndNormal(GlobalCornerPoint2, ThisCS.YAxis)
+        CornerPieceShorteningPlane.CreateFromPointAndNormal(GlobalCornerPoint2, ThisCS.YAxis)
         ' The far end is pulled back by EndGap plus the purlin thickness. For example, EndGap 5
         ' and Thickness 2 give 7.
-        CornerPieceShorteningCS.Translate((StrutData.EndGap + PurlinData.Thickness) * -1)
+        CornerPieceShorteningPlane.Translate((StrutData.EndGap + PurlinData.Thickness) * -1)
 
-        CornerShortening = CornerBeam.addBeamShortening(eBeamEnd.eEndEnd, CornerPieceShorteningCS)
+        CornerShortening = CornerBeam.addBeamShortening(eBeamEnd.eEndEnd, CornerPieceShorteningPlane)
         ResultObjects.Add(CornerShortening)
         '*********************************************************
         ' End Corner piece shortenings
@@ -278,10 +278,10 @@ Partial Public Class ZenreNiaRoofAntiSag : Inherits RoofAntiSagBase1
 
         ' Cleat to Corner Piece welds
         OrthoProjPoint.setFrom(FromSCP2)
-        ' CornerPieceShorteningCS now holds the far-end plane from the second shortening, so the
+        ' CornerPieceShorteningPlane now holds the far-end plane from the second shortening, so the
         ' weld point lands at the next-purlin end of the strut. Moving this block above that
         ' shortening would put the weld at the start end.
-        OrthoProjPoint.orthoProject(CornerPieceShorteningCS)
+        OrthoProjPoint.orthoProject(CornerPieceShorteningPlane)
 
         ' Corner beam and cleat weld
         CornerBeamToCleatsAos = ThisJoint.CreateObjectsArray()

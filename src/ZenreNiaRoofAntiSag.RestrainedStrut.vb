@@ -193,11 +193,11 @@ Partial Public Class ZenreNiaRoofAntiSag
 
         SysCS_Strut.setFrom(SysCS)
 
-        Dim PurlincallingSagBar As StraightBeam = Purlins(m_PurlinCount)
-        Dim SagBarRole As Role
+        Dim PurlinCarryingSagBar As StraightBeam = Purlins(m_PurlinCount)
+        Dim HoleRole As Role
         Dim Hole As Hole
 
-        SagBarRole = ThisJoint.CreateRole("Hole")
+        HoleRole = ThisJoint.CreateRole("Hole")
 
         SettingPoint.setFrom(IntersectionPt1)
 
@@ -226,7 +226,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         SysCS_Strut.RotateCSAroundX(Math.PI / 2)
 
         ' Slots are 2 larger than the bolt, e.g. 14 for a 12 bolt.
-        Hole = PurlincallingSagBar.CreateHolePattern(SagBarRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
+        Hole = PurlinCarryingSagBar.CreateHolePattern(HoleRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
         Hole.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, y_In)
         ResultObjects.Add(Hole)
 
@@ -253,7 +253,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             SettingPoint.Add(DirectionVector)
             SysCS_Strut.Origin = SettingPoint
 
-            Hole_PlusPurlin = PurlincallingSagBar.CreateHolePattern(SagBarRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, dBolt_Dia + 2, eBeamEnd.eStart, SysCS_Strut)
+            Hole_PlusPurlin = PurlinCarryingSagBar.CreateHolePattern(HoleRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, dBolt_Dia + 2, eBeamEnd.eStart, SysCS_Strut)
             Hole_PlusPurlin.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, y_In)
             ResultObjects.Add(Hole_PlusPurlin)
 
@@ -288,7 +288,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 SysCS_Strut.Origin = SettingPoint
             End If
 
-            Hole_PlusOnePurlin = CType(Purlins(m_PurlinCount + 1), StraightBeam).CreateHolePattern(SagBarRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
+            Hole_PlusOnePurlin = CType(Purlins(m_PurlinCount + 1), StraightBeam).CreateHolePattern(HoleRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
 
             Hole_PlusOnePurlin.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, y_In)
             ResultObjects.Add(Hole_PlusOnePurlin)

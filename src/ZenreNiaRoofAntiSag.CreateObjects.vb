@@ -26,7 +26,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             Dim StartDepth As Double
             If IsEavesBeam Then
                 StartCentre = GeometryHelpers.CrossSectionCentre(EavesBeam, eBeamEnd.eEnd)
-                StartDepth = CType(EavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                StartDepth = EavesBeam.getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             Else
                 StartCentre = GeometryHelpers.CrossSectionCentre(Purlins(0), eBeamEnd.eEnd)
                 StartDepth = Purlins(0).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
@@ -34,7 +34,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             Dim EndDepth As Double
             If IsRidgeEavesBeam Then
                 EndCentre = GeometryHelpers.CrossSectionCentre(RidgeEavesBeam, eBeamEnd.eEnd)
-                EndDepth = CType(RidgeEavesBeam, IStraightBeam).getProfType.getGeometricalData(eProfCommonData.eProfDepth)
+                EndDepth = RidgeEavesBeam.getProfType.getGeometricalData(eProfCommonData.eProfDepth)
             Else
                 EndCentre = GeometryHelpers.CrossSectionCentre(Purlins(NumberOfPurlins - 1), eBeamEnd.eEnd)
                 EndDepth = Purlins(NumberOfPurlins - 1).getProfType.getGeometricalData(eProfCommonData.eProfDepth)

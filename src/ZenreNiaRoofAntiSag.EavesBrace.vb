@@ -122,7 +122,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ' If the reused cleat has no web bolt, the user is warned and the whole rule is
             ' cancelled.
             If Bolts Is Nothing Then
-                MsgBox(DatabaseUtilities.GetGUIString(83600), 48, Me.ApplicationTitle)
+                MsgBox(DatabaseUtilities.GetGUIString(83600), MsgBoxStyle.Exclamation, Me.ApplicationTitle)
                 Throw New CancelRuleException
             End If
         Else
@@ -291,7 +291,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             ' Countersunk holes for the flange pair: the beam gets a head of 2×d and depth 7, the
             ' cleat 2×d + 2 and depth 8. A 12 bolt gives 24/7 and 26/8.
             Dim CountersunkHole As BoltHoleDefinition = Me.ThisJoint.CreateBoltHoleParameter()
-            CountersunkHole.HoleType = 6
+            CountersunkHole.HoleType = eHoleType.SUNKEN_BOLT_HOLE
             CountersunkHole.HoleTolerance = 2    ' tolerance only from purlin side.
             CountersunkHole.HoleHeadDiameter = eBrace.WebBoltsDiameter * 2
             CountersunkHole.HoleSunkDepth = 7
@@ -681,7 +681,7 @@ Partial Public Class ZenreNiaRoofAntiSag
 
             Dim bolthole As BoltHoleDefinition
             bolthole = Me.ThisJoint.CreateBoltHoleParameter()
-            bolthole.HoleType = 1
+            bolthole.HoleType = eHoleType.SINGLE_HOLE
             ' Bolt diameter plus tolerance always totals 18, so a 12 bolt gets a tolerance of 6. A
             ' bolt above 18 gives a negative tolerance.
             bolthole.HoleTolerance = 18 - m_StrutData.BoltDiameter

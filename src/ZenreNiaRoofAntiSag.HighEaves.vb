@@ -17,7 +17,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         EavesBraceCS.Origin = PointAt
         ' This takes the last purlin in the list. An empty Purlins list fails here before the bolt
         ' array lookup.
-        Dim IntersectBeam = DirectCast(Purlins(Purlins.Count - 1), StraightBeam)
+        Dim IntersectBeam = Purlins(Purlins.Count - 1)
         'intersect with the last column purlin
         Dim AtPoint As New Point3d, NewItemCentrePoint As New Point3d
         ' The start point sits 99999999 along Y, outside any purlin, and the axis runs back along
@@ -113,7 +113,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         NewItemCentrePoint = GeometryHelpers.CrossSectionCentre(RidgeEavesBeam, eBeamEnd.eBeamEnd1)
         PlaneAtFace.CreateFromPointAndNormal(EavesBraceCS.Origin, EavesBraceCS.XAxis)
         NewItemCentrePoint.orthoProject(PlaneAtFace)
-        NewCS = CType(RidgeEavesBeam.getSysCSStart(), CS3d)
+        NewCS = RidgeEavesBeam.getSysCSStart()
         PlaneAtFace.CreateFromPointAndNormal(NewItemCentrePoint, NewCS.ZAxis)
         EavesBraceVec.setFrom(EavesBraceCS.XAxis)
         EavesBraceVec.Project(PlaneAtFace)

@@ -71,7 +71,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         MyAxis.Direction.setFrom(SysCS.YAxis)
         MyAxis.Origin.setFrom(IntersectionPt1)
 
-        intersect = MyAxis.IntersectWithBeam(CType(Purlins(m_PurlinCount), IBeam), IntrPtPurlinWeb1, eBodyContext.eBodySum, True, False)
+        intersect = MyAxis.IntersectWithBeam(Purlins(m_PurlinCount), IntrPtPurlinWeb1, eBodyContext.eBodySum, True, False)
         ' Both purlins are tested before anything is created, so a miss cancels the rule without
         ' leaving part of a strut.
         If intersect = False Then
@@ -84,7 +84,7 @@ Partial Public Class ZenreNiaRoofAntiSag
             VectorDirection = -1
         End If
 
-        intersect = MyAxis.IntersectWithBeam(CType(Purlins(m_PurlinCount + 1), IBeam), IntrPtPurlinWeb1, eBodyContext.eBodySum, True, False)
+        intersect = MyAxis.IntersectWithBeam(Purlins(m_PurlinCount + 1), IntrPtPurlinWeb1, eBodyContext.eBodySum, True, False)
         If intersect = False Then
             Throw New CancelRuleException()
         End If
@@ -110,7 +110,7 @@ Partial Public Class ZenreNiaRoofAntiSag
 
 
         'Create SagBar Role
-        m_SagBarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#1" & m_PurlinCount & m_RowCount, CType(203, eClassType), False)
+        m_SagBarRole = ConstructionHelpers.ConstructRole(SagbarRoleName & "#1" & m_PurlinCount & m_RowCount, eClassType.classtype_straightbeam, False)
         EnableBeamAttributes(m_SagBarRole)
         'Create SagBar Beam
         Dim StrutBeam As StraightBeam
@@ -129,14 +129,14 @@ Partial Public Class ZenreNiaRoofAntiSag
         StrutBeam.MainPartPrefix = SagbarPrefix
         StrutBeam.Assembly = LotOrPhase
 
-        ResultObjects.Add(CType(StrutBeam, IAstObject))
+        ResultObjects.Add(StrutBeam)
 
 
         'Beam Shortening
         Dim SysCS_Strut As New CS3d
         Dim BmShortening As BeamShortening
         Dim cutPlane As New plane
-        SysCS_Strut = CType(StrutBeam.getSysCSStart, CS3d)
+        SysCS_Strut = StrutBeam.getSysCSStart
         DirectionVector.setFrom(SysCS.YAxis)
         DirectionVector.Normalize()
 
@@ -169,7 +169,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         BmShortening = StrutBeam.addBeamShortening(eBeamEnd.eStart, cutPlane)
         ResultObjects.Add(BmShortening)
 
-        SysCS_Strut = CType(StrutBeam.getSysCSEnd, CS3d)
+        SysCS_Strut = StrutBeam.getSysCSEnd
         DirectionVector.setFrom(SysCS_Strut.XAxis)
         DirectionVector.Normalize()
 
@@ -288,7 +288,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 SysCS_Strut.Origin = SettingPoint
             End If
 
-            Hole_PlusOnePurlin = CType(Purlins(m_PurlinCount + 1), StraightBeam).CreateHolePattern(HoleRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
+            Hole_PlusOnePurlin = Purlins(m_PurlinCount + 1).CreateHolePattern(HoleRole, eHoleType.eOblongHole, ePatternArranger.eRectangularArranger, StrutData.BoltDiameter + 2, eBeamEnd.eStart, SysCS_Strut)
 
             Hole_PlusOnePurlin.SetRectangularArrangerInfo(StrutData.HolesPitch_X, PurlinData.GaugeLine2, StrutData.HolesIn_X, y_In)
             ResultObjects.Add(Hole_PlusOnePurlin)

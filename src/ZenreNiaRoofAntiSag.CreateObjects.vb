@@ -219,7 +219,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 ' previous cleat. Example: cleats at 3000 and 6000 give 3000, 3000. A numeric
                 ' denotation is added as an offset. It is reset each pass, so a non-numeric
                 ' denotation counts as 0.
-                diff(i) = GetSideRailCleatDistToSysCS(UpperEavesBraceCleats.Item(i), RidgeEavesBeam) - dblDistance + dblAdjust
+                diff(i) = GetCleatDistToSysCS(UpperEavesBraceCleats.Item(i), RidgeEavesBeam) - dblDistance + dblAdjust
                 dblDistance += diff(i)
                 settingOuts(i) = diff(i)
 
@@ -245,7 +245,7 @@ Partial Public Class ZenreNiaRoofAntiSag
                 ' Lower cleats subtract their denotation offset, where upper cleats add it. Their
                 ' spacings overwrite settingOuts, so the lower side sets the rows when both sides
                 ' exist.
-                lowerDiff(i) = GetSideRailCleatDistToSysCS(LowerEavesBraceCleats.Item(i), EavesBeam) - dblDistance - dblAdjust
+                lowerDiff(i) = GetCleatDistToSysCS(LowerEavesBraceCleats.Item(i), EavesBeam) - dblDistance - dblAdjust
                 dblDistance += lowerDiff(i)
                 settingOuts(i) = lowerDiff(i)
 

@@ -17,7 +17,7 @@ Partial Public Class ZenreNiaRoofAntiSag
     '==============ZenreNia Diagonal Brace START==================
 
 
-    Private Function GetSideRailCleatDistToSysCS(ByVal cleat As StraightBeam, ByVal eBeam As StraightBeam) As Double
+    Private Function GetCleatDistToSysCS(ByVal cleat As StraightBeam, ByVal eBeam As StraightBeam) As Double
         Dim cleatWebBolt As Bolt
         cleatWebBolt = GetCleatWebBolt(cleat, eBeam)
 
@@ -37,7 +37,7 @@ Partial Public Class ZenreNiaRoofAntiSag
         cleatWebBoltOrig.TransformBy(SystemCS.Matrix3d.Inverse)
         outDist = cleatWebBoltOrig.x
 
-        GetSideRailCleatDistToSysCS = outDist
+        GetCleatDistToSysCS = outDist
 
     End Function
 

@@ -310,29 +310,29 @@ Partial Public Class ZenreNiaRoofAntiSag
         PointAt.TransformBy(NewCS.Matrix3d)
         NewCS.Origin = PointAt
         NewCS.RotateCSAroundX(Math.PI)
-        Dim RidgeEavesPlateBase1 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
-        RidgeEavesPlateBase1.AssemblyLocation = eAssembleLocation.eLocationTension
-        RidgeEavesPlateBase1.BoltSet = BoltAssembly
-        RidgeEavesPlateBase1.SetHoleTolerance(2, True)
+        Dim RidgeEavesPlateBolt1 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
+        RidgeEavesPlateBolt1.AssemblyLocation = eAssembleLocation.eLocationTension
+        RidgeEavesPlateBolt1.BoltSet = BoltAssembly
+        RidgeEavesPlateBolt1.SetHoleTolerance(2, True)
         CleatBoltFixings = ThisJoint.CreateObjectsArray()
         CleatBoltFixings.Add(EavesBraceBeam)
         CleatBoltFixings.Add(EavesBraceCleatBeam)
-        RidgeEavesPlateBase1.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
-        ResultObjects.Add(RidgeEavesPlateBase1)
+        RidgeEavesPlateBolt1.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
+        ResultObjects.Add(RidgeEavesPlateBolt1)
 
         'create second bolt
         EavesBraceVec.Create(-m_RidgeEaves.BottomHolesPitch, 0, 0)
         NewCS.TranslateCS(EavesBraceVec)
-        Dim RidgeEavesPlateBase2 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
-        RidgeEavesPlateBase2.AssemblyLocation = eAssembleLocation.eLocationTension
-        RidgeEavesPlateBase2.BoltSet = BoltAssembly
-        RidgeEavesPlateBase2.SetHoleTolerance(2, True)
+        Dim RidgeEavesPlateBolt2 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
+        RidgeEavesPlateBolt2.AssemblyLocation = eAssembleLocation.eLocationTension
+        RidgeEavesPlateBolt2.BoltSet = BoltAssembly
+        RidgeEavesPlateBolt2.SetHoleTolerance(2, True)
         ' This bolt connects only the brace, so the cleat thickness is added to its grip length.
-        RidgeEavesPlateBase2.BindingLengthAddition = m_RidgeEaves.BottomCleatThickness
+        RidgeEavesPlateBolt2.BindingLengthAddition = m_RidgeEaves.BottomCleatThickness
         CleatBoltFixings = ThisJoint.CreateObjectsArray()
         CleatBoltFixings.Add(EavesBraceBeam)
-        RidgeEavesPlateBase2.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
-        ResultObjects.Add(RidgeEavesPlateBase2)
+        RidgeEavesPlateBolt2.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
+        ResultObjects.Add(RidgeEavesPlateBolt2)
 
         'Moment connection plate Base plate
         NewCS.setFrom(EavesBraceBeam.getSysCSEnd())
@@ -343,28 +343,28 @@ Partial Public Class ZenreNiaRoofAntiSag
         PointAt.TransformBy(NewCS.Matrix3d)
         NewCS.Origin = PointAt
         NewCS.RotateCSAroundX(Math.PI)
-        Dim RidgeEavesPlateBase3 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
-        RidgeEavesPlateBase3.AssemblyLocation = eAssembleLocation.eLocationTension
-        RidgeEavesPlateBase3.BoltSet = BoltAssembly
-        RidgeEavesPlateBase3.SetHoleTolerance(2, True)
+        Dim RidgeEavesPlateBolt3 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
+        RidgeEavesPlateBolt3.AssemblyLocation = eAssembleLocation.eLocationTension
+        RidgeEavesPlateBolt3.BoltSet = BoltAssembly
+        RidgeEavesPlateBolt3.SetHoleTolerance(2, True)
         CleatBoltFixings = ThisJoint.CreateObjectsArray()
         CleatBoltFixings.Add(EavesBraceBeam)
         CleatBoltFixings.Add(EavesBraceSecondCleatBeam)
-        RidgeEavesPlateBase3.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
-        ResultObjects.Add(RidgeEavesPlateBase3)
+        RidgeEavesPlateBolt3.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
+        ResultObjects.Add(RidgeEavesPlateBolt3)
 
         'create second bolt
         EavesBraceVec.Create(m_RidgeEaves.BottomHolesPitch, 0, 0)
         NewCS.TranslateCS(EavesBraceVec)
-        Dim RidgeEavesPlateBase4 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
-        RidgeEavesPlateBase4.AssemblyLocation = eAssembleLocation.eLocationTension
-        RidgeEavesPlateBase4.BoltSet = BoltAssembly
-        RidgeEavesPlateBase4.SetHoleTolerance(2, True)
-        RidgeEavesPlateBase4.BindingLengthAddition = m_RidgeEaves.BottomCleatThickness
+        Dim RidgeEavesPlateBolt4 As Bolt = ThisJoint.CreateBoltInfinitMid(m_EavesBraceBolts1Role, BoltGrade, BoltType, m_RidgeEaves.BottomHolesPitch, 0, 1, 1, m_RidgeEaves.BottomBoltsDiameter, NewCS)
+        RidgeEavesPlateBolt4.AssemblyLocation = eAssembleLocation.eLocationTension
+        RidgeEavesPlateBolt4.BoltSet = BoltAssembly
+        RidgeEavesPlateBolt4.SetHoleTolerance(2, True)
+        RidgeEavesPlateBolt4.BindingLengthAddition = m_RidgeEaves.BottomCleatThickness
         CleatBoltFixings = ThisJoint.CreateObjectsArray()
         CleatBoltFixings.Add(EavesBraceBeam)
-        RidgeEavesPlateBase4.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
-        ResultObjects.Add(RidgeEavesPlateBase4)
+        RidgeEavesPlateBolt4.Connect(CleatBoltFixings, eAssembleLocation.eLocationTension)
+        ResultObjects.Add(RidgeEavesPlateBolt4)
 
         'Create Hole to be put for the RidgeEaves Base Plate Base
         NewCS.setFrom(EavesBraceBeam.getSysCSStart())

@@ -149,14 +149,14 @@ Partial Public Class ZenreNiaVCRatColumn
             If VCRatColumnChangeHanding Then
                 ' ReDim takes an upper bound, so the array gets Count + 1 slots. The rail cleat
                 ' search fills only indexes 0 to MaxRails - 1, and the rest stay Nothing.
-                ReDim m_StrutFixingBolts(CInt(m_RightSideRails.Count))
+                ReDim m_StrutFixingBolts(m_RightSideRails.Count)
             Else
-                ReDim m_StrutFixingBolts(CInt(m_LeftSideRails.Count))
+                ReDim m_StrutFixingBolts(m_LeftSideRails.Count)
             End If
             CreateAllRoles()
             ZenreNiaCreateVrObjects()
-            Dim AstOA As AstObjectsArr = ThisJoint.CreateObjectsArray
-            AstOA = ThisJoint.InputObjects()
+            Dim jointInputs As AstObjectsArr = ThisJoint.CreateObjectsArray
+            jointInputs = ThisJoint.InputObjects()
             ' Bolts are added to the joint's inputs only on the first run. Later runs leave the
             ' stored input list as it is.
             If Status.IsFirstRun Then
@@ -165,10 +165,10 @@ Partial Public Class ZenreNiaVCRatColumn
                         ' Slots can be empty for rails without a found bolt, for the extra slot
                         ' from ReDim, or when rail cleat bolts were not searched at all.
                         If m_StrutFixingBolts(Index) IsNot Nothing Then
-                            AstOA.Add(CType(m_StrutFixingBolts(Index), AstObject))
+                            jointInputs.Add(m_StrutFixingBolts(Index))
                         End If
                     Next
-                    ThisJoint.InputObjects = AstOA
+                    ThisJoint.InputObjects = jointInputs
                 End If
             End If
             '' Output Recognitions
@@ -190,7 +190,7 @@ Partial Public Class ZenreNiaVCRatColumn
     End Sub
     Private Sub ZenreNiaCreateVrObjects()
         'Check whether it is a C Section or Zed Section
-        If Left(CStr(m_RailData.StandardKEY), 10) = "ZenreNia_C" Then
+        If Left(m_RailData.StandardKEY, 10) = "ZenreNia_C" Then
             Me.IsCSection = True
         Else
             Me.IsCSection = False
@@ -198,25 +198,25 @@ Partial Public Class ZenreNiaVCRatColumn
         Dim AstAccessories As New DSCODBCCOMLib.OdbcTableClass
         AstAccessories.SetCurrent("AstorRules.UK_SPT_CR_Accessories")
 
-        Dim ColumnStiffenerSteelGrade As String
+        Dim railSectionName As String
         Dim railSteelGrade As String = ""
         ' At least one left side rail is needed. The catalogue lookup reads the left rail's
         ' profile even when handing is changed.
-        Dim tempProfType As AstSTEELAUTOMATIONLib.IProfType = CType(m_LeftSideRails(0), AstSTEELAUTOMATIONLib.StraightBeam).getProfType
+        Dim railProfType As AstSTEELAUTOMATIONLib.IProfType = CType(m_LeftSideRails(0), AstSTEELAUTOMATIONLib.StraightBeam).getProfType
         ' Only SteelName is kept. The class system and grade outputs are discarded.
-        tempProfType.getSectionClass(ClassSystem:=New String(""), Grade:=New String(""), SteelName:=railSteelGrade)
-        ' Despite its name, this holds the rail's section name, which is then used as search
+        railProfType.getSectionClass(ClassSystem:=New String(""), Grade:=New String(""), SteelName:=railSteelGrade)
+        ' This holds the rail's section name, which is then used as search
         ' criterion 2 and in the error text.
-        ColumnStiffenerSteelGrade = CType(m_LeftSideRails(0), AstSTEELAUTOMATIONLib.StraightBeam).getProfType.getSectionName
+        railSectionName = CType(m_LeftSideRails(0), AstSTEELAUTOMATIONLib.StraightBeam).getProfType.getSectionName
         AstAccessories.AddSearchCriteria(1, railSteelGrade)
-        AstAccessories.AddSearchCriteria(2, ColumnStiffenerSteelGrade)
+        AstAccessories.AddSearchCriteria(2, railSectionName)
         AstAccessories.AddSearchCriteria(3, m_ManufacturerName)
 
         AstAccessories.AddSearchCriteria(10, 1)
         ' A negative search result means no accessory row matches. The error text is formatted
         ' with the section name.
         If AstAccessories.Search < 0 Then
-            Throw New ASBaseLibrary.CancelRuleException(String.Format(GeneralHelpers.DatabaseUtilities.GetGUIString(83550), ColumnStiffenerSteelGrade))
+            Throw New ASBaseLibrary.CancelRuleException(String.Format(GeneralHelpers.DatabaseUtilities.GetGUIString(83550), railSectionName))
         End If
 
         ' Column 14 gives the orientation used as search criterion 4 for the narrow face strut

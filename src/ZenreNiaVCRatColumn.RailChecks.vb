@@ -12,12 +12,12 @@ Partial Public Class ZenreNiaVCRatColumn
                                      ByVal refPoint As Point3d, ByVal dist As Double,
                                      Optional ByVal EPS As Double = 3.0) As Boolean
         Dim ixPoint As New Point3d
-        Dim thisX As Double
+        Dim newPointDistance As Double
         Dim newPoint As New Point3d
         Dim thisAxis As New ASBaseLibrary.Axis()
         thisAxis = New ASBaseLibrary.Axis(thisCS.YAxis, refPoint)
         thisAxis.IntersectWithBeam(thisRail, ixPoint, eBodyContext.eAllBodies, True, False)
-        Dim thisHd As Double = refPoint.DistanceTo(ixPoint)
+        Dim refPointDistance As Double = refPoint.DistanceTo(ixPoint)
         Dim thisvect1 As New Vector3d
         newPoint.setFrom(refPoint)
         thisvect1.setFrom(thisCS.ZAxis)
@@ -26,10 +26,10 @@ Partial Public Class ZenreNiaVCRatColumn
         newPoint.Add(thisvect1)
         thisAxis = New ASBaseLibrary.Axis(thisCS.YAxis, newPoint)
         thisAxis.IntersectWithBeam(thisRail, ixPoint, eBodyContext.eAllBodies, True, False)
-        thisX = newPoint.DistanceTo(ixPoint)
+        newPointDistance = newPoint.DistanceTo(ixPoint)
         ' True when both Y-direction distances to the rail differ by less than EPS, e.g. 120 and
         ' 122 with EPS 3.
-        If Math.Abs(thisHd - thisX) < EPS Then
+        If Math.Abs(refPointDistance - newPointDistance) < EPS Then
             Return True
         Else
             Return False
@@ -37,16 +37,16 @@ Partial Public Class ZenreNiaVCRatColumn
     End Function
 
 
-    Private Function GetNearestBolt(ByVal tbeam As StraightBeam, ByVal AtDistance As Double,
+    Private Function GetNearestBolt(ByVal beam As StraightBeam, ByVal AtDistance As Double,
                                     Optional ByVal refPoint As Point3d = Nothing,
                                     Optional ByVal ForEavesBeam As Boolean = False,
-                                    Optional ByVal sbeam As StraightBeam = Nothing,
+                                    Optional ByVal secondBeam As StraightBeam = Nothing,
                                     Optional ByRef RetBolt2 As Bolt = Nothing) As Bolt
         Dim RetBolt As Bolt = Nothing
         Dim CheckPoint As New Point3d
         Dim ConnObjects As AstObjectsArr
         ConnObjects = ThisJoint.CreateObjectsArray
-        ConnObjects = tbeam.GetConnectedObjects
+        ConnObjects = beam.GetConnectedObjects
         Dim NewCS As New CS3d
         NewCS.setFrom(m_SystemCS)
         If Not refPoint Is Nothing Then NewCS.Origin = refPoint
@@ -98,9 +98,9 @@ Partial Public Class ZenreNiaVCRatColumn
         Next
         ' The second beam is searched only for eaves beams, and RetBolt2 keeps its incoming value
         ' when nothing matches.
-        If Not sbeam Is Nothing Then
+        If Not secondBeam Is Nothing Then
             If ForEavesBeam Then
-                ConnObjects = sbeam.GetConnectedObjects
+                ConnObjects = secondBeam.GetConnectedObjects
                 For Each tobject As IAstObject In ConnObjects
                     If (tobject.IsKindOf(eClassType.BT_BOLT) OrElse tobject.IsKindOf(eClassType.BT_BOLTGROUPS) OrElse tobject.IsKindOf(eClassType.BT_BOLT2)) Then
                         Dim BoltObject As Bolt = tobject
@@ -112,7 +112,7 @@ Partial Public Class ZenreNiaVCRatColumn
                                     ' A bolt joining both beams also shows up here, so the one
                                     ' already returned is skipped and RetBolt2 must be a different
                                     ' bolt.
-                                    If DirectCast(RetBolt, IBolt).Id = BoltObject.Id Then
+                                    If RetBolt.Id = BoltObject.Id Then
                                         Continue For
                                     Else
                                         RetBolt2 = BoltObject

@@ -25,38 +25,38 @@ Partial Public Class ZenreNiaVCRatColumn
         localCS.Origin = point
 
         'create local log axis 
-        Dim rightangledpt1 As New DSCGEOMCOMLib.Point3d
+        Dim topHatBasePoint As New DSCGEOMCOMLib.Point3d
         ' The far negative Y start makes the ray along +Y cross the first left rail. It runs 3
         ' below half the rail height, and the 3 is added back after the hit.
-        rightangledpt1.Create(0, -99999, (m_RailData.Height / 2) - 3)
-        rightangledpt1.TransformBy(localCS.Matrix3d)
+        topHatBasePoint.Create(0, -99999, (m_RailData.Height / 2) - 3)
+        topHatBasePoint.TransformBy(localCS.Matrix3d)
         Dim tempAxis As New Axis
         tempAxis.Direction.setFrom(localCS.YAxis)
-        tempAxis.Origin.setFrom(rightangledpt1)
+        tempAxis.Origin.setFrom(topHatBasePoint)
         Dim intPoint1 As New DSCGEOMCOMLib.Point3d
         If Not tempAxis.IntersectWithBeam(m_LeftSideRails.Item(0), intPoint1, AstSTEELAUTOMATIONLib.eBodyContext.eBodyContext_ODM, True, False) Then
             ' Without a hit on the first left rail the whole rule is cancelled.
             Throw New CancelRuleException
         End If
 
-        rightangledpt1.setFrom(intPoint1)
+        topHatBasePoint.setFrom(intPoint1)
 
         vector.setFrom(localCS.ZAxis)
         vector.Normalize()
         vector.Multiply(3)
-        rightangledpt1.Add(vector)
+        topHatBasePoint.Add(vector)
 
         vector.setFrom(localCS.YAxis)
         vector.Normalize()
         ' Moving the start down by the lower projection makes the first member extend below the
         ' first rail.
         vector.Multiply(-TopHatLowerProjection)
-        rightangledpt1.Add(vector)
+        topHatBasePoint.Add(vector)
 
         ' now create the TopHats
         Dim startPoint0 As New DSCGEOMCOMLib.Point3d
         Dim startPoint As New DSCGEOMCOMLib.Point3d
-        startPoint.setFrom(rightangledpt1)
+        startPoint.setFrom(topHatBasePoint)
 
         Dim topHats As AstSTEELAUTOMATIONLib.AstObjectsArr
         topHats = ThisJoint.CreateObjectsArray
@@ -127,16 +127,16 @@ Partial Public Class ZenreNiaVCRatColumn
         Dim csLeft As DSCGEOMCOMLib.CS3d = WorkingCS
         csLeft.setFrom(m_SystemCS)
 
-        Dim startIndex As Double = nLeftRails - 1
+        Dim lastRailIndex As Double = nLeftRails - 1
 
         ' With an eaves beam the loop runs once more, and that extra pass bolts the last member to
         ' the eaves beams.
         If IsEavesBeam Then
-            startIndex = nLeftRails
+            lastRailIndex = nLeftRails
         End If
 
-        For i As Integer = 0 To startIndex
-            point.setFrom(rightangledpt1)
+        For i As Integer = 0 To lastRailIndex
+            point.setFrom(topHatBasePoint)
 
             Dim nodes As AstSTEELAUTOMATIONLib.AstObjectsArr
             Dim nodes2 As AstSTEELAUTOMATIONLib.AstObjectsArr
@@ -150,7 +150,7 @@ Partial Public Class ZenreNiaVCRatColumn
             ' The first rail always takes this branch, even when it is the only rail.
             If i < 1 Then
 
-                startpoint1.setFrom(rightangledpt1)
+                startpoint1.setFrom(topHatBasePoint)
                 vectorTemp1.setFrom(m_SystemCS.ZAxis)
                 vectorTemp1.Normalize()
                 vectorTemp1.Multiply(-3)
@@ -190,7 +190,7 @@ Partial Public Class ZenreNiaVCRatColumn
                 nodes.Add(topHats.Item(topHats.Count - 1))
                 nodes2.Add(topHats.Item(topHats.Count - 1))
             ElseIf (i = nLeftRails - 1 AndAlso Not IsEavesBeam) Then
-                startpoint1.setFrom(rightangledpt1)
+                startpoint1.setFrom(topHatBasePoint)
                 vectorTemp1.setFrom(m_SystemCS.ZAxis)
                 vectorTemp1.Normalize()
                 vectorTemp1.Multiply(-3)

@@ -153,7 +153,7 @@ Partial Public Class ZenreNiaVCRatColumn
         pointAxis.Origin.setFrom(planeOrig)
         Dim iPoint As Point3d = New Point3dClass()
         ' A miss cancels the rule, so none of the later bolts are created.
-        If Not pointAxis.IntersectWithBeam(cleat1, iPoint, CType(0, eBodyContext), True, False) Then Throw New ASBaseLibrary.CancelRuleException()
+        If Not pointAxis.IntersectWithBeam(cleat1, iPoint, eBodyContext.kNormal, True, False) Then Throw New ASBaseLibrary.CancelRuleException()
 
         '+++++++++ Bolts on offset2
         csBeamEnd.setFrom(m_SystemCS)
@@ -210,7 +210,7 @@ Partial Public Class ZenreNiaVCRatColumn
 
         pointAxis.Direction.setFrom(translVector)
         pointAxis.Origin.setFrom(planeOrig)
-        If Not pointAxis.IntersectWithBeam(cleat1, iPoint, CType(0, eBodyContext), True, False) Then Throw New ASBaseLibrary.CancelRuleException()
+        If Not pointAxis.IntersectWithBeam(cleat1, iPoint, eBodyContext.kNormal, True, False) Then Throw New ASBaseLibrary.CancelRuleException()
 
         '+++++++++ Bolts on offset4
         csBeamEnd.Origin = iPoint

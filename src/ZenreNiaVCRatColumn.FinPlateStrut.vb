@@ -144,31 +144,31 @@ Partial Public Class ZenreNiaVCRatColumn
         RoofAntiSagBase1.EnableBeamAttributes(m_CRailRole)
 
         'Creates Strut
-        Dim ccutback As StraightBeam
+        Dim strut As StraightBeam
         ' Swapping start and end reverses the strut direction. With changed handing, the first
         ' rail sits at EndPoint and the second at StartPoint, so the trims, notches and plates
         ' below address the opposite ends.
         If changeHanding Then
-            ccutback = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_CRailRole, auxPnt, insPnt, auxCS)
+            strut = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_CRailRole, auxPnt, insPnt, auxCS)
         Else
-            ccutback = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_CRailRole, insPnt, auxPnt, auxCS)
+            strut = ThisJoint.CreateStraightBeam(strutData.ClassName, strutData.SectionName, m_CRailRole, insPnt, auxPnt, auxCS)
         End If
 
-        ccutback.refAxis = eProfRefAxis.beamRefAxis
-        ccutback.Material = CRailMaterial
-        ccutback.Coating = CRailCoating
-        ccutback.Denotation = CRailName
-        ccutback.Note = CRailOthers
+        strut.refAxis = eProfRefAxis.beamRefAxis
+        strut.Material = CRailMaterial
+        strut.Coating = CRailCoating
+        strut.Denotation = CRailName
+        strut.Note = CRailOthers
         ' An empty commodity skips the assignment, so ItemNumber keeps whatever the beam was
         ' created with. The same rule applies to both fin plates.
         If CRailCommodity <> "" Then
-            ccutback.ItemNumber = CRailCommodity
+            strut.ItemNumber = CRailCommodity
         End If
-        ccutback.Assembly = LotOrPhase
-        ccutback.IsMainPart = True
-        ccutback.MainPartPrefix = CRailPrefix
+        strut.Assembly = LotOrPhase
+        strut.IsMainPart = True
+        strut.MainPartPrefix = CRailPrefix
 
-        m_ResultObjects.Add(ccutback)
+        m_ResultObjects.Add(strut)
 
 
         'Create Plate
@@ -183,17 +183,17 @@ Partial Public Class ZenreNiaVCRatColumn
         Dim pnt1 As Point3d, pnt2 As Point3d, pnt3 As Point3d, pnt4 As Point3d
         pntArray = New Point3dArray
         pnt1 = New Point3d : pnt2 = New Point3d : pnt3 = New Point3d : pnt4 = New Point3d
-        Dim cvType As Role
-        cvType = ConstructionHelpers.ConstructRole("Not_Visible", eClassType.SCASDWeldingSurface, False)
+        Dim notchRole As Role
+        notchRole = ConstructionHelpers.ConstructRole("Not_Visible", eClassType.SCASDWeldingSurface, False)
 
         Dim cmnotch As BeamMultiContourNotch
         Dim cmnotch2 As BeamMultiContourNotch
         Dim pointRef As Point3d, pointRef2 As Point3d
         Dim holefit As Double
 
-        Dim cleadPlate As plate
+        Dim finPlate As plate
         Dim cbolt As Bolt, affectedObj As AstObjectsArr, cweld As Weld, cweldObj As AstObjectsArr
-        Dim cleadPlate2 As plate, cbolt2 As Bolt, cweld2 As Weld
+        Dim finPlate2 As plate, cbolt2 As Bolt, cweld2 As Weld
 
         If changeHanding Then
 
@@ -217,11 +217,11 @@ Partial Public Class ZenreNiaVCRatColumn
                 ' CheckRailFlange passes, only the gap is used.
                 shorteningLength = flangeWidth + plateThickness + VCRatColumnGap
 
-                point.setFrom(ccutback.EndPoint)
+                point.setFrom(strut.EndPoint)
                 vector.setFrom(cs.YAxis)
                 vector.Multiply(-plateThickness)
                 point.Add(vector)
-                ccutback.EndPoint = point
+                strut.EndPoint = point
             End If
 
             'eRail 2
@@ -238,26 +238,26 @@ Partial Public Class ZenreNiaVCRatColumn
                 point.Add(vector)
                 startPlateOffset = GetFlangeWidth(rightRail, point) + plateThickness + VCRatColumnGap
 
-                point.setFrom(ccutback.StartPoint)
+                point.setFrom(strut.StartPoint)
                 vector.setFrom(cs.YAxis)
                 vector.Multiply(plateThickness)
                 point.Add(vector)
-                ccutback.StartPoint = point
+                strut.StartPoint = point
             End If
 
             'End point it's leading
-            point.setFrom(ccutback.EndPoint)
+            point.setFrom(strut.EndPoint)
             vector.setFrom(cs.YAxis)
             vector.Normalize()
             vector.Multiply(shorteningLength)
             point.Add(vector)
 
             pln.CreateFromPointAndNormal(point, cs.YAxis)
-            cuts = ccutback.addBeamShortening(eBeamEnd.end_End, pln)
+            cuts = strut.addBeamShortening(eBeamEnd.end_End, pln)
             m_ResultObjects.Add(cuts)
 
             'Start point is leading
-            point.setFrom(ccutback.StartPoint)
+            point.setFrom(strut.StartPoint)
             vector.setFrom(cs.YAxis)
             vector.Normalize()
             vector.Multiply(-startPlateOffset)
@@ -265,7 +265,7 @@ Partial Public Class ZenreNiaVCRatColumn
 
             pln.CreateFromPointAndNormal(point, cs.YAxis)
 
-            cuts = ccutback.addBeamShortening(eBeamEnd.end_Start, pln)
+            cuts = strut.addBeamShortening(eBeamEnd.end_Start, pln)
             m_ResultObjects.Add(cuts)
 
             If Not IsCSection AndAlso VCRatColumnFixingFace = "Narrow" Then
@@ -281,8 +281,8 @@ Partial Public Class ZenreNiaVCRatColumn
                     strutWidth = strutData.CSRotation
                     auxCS.setFrom(cs)
                     auxCS.RotateCSAroundY(Math.PI / 2)
-                    auxCS.Origin = ccutback.EndPoint
-                    auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
+                    auxCS.Origin = strut.EndPoint
+                    auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
 
                     pntArray = New Point3dArray
 
@@ -308,7 +308,7 @@ Partial Public Class ZenreNiaVCRatColumn
                     notchPoly = New AugPolygon3d
                     notchPoly.AppendVertices(pntArray)
 
-                    cmnotch = ccutback.addBeamMultiContourNotch(cvType, eBeamEnd.end_End, notchPoly)
+                    cmnotch = strut.addBeamMultiContourNotch(notchRole, eBeamEnd.end_End, notchPoly)
                     m_ResultObjects.Add(cmnotch)
                 End If
 
@@ -320,8 +320,8 @@ Partial Public Class ZenreNiaVCRatColumn
                     strutWidth = strutData.CSRotation
                     auxCS.setFrom(cs)
                     auxCS.RotateCSAroundY(Math.PI / 2)
-                    auxCS.Origin = ccutback.StartPoint
-                    auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
+                    auxCS.Origin = strut.StartPoint
+                    auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
 
                     pntArray = New Point3dArray
 
@@ -347,7 +347,7 @@ Partial Public Class ZenreNiaVCRatColumn
                     notchPoly = New AugPolygon3d
                     notchPoly.AppendVertices(pntArray)
 
-                    cmnotch2 = ccutback.addBeamMultiContourNotch(cvType, eBeamEnd.end_Start, notchPoly)
+                    cmnotch2 = strut.addBeamMultiContourNotch(notchRole, eBeamEnd.end_Start, notchPoly)
                     m_ResultObjects.Add(cmnotch2)
                 End If
 
@@ -374,11 +374,11 @@ Partial Public Class ZenreNiaVCRatColumn
                 flangeWidth = GetFlangeWidth(leftRail, point)
                 shorteningLength = flangeWidth + plateThickness + VCRatColumnGap
 
-                point.setFrom(ccutback.StartPoint)
+                point.setFrom(strut.StartPoint)
                 vector.setFrom(cs.YAxis)
                 vector.Multiply(-plateThickness)
                 point.Add(vector)
-                ccutback.StartPoint = point
+                strut.StartPoint = point
             End If
 
             'eRail 2
@@ -397,26 +397,26 @@ Partial Public Class ZenreNiaVCRatColumn
 
                 startPlateOffset = GetFlangeWidth(rightRail, point) + plateThickness + VCRatColumnGap
 
-                point.setFrom(ccutback.EndPoint)
+                point.setFrom(strut.EndPoint)
                 vector.setFrom(cs.YAxis)
                 vector.Multiply(plateThickness)
                 point.Add(vector)
-                ccutback.EndPoint = point
+                strut.EndPoint = point
             End If
 
             'Start point it's leading
-            point.setFrom(ccutback.StartPoint)
+            point.setFrom(strut.StartPoint)
             vector.setFrom(cs.YAxis)
             vector.Normalize()
             vector.Multiply(shorteningLength)
             point.Add(vector)
 
             pln.CreateFromPointAndNormal(point, cs.YAxis)
-            cuts = ccutback.addBeamShortening(eBeamEnd.end_Start, pln)
+            cuts = strut.addBeamShortening(eBeamEnd.end_Start, pln)
             m_ResultObjects.Add(cuts)
 
             'End point is leading
-            point.setFrom(ccutback.EndPoint)
+            point.setFrom(strut.EndPoint)
             vector.setFrom(cs.YAxis)
             vector.Normalize()
             vector.Multiply(-startPlateOffset)
@@ -424,7 +424,7 @@ Partial Public Class ZenreNiaVCRatColumn
 
             pln.CreateFromPointAndNormal(point, cs.YAxis)
 
-            cuts = ccutback.addBeamShortening(eBeamEnd.end_End, pln)
+            cuts = strut.addBeamShortening(eBeamEnd.end_End, pln)
             m_ResultObjects.Add(cuts)
 
             If Not IsCSection Then
@@ -435,8 +435,8 @@ Partial Public Class ZenreNiaVCRatColumn
                         strutWidth = strutData.CSRotation
                         auxCS.setFrom(cs)
                         auxCS.RotateCSAroundY(Math.PI / 2)
-                        auxCS.Origin = ccutback.StartPoint
-                        auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
+                        auxCS.Origin = strut.StartPoint
+                        auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
 
                         pntArray = New Point3dArray
 
@@ -462,7 +462,7 @@ Partial Public Class ZenreNiaVCRatColumn
                         notchPoly = New AugPolygon3d
                         notchPoly.AppendVertices(pntArray)
 
-                        cmnotch = ccutback.addBeamMultiContourNotch(cvType, eBeamEnd.end_Start, notchPoly)
+                        cmnotch = strut.addBeamMultiContourNotch(notchRole, eBeamEnd.end_Start, notchPoly)
                         m_ResultObjects.Add(cmnotch)
                     End If
                     'eRail 2
@@ -471,8 +471,8 @@ Partial Public Class ZenreNiaVCRatColumn
                         strutWidth = strutData.CSRotation
                         auxCS.setFrom(cs)
                         auxCS.RotateCSAroundY(Math.PI / 2)
-                        auxCS.Origin = ccutback.EndPoint
-                        auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
+                        auxCS.Origin = strut.EndPoint
+                        auxCS.TranslateCS(ConstructionHelpers.ConstructVector3d(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha), 0, 0))
 
                         pntArray = New Point3dArray
 
@@ -498,7 +498,7 @@ Partial Public Class ZenreNiaVCRatColumn
                         notchPoly = New AugPolygon3d
                         notchPoly.AppendVertices(pntArray)
 
-                        cmnotch2 = ccutback.addBeamMultiContourNotch(cvType, eBeamEnd.end_End, notchPoly)
+                        cmnotch2 = strut.addBeamMultiContourNotch(notchRole, eBeamEnd.end_End, notchPoly)
                         m_ResultObjects.Add(cmnotch2)
                     End If
                 End If
@@ -508,10 +508,10 @@ Partial Public Class ZenreNiaVCRatColumn
         auxCS.setFrom(cs)
 
         If changeHanding Then
-            point.setFrom(ccutback.EndPoint)
+            point.setFrom(strut.EndPoint)
             auxCS.RotateCSAroundY(Math.PI / 2)
         Else
-            point.setFrom(ccutback.StartPoint)
+            point.setFrom(strut.StartPoint)
             auxCS.RotateCSAroundY(Math.PI / 2)
         End If
 
@@ -526,9 +526,9 @@ Partial Public Class ZenreNiaVCRatColumn
         vector.setFrom(auxCS.XAxis)
         vector.Normalize()
         If (VCRatColumnFixingFace = "Narrow") Then
-            vector.Multiply(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1))
+            vector.Multiply(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1))
         Else
-            vector.Multiply(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (27.5 + 25))
+            vector.Multiply(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (27.5 + 25))
         End If
         point.Add(vector)
         auxCS.Origin = point
@@ -574,18 +574,18 @@ Partial Public Class ZenreNiaVCRatColumn
 
         'Commodity - Material - Coating - Denotation - Note
         m_FinPlateRole = ConstructionHelpers.ConstructRole(FinPlateRoleName & "#8" & m_RailCount, eClassType.Plate, False)
-        cleadPlate = ThisJoint.CreatePlateRectangular(m_FinPlateRole, distanceToEnd, VCRatColumnPlateWidth, VCRatColumnPlateThickness, auxCS)
-        cleadPlate.Material = FinPlateMaterial
-        cleadPlate.Coating = FinPlateCoating
-        cleadPlate.Denotation = FinPlateName
-        cleadPlate.Note = FinPlateOthers
+        finPlate = ThisJoint.CreatePlateRectangular(m_FinPlateRole, distanceToEnd, VCRatColumnPlateWidth, VCRatColumnPlateThickness, auxCS)
+        finPlate.Material = FinPlateMaterial
+        finPlate.Coating = FinPlateCoating
+        finPlate.Denotation = FinPlateName
+        finPlate.Note = FinPlateOthers
         If FinPlateCommodity <> "" Then
-            cleadPlate.ItemNumber = FinPlateCommodity
+            finPlate.ItemNumber = FinPlateCommodity
         End If
 
-        cleadPlate.Assembly = LotOrPhase
+        finPlate.Assembly = LotOrPhase
 
-        m_ResultObjects.Add(cleadPlate)
+        m_ResultObjects.Add(finPlate)
 
         'Bolts
         auxCS.Origin = pointRef
@@ -607,8 +607,8 @@ Partial Public Class ZenreNiaVCRatColumn
         cbolt.BoltSet = BoltsAssembly
         cbolt.SetHoleTolerance(2, True)
         affectedObj = ThisJoint.CreateObjectsArray()
-        affectedObj.Add(ccutback)
-        affectedObj.Add(cleadPlate)
+        affectedObj.Add(strut)
+        affectedObj.Add(finPlate)
 
         ' Each bolt group joins the strut to its own fin plate only. The column is joined by the
         ' weld.
@@ -617,7 +617,7 @@ Partial Public Class ZenreNiaVCRatColumn
 
         'Welds
         cweldObj = ThisJoint.CreateObjectsArray()
-        cweldObj.Add(cleadPlate)
+        cweldObj.Add(finPlate)
         cweldObj.Add(m_SupportingColumn)
 
         auxCS.setFrom(cs)
@@ -636,10 +636,10 @@ Partial Public Class ZenreNiaVCRatColumn
         'Fin Plate2
         auxCS.setFrom(cs)
         If (changeHanding) Then
-            point.setFrom(ccutback.StartPoint)
+            point.setFrom(strut.StartPoint)
             auxCS.RotateCSAroundY(Math.PI / 2)
         Else
-            point.setFrom(ccutback.EndPoint)
+            point.setFrom(strut.EndPoint)
             auxCS.RotateCSAroundY(Math.PI / 2)
         End If
 
@@ -655,9 +655,9 @@ Partial Public Class ZenreNiaVCRatColumn
         vector.setFrom(auxCS.XAxis)
         vector.Normalize()
         If (VCRatColumnFixingFace = "Narrow") Then
-            vector.Multiply(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1))
+            vector.Multiply(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1))
         Else
-            vector.Multiply(ccutback.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (27.5 + 25))
+            vector.Multiply(strut.getProfType.getGeometricalData(eProfCommonData.sdAlpha) - (27.5 + 25))
         End If
         point.Add(vector)
         auxCS.Origin = point
@@ -689,18 +689,18 @@ Partial Public Class ZenreNiaVCRatColumn
 
         'Commodity - Material - Coating - Denotation - Note
         m_FinPlateRole = ConstructionHelpers.ConstructRole(FinPlateRoleName & "#8" & m_RailCount & m_RailCount, eClassType.Plate, False)
-        cleadPlate2 = ThisJoint.CreatePlateRectangular(m_FinPlateRole, distanceToEnd, VCRatColumnPlateWidth, VCRatColumnPlateThickness, auxCS)
-        cleadPlate2.Material = FinPlateMaterial
-        cleadPlate2.Coating = FinPlateCoating
-        cleadPlate2.Denotation = FinPlateName
-        cleadPlate2.Note = FinPlateOthers
+        finPlate2 = ThisJoint.CreatePlateRectangular(m_FinPlateRole, distanceToEnd, VCRatColumnPlateWidth, VCRatColumnPlateThickness, auxCS)
+        finPlate2.Material = FinPlateMaterial
+        finPlate2.Coating = FinPlateCoating
+        finPlate2.Denotation = FinPlateName
+        finPlate2.Note = FinPlateOthers
         If FinPlateCommodity <> "" Then
-            cleadPlate2.ItemNumber = FinPlateCommodity
+            finPlate2.ItemNumber = FinPlateCommodity
         End If
 
-        cleadPlate2.Assembly = LotOrPhase
+        finPlate2.Assembly = LotOrPhase
 
-        m_ResultObjects.Add(cleadPlate2)
+        m_ResultObjects.Add(finPlate2)
 
         'Bolts
         auxCS.Origin = pointRef
@@ -718,15 +718,15 @@ Partial Public Class ZenreNiaVCRatColumn
         cbolt2.BoltSet = BoltsAssembly
         cbolt2.SetHoleTolerance(2, True)
         affectedObj = ThisJoint.CreateObjectsArray()
-        affectedObj.Add(ccutback)
-        affectedObj.Add(cleadPlate2)
+        affectedObj.Add(strut)
+        affectedObj.Add(finPlate2)
 
         cbolt2.Connect(affectedObj, eAssembleLocation.assLocNormally4Cnc)
         m_ResultObjects.Add(cbolt2)
 
         'Welds
         cweldObj = ThisJoint.CreateObjectsArray()
-        cweldObj.Add(cleadPlate2)
+        cweldObj.Add(finPlate2)
         cweldObj.Add(m_SupportingColumn)
 
         auxCS.setFrom(cs)

@@ -16,19 +16,19 @@ Partial Public Class ZenreNiaVCRatColumn
         Dim lChangeHanding As Integer = 1
         If VCRatColumnChangeHanding Then lChangeHanding = -1
         Dim lStrutCleatThickness As Double = 0.0
-        Dim lEavesBeamStrutCleatThickness As Double = 0.0
+        Dim lRightStrutCleatThickness As Double = 0.0
         Dim lJntObjects As AstObjectsArr = ThisJoint.CreateObjectsArray()
-        Dim lRailsObjArr As StraightBeam
+        Dim lEavesBeam As StraightBeam
         Dim lRailArr As AstObjectsArr
         Dim lNumberOfRail As Integer
         Dim lhpitch As Double
         ' Changed handing works on the right eaves beam and rails, otherwise on the left.
         If VCRatColumnChangeHanding Then
-            lRailsObjArr = m_RightEavesBeam
+            lEavesBeam = m_RightEavesBeam
             lRailArr = m_RightSideRails
             lNumberOfRail = NumberOfRightRails
         Else
-            lRailsObjArr = m_LeftEavesBeam
+            lEavesBeam = m_LeftEavesBeam
             lRailArr = m_LeftSideRails
             lNumberOfRail = NumberOfLeftRails
         End If
@@ -55,7 +55,7 @@ Partial Public Class ZenreNiaVCRatColumn
             ' it spans rails m_RailCount and m_RailCount + 1, so both indexes must exist in the
             ' rail array.
             lLeftStrutRail = lRailArr(lNumberOfRail - 1)
-            lRightStrutRail = lRailsObjArr
+            lRightStrutRail = lEavesBeam
         Else
             lLeftStrutRail = lRailArr(m_RailCount)
             lRightStrutRail = lRailArr(m_RailCount + 1)
@@ -140,7 +140,7 @@ Partial Public Class ZenreNiaVCRatColumn
             'try to get a blot on the other webs for strut
             lBolt = GetNearestBolt(lLeftStrutRail, strutData.HolesPitch_X / 2, lLeftStrutPoint, False)
         End If
-        Dim lhr As Boolean, lbr As Boolean
+        Dim lHasRailCleat As Boolean, lHasLappedRail As Boolean
         Dim lSagCrDist As Double
         If Not lBolt Is Nothing Then
             lSagCrDist = 0
@@ -159,13 +159,13 @@ Partial Public Class ZenreNiaVCRatColumn
             End If
             lPoint3D.Add(lVec)
 
-            lStrutCleatThickness = GetRailCleatThickness(lBolt, lPoint3D, lhr, lbr, lSagCrDist)
-            ' Thickness resolution: if lhr is set, the value returned is kept. If only lbr is set,
+            lStrutCleatThickness = GetRailCleatThickness(lBolt, lPoint3D, lHasRailCleat, lHasLappedRail, lSagCrDist)
+            ' Thickness resolution: if lHasRailCleat is set, the value returned is kept. If only lHasLappedRail is set,
             ' a distance under 0.005 falls back to PointRefFactor for C sections or to the rail
             ' thickness; otherwise the distance itself is used. If neither flag is set, the
             ' thickness is 0.
-            If Not lhr Then
-                If lbr Then
+            If Not lHasRailCleat Then
+                If lHasLappedRail Then
                     If lSagCrDist < 0.005 Then
                         If IsCSection Then
                             lStrutCleatThickness = strutData.PointRefFactor
@@ -209,7 +209,7 @@ Partial Public Class ZenreNiaVCRatColumn
 
         Dim lPlane As New plane
         Dim lSecondCleat As StraightBeam
-        Dim lBolt1 As Bolt, lhr2 As Boolean, lbr2 As Boolean
+        Dim lBolt1 As Bolt, lHasRailCleat2 As Boolean, lHasLappedRail2 As Boolean
         If IsEavesStrut Then
             lStrutPoint.setFrom(lRightStrutPoint)
             lVec.setFrom(m_SystemCS.XAxis)
@@ -234,9 +234,9 @@ Partial Public Class ZenreNiaVCRatColumn
             lStrutPoint2.Add(lVec)
 
             lStrutCS.setFrom(lStrutSystemPointBase)
-            lStrutCS.RotateCSAroundY(CDbl(Math.PI / 2))
+            lStrutCS.RotateCSAroundY(Math.PI / 2)
             If VCRatColumnChangeHanding Then
-                lStrutCS.RotateCSAroundX(CDbl(Math.PI))
+                lStrutCS.RotateCSAroundX(Math.PI)
                 lSecondCleat = ThisJoint.CreateStraightBeam(strutData.DroppedCleatClassName, strutData.DroppedCleatSectionName, m_RightStrutEndCleatRole, lStrutPoint2, lStrutPoint, lStrutCS)
             Else
                 lSecondCleat = ThisJoint.CreateStraightBeam(strutData.DroppedCleatClassName, strutData.DroppedCleatSectionName, m_LeftStrutEndCleatRole, lStrutPoint, lStrutPoint2, lStrutCS)
@@ -274,7 +274,7 @@ Partial Public Class ZenreNiaVCRatColumn
             lStrutCS.setFrom(lStrutSystemPointBase)
             'update cleat for side rail
             lStrutCS.RotateCSAroundZ(Math.PI)
-            lStrutCS.RotateCSAroundX(CDbl(-(Math.PI / 2)))
+            lStrutCS.RotateCSAroundX(-(Math.PI / 2))
 
             ' Create the start cleat    
             If VCRatColumnChangeHanding Then
@@ -326,27 +326,27 @@ Partial Public Class ZenreNiaVCRatColumn
                 End If
                 lPoint3D.Add(lVec)
 
-                lEavesBeamStrutCleatThickness = GetRailCleatThickness(lBolt, lPoint3D, lhr2, lbr2, lSagCrDist)
-                If Not lhr2 Then
-                    If lbr2 Then
+                lRightStrutCleatThickness = GetRailCleatThickness(lBolt, lPoint3D, lHasRailCleat2, lHasLappedRail2, lSagCrDist)
+                If Not lHasRailCleat2 Then
+                    If lHasLappedRail2 Then
                         If lSagCrDist < 0.005 Then
                             If IsCSection Then
-                                lEavesBeamStrutCleatThickness = strutData.PointRefFactor
+                                lRightStrutCleatThickness = strutData.PointRefFactor
                             Else
-                                lEavesBeamStrutCleatThickness = m_RailData.Thickness
+                                lRightStrutCleatThickness = m_RailData.Thickness
                             End If
                         Else
-                            lEavesBeamStrutCleatThickness = lSagCrDist
+                            lRightStrutCleatThickness = lSagCrDist
                         End If
                     Else
-                        lEavesBeamStrutCleatThickness = 0
+                        lRightStrutCleatThickness = 0
                     End If
                 End If
 
                 'update up and down cleat angle
                 lVec.setFrom(m_SystemCS.YAxis)
                 lVec.Normalize()
-                lVec.Multiply(-lEavesBeamStrutCleatThickness)
+                lVec.Multiply(-lRightStrutCleatThickness)
                 lPoint3D.setFrom(lSecondCleat.StartPoint)
                 lPoint3D.Add(lVec)
                 lSecondCleat.StartPoint = lPoint3D
@@ -432,15 +432,15 @@ Partial Public Class ZenreNiaVCRatColumn
                 lPoint3D.Add(lVec)
                 lVCR.EndPoint = lPoint3D
             End If
-            ' lEavesBeamStrutCleatThickness is only assigned in the side-rail branch. An eaves
+            ' lRightStrutCleatThickness is only assigned in the side-rail branch. An eaves
             ' strut never uses it and takes a fixed gap of 6 at its upper end.
             If IsEavesStrut Then
                 lCutEndGap = 6
             Else
                 If CheckRailFlange(lStrutSystemPointBase, lRightStrutRail, lLeftStrutPoint, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) Then
-                    lCutEndGap = strutData.Cleat.Rotation + lEavesBeamStrutCleatThickness
+                    lCutEndGap = strutData.Cleat.Rotation + lRightStrutCleatThickness
                 Else
-                    lCutEndGap = strutData.EndGap + lEavesBeamStrutCleatThickness
+                    lCutEndGap = strutData.EndGap + lRightStrutCleatThickness
                     lPoint3D.setFrom(lVCR.StartPoint)
                     lVec.setFrom(lStrutSystemPointBase.YAxis)
                     lVCRRailThickness = SideAntiSagBase2.GetRailThickness(lRightStrutRail, m_ManufacturerName)
@@ -492,9 +492,9 @@ Partial Public Class ZenreNiaVCRatColumn
                 lCutEndGap = 6
             Else
                 If CheckRailFlange(lStrutSystemPointBase, lRightStrutRail, lLeftStrutPoint, m_RailData.Height - (m_RailData.GaugeLine2 / 2 + m_RailData.GaugeLine1) - 5, 3) Then
-                    lCutEndGap = strutData.Cleat.Rotation + lEavesBeamStrutCleatThickness
+                    lCutEndGap = strutData.Cleat.Rotation + lRightStrutCleatThickness
                 Else
-                    lCutEndGap = strutData.EndGap + lEavesBeamStrutCleatThickness
+                    lCutEndGap = strutData.EndGap + lRightStrutCleatThickness
                     lPoint3D.setFrom(lVCR.EndPoint)
                     lVec.setFrom(lStrutSystemPointBase.YAxis)
                     lVCRRailThickness = SideAntiSagBase2.GetRailThickness(lRightStrutRail, m_ManufacturerName)

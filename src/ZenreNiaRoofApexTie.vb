@@ -277,12 +277,12 @@ Public Class ZenreNiaRoofApexTie
     Public Overrides Sub CreateObjects()
         Try
             Dim m_AddSpace As Boolean
-            Dim m_SettingOutArr() As Double, count As Integer, addedelement As Integer, sectionstring As String
-            Dim m_CeatData As String
+            Dim m_SettingOutArr() As Double, count As Integer, addedelement As Integer, restraintCode As String
+            Dim m_CleatData As String
             Dim m_SectionKey As String, m_HorzMemberSpace As Double
-            Dim MiddlePoint As DSCGEOMCOMLib.Vector3d, BottomPoint As DSCGEOMCOMLib.Point3d
+            Dim OffsetVector As DSCGEOMCOMLib.Vector3d, BottomPoint As DSCGEOMCOMLib.Point3d
             Dim Purlin1NewRefPoint As DSCGEOMCOMLib.Point3d
-            Dim CleatPlane As DSCGEOMCOMLib.plane, Purlin1 As AstSTEELAUTOMATIONLib.StraightBeam
+            Dim CleatPlane As DSCGEOMCOMLib.plane, ExistingItem As AstSTEELAUTOMATIONLib.StraightBeam
             MyBase.CreateObjects()
             '   Set parts
             '
@@ -376,7 +376,7 @@ Public Class ZenreNiaRoofApexTie
                 CladdingType = "NonRestrained"
             End If
 
-            m_CeatData = CladdingType
+            m_CleatData = CladdingType
 
 
             '   Get Section Data from values
@@ -388,20 +388,20 @@ Public Class ZenreNiaRoofApexTie
                 .SetCurrent("AstorRules.UK_SPT_CR_Accessories_Stds")
                 .AddSearchCriteria(1, PurlinData.StandardKEY)
                 .AddSearchCriteria(2, "Roof_Apex_Tie")
-                .AddSearchCriteria(3, m_CeatData)
+                .AddSearchCriteria(3, m_CleatData)
                 .Search()
                 m_SectionKey = New String("")
                 m_SectionKey = .GetAt(5)
-                sectionstring = .GetAt(9)
-                RestraintType = sectionstring
+                restraintCode = .GetAt(9)
+                RestraintType = restraintCode
             End With
             '
             '   Get the BraceData
             '
-            If sectionstring = "AR" Then
-                m_CeatData = "Restrained"
+            If restraintCode = "AR" Then
+                m_CleatData = "Restrained"
             Else
-                m_CeatData = "NonRestrained"
+                m_CleatData = "NonRestrained"
             End If
             '
             '   Obtain the geometric data
@@ -412,12 +412,12 @@ Public Class ZenreNiaRoofApexTie
             ApexStrutData.EavesBeamGaugeLine1 = PurlinData.GaugeLine1
             ApexStrutData.EavesBeamGaugeLine2 = PurlinData.GaugeLine2
             ApexStrutData.KEY = m_SectionKey
-            RoofAntiSagBase1.GetEavesBraceData(ApexStrutData, m_CeatData)
+            RoofAntiSagBase1.GetEavesBraceData(ApexStrutData, m_CleatData)
             '
             '   Set the references
             '
             m_HorzMemberSpace = 0
-            MiddlePoint = New DSCGEOMCOMLib.Vector3dClass
+            OffsetVector = New DSCGEOMCOMLib.Vector3dClass
             BottomPoint = New DSCGEOMCOMLib.Point3dClass
             Purlin1NewRefPoint = New DSCGEOMCOMLib.Point3dClass
             CleatPlane = New DSCGEOMCOMLib.planeClass
@@ -431,19 +431,19 @@ Public Class ZenreNiaRoofApexTie
                     ' pulled back by TieOffset, reversed when mirrored. With bays of 3000 and 3000
                     ' and a TieOffset of 50, the points lie at 2950 and 5950.
                     m_HorzMemberSpace = m_HorzMemberSpace + m_SettingOut(count)
-                    MiddlePoint.setFrom(SystemCS1.XAxis)
-                    MiddlePoint.Normalize()
-                    MiddlePoint.Multiply(m_HorzMemberSpace)
+                    OffsetVector.setFrom(SystemCS1.XAxis)
+                    OffsetVector.Normalize()
+                    OffsetVector.Multiply(m_HorzMemberSpace)
                     BottomPoint.setFrom(SystemCS1.Origin)
-                    BottomPoint.Add(MiddlePoint)
+                    BottomPoint.Add(OffsetVector)
                     ' The vector was scaled by the running distance, so it is normalised again
                     ' before it is scaled by the offset.
-                    MiddlePoint.Normalize()
-                    MiddlePoint.Multiply(ApexStrutData.TieOffset * -1)
+                    OffsetVector.Normalize()
+                    OffsetVector.Multiply(ApexStrutData.TieOffset * -1)
                     If MirrorApexTie Then
-                        MiddlePoint.Multiply(-1)
+                        OffsetVector.Multiply(-1)
                     End If
-                    BottomPoint.Add(MiddlePoint)
+                    BottomPoint.Add(OffsetVector)
                     ExistingReferencePoints.Add(BottomPoint)
                 Next count
             Else
@@ -454,41 +454,41 @@ Public Class ZenreNiaRoofApexTie
                 '
                 '   get existing points for SecondPurlin
                 '
-                For Each Purlin1 In ExistingItems
+                For Each ExistingItem In ExistingItems
                     Purlin1NewRefPoint = New DSCGEOMCOMLib.Point3dClass
                     ' Non-restrained ties take the purlin's top reference axis and restrained ties
                     ' its bottom one. Both are projected onto a plane through the origin that is
                     ' normal to SystemCS1 Y.
-                    If sectionstring = "AN" Then
-                        Purlin1.getRefAxisWCS(eProfRefAxis.eProfRefAxisTopRef, BottomPoint, MiddlePoint)
+                    If restraintCode = "AN" Then
+                        ExistingItem.getRefAxisWCS(eProfRefAxis.eProfRefAxisTopRef, BottomPoint, OffsetVector)
                     Else
-                        Purlin1.getRefAxisWCS(eProfRefAxis.eProfRefAxisBottomRef, BottomPoint, MiddlePoint)
+                        ExistingItem.getRefAxisWCS(eProfRefAxis.eProfRefAxisBottomRef, BottomPoint, OffsetVector)
                     End If
                     '
                     '   Project the reference point to existing Apex tie cleat plane
                     '
                     Purlin1NewRefPoint.setFrom(BottomPoint)
                     Purlin1NewRefPoint.orthoProject(CleatPlane)
-                    MiddlePoint.setFrom(SystemCS1.XAxis)
-                    MiddlePoint.Normalize()
+                    OffsetVector.setFrom(SystemCS1.XAxis)
+                    OffsetVector.Normalize()
                     '
                     '   Displace the reference point, depending on the Apex tie restraint
                     '
-                    If sectionstring = "AN" Then
+                    If restraintCode = "AN" Then
                         ' Non-restrained points move back by the cleat thickness less 1. When
                         ' mirrored they also move forward by twice (SetoutDistance +
                         ' BottomCleatThickness), so the cleat lands on the other face.
-                        MiddlePoint.Multiply((ApexStrutData.BottomCleatThickness - 1) * -1)
-                        Purlin1NewRefPoint.Add(MiddlePoint)
+                        OffsetVector.Multiply((ApexStrutData.BottomCleatThickness - 1) * -1)
+                        Purlin1NewRefPoint.Add(OffsetVector)
                         If MirrorApexTie Then
-                            MiddlePoint.Normalize()
-                            MiddlePoint.Multiply(-1)
-                            MiddlePoint.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * 2)
-                            Purlin1NewRefPoint.Add(MiddlePoint)
+                            OffsetVector.Normalize()
+                            OffsetVector.Multiply(-1)
+                            OffsetVector.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * 2)
+                            Purlin1NewRefPoint.Add(OffsetVector)
                         End If
                     End If
                     ExistingReferencePoints.Add(Purlin1NewRefPoint)
-                Next Purlin1
+                Next ExistingItem
             End If
 
             '
@@ -497,7 +497,7 @@ Public Class ZenreNiaRoofApexTie
             For m_RowCount = 0 To m_NumberOfRows - 1
                 ' Any restraint code other than "AR" or "AN" creates nothing for any row, yet the
                 ' joint is still saved with the empty result.
-                Select Case sectionstring
+                Select Case restraintCode
                     Case "AR"
                         CreateApexRestraint()
                     Case "AN"
@@ -542,7 +542,7 @@ Public Class ZenreNiaRoofApexTie
         Dim Purlin1RefPoint As DSCGEOMCOMLib.Point3d, Purlin2RefPoint As DSCGEOMCOMLib.Point3d, HoleArranger As AstSTEELAUTOMATIONLib.Hole
         Dim Purlin1RefPoint2 As DSCGEOMCOMLib.Point3d, Purlin2RefPoint2 As DSCGEOMCOMLib.Point3d
         Dim BoltPoint As DSCGEOMCOMLib.Point3d, BoltCS As DSCGEOMCOMLib.CS3d, CleatPlane As DSCGEOMCOMLib.plane
-        Dim apexCleat1 As AstSTEELAUTOMATIONLib.StraightBeam, MiddlePoint As DSCGEOMCOMLib.Vector3d
+        Dim apexCleat1 As AstSTEELAUTOMATIONLib.StraightBeam, OffsetVector As DSCGEOMCOMLib.Vector3d
         Dim apexCleat2 As AstSTEELAUTOMATIONLib.StraightBeam, TieProfileWeb As Double, CleatBolt As AstSTEELAUTOMATIONLib.Bolt
         Dim HoleRole As AstSTEELAUTOMATIONLib.Role, RigidApexTie As AstSTEELAUTOMATIONLib.StraightBeam
         Dim BottomCleatDirection As Integer
@@ -554,7 +554,7 @@ Public Class ZenreNiaRoofApexTie
         Purlin2RefPoint = New DSCGEOMCOMLib.Point3dClass
         Purlin1RefPoint2 = New DSCGEOMCOMLib.Point3dClass
         Purlin2RefPoint2 = New DSCGEOMCOMLib.Point3dClass
-        MiddlePoint = New DSCGEOMCOMLib.Vector3dClass
+        OffsetVector = New DSCGEOMCOMLib.Vector3dClass
         BoltPoint = New DSCGEOMCOMLib.Point3dClass
         CleatPlane = New DSCGEOMCOMLib.planeClass
         BottomCleatDirection = 1
@@ -565,33 +565,33 @@ Public Class ZenreNiaRoofApexTie
         '   Set the reference point for PURLIN1
         '
         Purlin1RefPoint.setFrom(SystemCS1.Origin)
-        MiddlePoint.setFrom(SystemCS1.XAxis)
+        OffsetVector.setFrom(SystemCS1.XAxis)
         '
         '   Get the reference points from all existing purlins related to the apex purlin
         '
-        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), MiddlePoint)
+        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), OffsetVector)
         Purlin1RefPoint.orthoProject(CleatPlane)
-        MiddlePoint.setFrom(SystemCS1.ZAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS1.ZAxis)
+        OffsetVector.Normalize()
         '
         '   Displace the reference point to the center of the Bottom cleat first bolt on PURLIN1
         '
-        MiddlePoint.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2) - PurlinData.Height / 2)
-        Purlin1RefPoint.Add(MiddlePoint)
+        OffsetVector.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2) - PurlinData.Height / 2)
+        Purlin1RefPoint.Add(OffsetVector)
         Purlin1RefPoint2.setFrom(Purlin1RefPoint)
         '
         '   Create apexCleat1 base points, Bottom point
         '
-        MiddlePoint.setFrom(SystemCS1.ZAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / 2)
-        Purlin1RefPoint.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS1.ZAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomCleatLength / 2)
+        Purlin1RefPoint.Add(OffsetVector)
         Purlin2RefPoint.setFrom(Purlin1RefPoint)
         ' Multiplying by -2 flips the +half-length vector and doubles it, so the second point lies
         ' at the other end. A BottomCleatLength of 300 puts the ends at +150 and -150 from the
         ' bolt centre.
-        MiddlePoint.Multiply(-2)
-        Purlin2RefPoint.Add(MiddlePoint)
+        OffsetVector.Multiply(-2)
+        Purlin2RefPoint.Add(OffsetVector)
         '
         '   Set the CS3d to create the apexCleat1 in WCS
         '
@@ -633,17 +633,17 @@ Public Class ZenreNiaRoofApexTie
             '
             BoltCS.setFrom(SystemCS1)
             BoltPoint.setFrom(Purlin1RefPoint)
-            MiddlePoint.setFrom(BoltCS.ZAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / -2)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.setFrom(BoltCS.ZAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.BottomCleatLength / -2)
+            BoltPoint.Add(OffsetVector)
 
-            MiddlePoint.setFrom(BoltCS.XAxis)
-            MiddlePoint.Normalize()
+            OffsetVector.setFrom(BoltCS.XAxis)
+            OffsetVector.Normalize()
             ' The hole centre sits SetoutDistance + BottomCleatThickness off the cleat. The bolt
             ' branch below uses TieOffset instead.
-            MiddlePoint.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * BottomCleatDirection)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * BottomCleatDirection)
+            BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
             BoltCS.RotateCSAroundX(1.5707963267948966)
             '
@@ -661,14 +661,14 @@ Public Class ZenreNiaRoofApexTie
             '   Create a bolt to connect the bottom of the Apex Tie Cleat to the slender web on PURLIN1
             '
             BoltPoint.setFrom(Purlin1RefPoint)
-            MiddlePoint.setFrom(BoltCS.ZAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / -2)
-            BoltPoint.Add(MiddlePoint)
-            MiddlePoint.setFrom(BoltCS.XAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.TieOffset * BottomCleatDirection)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.setFrom(BoltCS.ZAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.BottomCleatLength / -2)
+            BoltPoint.Add(OffsetVector)
+            OffsetVector.setFrom(BoltCS.XAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.TieOffset * BottomCleatDirection)
+            BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
             BoltCS.RotateCSAroundX(1.5707963267948966)
             '
@@ -691,32 +691,32 @@ Public Class ZenreNiaRoofApexTie
         '   Set the reference point for PURLIN2
         '
         Purlin2RefPoint.setFrom(SystemCS2.Origin)
-        MiddlePoint.setFrom(SystemCS2.XAxis)
+        OffsetVector.setFrom(SystemCS2.XAxis)
         '
         '   Get the reference points from all existing purlins related to the apex purlin
         '
-        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), MiddlePoint)
+        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), OffsetVector)
         Purlin2RefPoint.orthoProject(CleatPlane)
-        MiddlePoint.setFrom(SystemCS2.ZAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS2.ZAxis)
+        OffsetVector.Normalize()
         '
         '   Displace the reference point to the center of the Bottom cleat first bolt on PURLIN2
         '
-        MiddlePoint.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2) - PurlinData.Height / 2)
-        Purlin2RefPoint.Add(MiddlePoint)
+        OffsetVector.Multiply(PurlinData.GaugeLine1 + (PurlinData.GaugeLine2 / 2) - PurlinData.Height / 2)
+        Purlin2RefPoint.Add(OffsetVector)
         Purlin2RefPoint2.setFrom(Purlin2RefPoint)
         '
         '   Create apexCleat2 base points, Bottom point
         '
-        MiddlePoint.setFrom(SystemCS2.ZAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / 2)
-        Purlin2RefPoint.Add(MiddlePoint)
-        MiddlePoint.Multiply(-2)
+        OffsetVector.setFrom(SystemCS2.ZAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomCleatLength / 2)
+        Purlin2RefPoint.Add(OffsetVector)
+        OffsetVector.Multiply(-2)
         ' From here Purlin1RefPoint holds the +half-length end of the second cleat, not a PURLIN1
         ' point. The PURLIN2 hole and bolt positions below start from it.
         Purlin1RefPoint.setFrom(Purlin2RefPoint)
-        Purlin2RefPoint.Add(MiddlePoint)
+        Purlin2RefPoint.Add(OffsetVector)
         '
         '   Set the CS3d to create the apexCleat2 in WCS
         '
@@ -753,17 +753,17 @@ Public Class ZenreNiaRoofApexTie
             '
             BoltCS.setFrom(SystemCS2)
             BoltPoint.setFrom(Purlin1RefPoint)
-            MiddlePoint.setFrom(BoltCS.ZAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / -2)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.setFrom(BoltCS.ZAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.BottomCleatLength / -2)
+            BoltPoint.Add(OffsetVector)
 
-            MiddlePoint.setFrom(BoltCS.XAxis)
-            MiddlePoint.Normalize()
+            OffsetVector.setFrom(BoltCS.XAxis)
+            OffsetVector.Normalize()
             ' The sign is opposite to the first cleat because this cleat's CS was turned half a
             ' turn about Z.
-            MiddlePoint.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * -1 * BottomCleatDirection)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * -1 * BottomCleatDirection)
+            BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
             BoltCS.RotateCSAroundX(1.5707963267948966)
             '
@@ -780,14 +780,14 @@ Public Class ZenreNiaRoofApexTie
             '   Create a bolt to connect the bottom of the Apex Tie Cleat to the slender web on PURLIN2
             '
             BoltPoint.setFrom(Purlin1RefPoint)
-            MiddlePoint.setFrom(BoltCS.ZAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / -2)
-            BoltPoint.Add(MiddlePoint)
-            MiddlePoint.setFrom(BoltCS.XAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(ApexStrutData.TieOffset * -1 * BottomCleatDirection)
-            BoltPoint.Add(MiddlePoint)
+            OffsetVector.setFrom(BoltCS.ZAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.BottomCleatLength / -2)
+            BoltPoint.Add(OffsetVector)
+            OffsetVector.setFrom(BoltCS.XAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(ApexStrutData.TieOffset * -1 * BottomCleatDirection)
+            BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
             BoltCS.RotateCSAroundX(1.5707963267948966)
             '
@@ -811,36 +811,36 @@ Public Class ZenreNiaRoofApexTie
         '
         ' Replace the purlin thickness along its web on Z
         '
-        MiddlePoint.setFrom(SystemCS1.ZAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS1.ZAxis)
+        OffsetVector.Normalize()
         ' Both tie ends move along their purlin's Z by half the cleat length less WebBendDistance.
-        MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / 2 - ApexStrutData.WebBendDistance)
-        Purlin1RefPoint2.Add(MiddlePoint)
-        MiddlePoint.setFrom(SystemCS2.ZAxis)
+        OffsetVector.Multiply(ApexStrutData.BottomCleatLength / 2 - ApexStrutData.WebBendDistance)
+        Purlin1RefPoint2.Add(OffsetVector)
+        OffsetVector.setFrom(SystemCS2.ZAxis)
 
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomCleatLength / 2 - ApexStrutData.WebBendDistance)
-        Purlin2RefPoint2.Add(MiddlePoint)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomCleatLength / 2 - ApexStrutData.WebBendDistance)
+        Purlin2RefPoint2.Add(OffsetVector)
         ' The D value of the cleat profile shifts both tie ends along SystemCS1 X, flipped when
         ' mirrored.
         TieProfileWeb = apexCleat1.getProfType().getGeometricalData(eProfCommonData.ePrfCommonD)
         ' Replace the purlin thickness along its web on X
-        MiddlePoint.setFrom(SystemCS1.XAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(TieProfileWeb * BottomCleatDirection)
-        Purlin1RefPoint2.Add(MiddlePoint)
-        Purlin2RefPoint2.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS1.XAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(TieProfileWeb * BottomCleatDirection)
+        Purlin1RefPoint2.Add(OffsetVector)
+        Purlin2RefPoint2.Add(OffsetVector)
         '
         '  Replace the effect of the bottom point on Y axis related to the beam point of reference
         '
-        MiddlePoint.setFrom(SystemCS1.YAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomPointOffset)
-        Purlin1RefPoint2.Add(MiddlePoint)
-        MiddlePoint.setFrom(SystemCS2.YAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomPointOffset)
-        Purlin2RefPoint2.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS1.YAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomPointOffset)
+        Purlin1RefPoint2.Add(OffsetVector)
+        OffsetVector.setFrom(SystemCS2.YAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomPointOffset)
+        Purlin2RefPoint2.Add(OffsetVector)
         '
         '   Create the Tie member cuts
         '
@@ -857,25 +857,25 @@ Public Class ZenreNiaRoofApexTie
         '
         Dim CleatVector As DSCGEOMCOMLib.Vector3d
         CleatVector = New DSCGEOMCOMLib.Vector3dClass
-        MiddlePoint = Purlin2RefPoint2.Subtract(Purlin1RefPoint2)
+        OffsetVector = Purlin2RefPoint2.Subtract(Purlin1RefPoint2)
         '
         '   Displace the purlin reference point near but not on purlin2 delta offset,
         '   to dodge an error when calculating an angle
         '
-        MiddlePoint.Normalize()
-        ' After this MiddlePoint points from the Purlin2 end toward the Purlin1 end, and it
+        OffsetVector.Normalize()
+        ' After this OffsetVector points from the Purlin2 end toward the Purlin1 end, and it
         ' becomes the plane normal below.
-        MiddlePoint.Multiply(ApexStrutData.BottomEndDistance)
-        Purlin2RefPoint2.Add(MiddlePoint)
-        MiddlePoint.Multiply(-1)
-        Purlin1RefPoint2.Add(MiddlePoint)
+        OffsetVector.Multiply(ApexStrutData.BottomEndDistance)
+        Purlin2RefPoint2.Add(OffsetVector)
+        OffsetVector.Multiply(-1)
+        Purlin1RefPoint2.Add(OffsetVector)
         '
         '   Move the points by the tie offset, square to the tie
         '
         CleatVector.setFrom(SystemCS1.ZAxis)
         ' Projecting Z onto the plane normal to the tie gives a direction square to the tie. Both
         ' ends move by the same vector, so the tie keeps its direction.
-        CleatPlane.CreateFromPointAndNormal(SystemCS1.Origin, MiddlePoint)
+        CleatPlane.CreateFromPointAndNormal(SystemCS1.Origin, OffsetVector)
 
         CleatVector.Project(CleatPlane)
         CleatVector.Normalize()
@@ -931,7 +931,7 @@ Public Class ZenreNiaRoofApexTie
         '
         '   Position the bolt for the top brace cleat 
         '
-        BoltCS.setFrom(CType(RigidApexTie.getSysCSMid(), DSCGEOMCOMLib.CS3d))
+        BoltCS.setFrom(RigidApexTie.getSysCSMid())
         If MirrorApexTie Then
             BoltCS.RotateCSAroundX(1.5707963267948966)
             BoltCS.RotateCSAroundY(Math.PI)
@@ -951,16 +951,16 @@ Public Class ZenreNiaRoofApexTie
         '
         '   Position the bolt for the top strut cleat first bolt
         '
-        MiddlePoint.setFrom(BoltCS.XAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(BoltCS.XAxis)
+        OffsetVector.Normalize()
         ' The second bolt sits one pitch along the tie's mid CS X. Its sign flips with mirroring
         ' and is opposite to the PURLIN2 end below.
         If MirrorApexTie Then
-            MiddlePoint.Multiply(ApexStrutData.BottomHolesPitch)
+            OffsetVector.Multiply(ApexStrutData.BottomHolesPitch)
         Else
-            MiddlePoint.Multiply(ApexStrutData.BottomHolesPitch * -1)
+            OffsetVector.Multiply(ApexStrutData.BottomHolesPitch * -1)
         End If
-        BoltPoint.Add(MiddlePoint)
+        BoltPoint.Add(OffsetVector)
         BoltCS.Origin = BoltPoint
         CleatBolt = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, ApexStrutData.BottomHolesPitch, 0, 1, 1, ApexStrutData.BottomBoltsDiameter, BoltCS)
         CleatBolt.AssemblyLocation = eAssembleLocation.eAssembleLocationInShop
@@ -986,7 +986,7 @@ Public Class ZenreNiaRoofApexTie
         '
         '   Position the bolts for the top strut cleat second bolt
         '
-        BoltCS.setFrom(CType(RigidApexTie.getSysCSMid(), DSCGEOMCOMLib.CS3d))
+        BoltCS.setFrom(RigidApexTie.getSysCSMid())
         If MirrorApexTie Then
             BoltCS.RotateCSAroundX(1.5707963267948966)
             BoltCS.RotateCSAroundY(Math.PI)
@@ -1003,14 +1003,14 @@ Public Class ZenreNiaRoofApexTie
         BottomCleatBolt12.Connect(BoltObjects, eAssembleLocation.eAssembleLocationInShop)
         ResultObjects.Add(BottomCleatBolt12)
 
-        MiddlePoint.setFrom(BoltCS.XAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(BoltCS.XAxis)
+        OffsetVector.Normalize()
         If MirrorApexTie Then
-            MiddlePoint.Multiply(ApexStrutData.BottomHolesPitch * -1)
+            OffsetVector.Multiply(ApexStrutData.BottomHolesPitch * -1)
         Else
-            MiddlePoint.Multiply(ApexStrutData.BottomHolesPitch)
+            OffsetVector.Multiply(ApexStrutData.BottomHolesPitch)
         End If
-        BoltPoint.Add(MiddlePoint)
+        BoltPoint.Add(OffsetVector)
         BoltCS.Origin = BoltPoint
         BottomCleatBolt11 = ThisJoint.CreateBoltInfinitMid(m_BoltRole, BoltGrade, BoltType, ApexStrutData.BottomHolesPitch, 0, 1, 1, ApexStrutData.BottomBoltsDiameter, BoltCS)
         BottomCleatBolt11.AssemblyLocation = eAssembleLocation.eAssembleLocationInShop
@@ -1026,7 +1026,7 @@ Public Class ZenreNiaRoofApexTie
         Dim Purlin1RefPoint As DSCGEOMCOMLib.Point3d, Purlin2RefPoint As DSCGEOMCOMLib.Point3d
         Dim Purlin1RefPoint2 As DSCGEOMCOMLib.Point3d, Purlin2RefPoint2 As DSCGEOMCOMLib.Point3d
         Dim BoltPoint As DSCGEOMCOMLib.Point3d, CleatPlane As DSCGEOMCOMLib.plane
-        Dim apexCleat1 As AstSTEELAUTOMATIONLib.StraightBeam, MiddlePoint As DSCGEOMCOMLib.Vector3d
+        Dim apexCleat1 As AstSTEELAUTOMATIONLib.StraightBeam, OffsetVector As DSCGEOMCOMLib.Vector3d
         Dim apexCleat2 As AstSTEELAUTOMATIONLib.StraightBeam, apexTie As AstSTEELAUTOMATIONLib.StraightBeam
         Dim HoleRole As AstSTEELAUTOMATIONLib.Role
 
@@ -1035,7 +1035,7 @@ Public Class ZenreNiaRoofApexTie
         Purlin2RefPoint = New DSCGEOMCOMLib.Point3dClass
         Purlin1RefPoint2 = New DSCGEOMCOMLib.Point3dClass
         Purlin2RefPoint2 = New DSCGEOMCOMLib.Point3dClass
-        MiddlePoint = New DSCGEOMCOMLib.Vector3dClass
+        OffsetVector = New DSCGEOMCOMLib.Vector3dClass
         BoltPoint = New DSCGEOMCOMLib.Point3dClass
         CleatPlane = New DSCGEOMCOMLib.planeClass
         RoofSlopeAngle = RoofSlope1
@@ -1046,31 +1046,31 @@ Public Class ZenreNiaRoofApexTie
         '
         '   Displace the reference point to the bottom point of reference
         '
-        MiddlePoint.setFrom(SystemCS1.YAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(PurlinData.Thickness * -1)
-        Purlin1RefPoint.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS1.YAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(PurlinData.Thickness * -1)
+        Purlin1RefPoint.Add(OffsetVector)
         '
         '   Displace the reference point to the center of the bolt on PURLIN1
         '
-        MiddlePoint.setFrom(SystemCS1.XAxis)
+        OffsetVector.setFrom(SystemCS1.XAxis)
         '
         '   Create reference plane for the Tie to be projected about
         '
-        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), MiddlePoint)
+        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), OffsetVector)
         Purlin1RefPoint.orthoProject(CleatPlane)
-        MiddlePoint.setFrom(SystemCS1.ZAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS1.ZAxis)
+        OffsetVector.Normalize()
         ' Up to 15 degrees the bolt sits at GaugeLine1 from mid-height. Above that it sits at
         ' GaugeLine1 + GaugeLine2. With Height 200, GaugeLine1 50 and GaugeLine2 100, these give
         ' -50 and +50.
         If RoofSlope1 <= 15 Then
-            MiddlePoint.Multiply(PurlinData.GaugeLine1 - PurlinData.Height / 2)
+            OffsetVector.Multiply(PurlinData.GaugeLine1 - PurlinData.Height / 2)
         Else
-            MiddlePoint.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - PurlinData.Height / 2)
+            OffsetVector.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - PurlinData.Height / 2)
         End If
 
-        Purlin1RefPoint.Add(MiddlePoint)
+        Purlin1RefPoint.Add(OffsetVector)
         '
         '   Get the second bolt on the purlin point reference
         '
@@ -1078,35 +1078,35 @@ Public Class ZenreNiaRoofApexTie
         '
         '   Displace the reference point to the bottom point of reference
         '
-        MiddlePoint.setFrom(SystemCS2.YAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(PurlinData.Thickness * -1)
-        Purlin2RefPoint.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS2.YAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(PurlinData.Thickness * -1)
+        Purlin2RefPoint.Add(OffsetVector)
         '
         '   Displace the reference point to the center of the bolt on PURLIN2
         '
-        MiddlePoint.setFrom(SystemCS2.XAxis)
+        OffsetVector.setFrom(SystemCS2.XAxis)
         '
         '   Create reference plane
         '
-        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), MiddlePoint)
+        CleatPlane.CreateFromPointAndNormal(ExistingReferencePoints(m_RowCount), OffsetVector)
         Purlin2RefPoint.orthoProject(CleatPlane)
-        MiddlePoint.setFrom(SystemCS2.ZAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS2.ZAxis)
+        OffsetVector.Normalize()
         If RoofSlope1 <= 15 Then
-            MiddlePoint.Multiply(PurlinData.GaugeLine1 - PurlinData.Height / 2)
+            OffsetVector.Multiply(PurlinData.GaugeLine1 - PurlinData.Height / 2)
         Else
-            MiddlePoint.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - PurlinData.Height / 2)
+            OffsetVector.Multiply(PurlinData.GaugeLine1 + PurlinData.GaugeLine2 - PurlinData.Height / 2)
         End If
-        Purlin2RefPoint.Add(MiddlePoint)
+        Purlin2RefPoint.Add(OffsetVector)
 
         Purlin1RefPoint2.setFrom(Purlin1RefPoint)
-        MiddlePoint.setFrom(SystemCS1.YAxis)
-        MiddlePoint.Normalize()
+        OffsetVector.setFrom(SystemCS1.YAxis)
+        OffsetVector.Normalize()
         ' The leg's top point lies BottomPointOffset plus the purlin thickness along Y, after the
         ' -Thickness shift above.
-        MiddlePoint.Multiply(ApexStrutData.BottomPointOffset + PurlinData.Thickness)
-        Purlin1RefPoint2.Add(MiddlePoint)
+        OffsetVector.Multiply(ApexStrutData.BottomPointOffset + PurlinData.Thickness)
+        Purlin1RefPoint2.Add(OffsetVector)
 
         m_SagBarRole = ConstructionHelpers.ConstructRole(SagBarRoleName & "#1" & m_RowCount, eClassType.ctBentBeam, False)
         ' set the purlin weganalysisProperties
@@ -1129,10 +1129,10 @@ Public Class ZenreNiaRoofApexTie
         End If
 
         Purlin2RefPoint2.setFrom(Purlin2RefPoint)
-        MiddlePoint.setFrom(SystemCS2.YAxis)
-        MiddlePoint.Normalize()
-        MiddlePoint.Multiply(ApexStrutData.BottomPointOffset + PurlinData.Thickness)
-        Purlin2RefPoint2.Add(MiddlePoint)
+        OffsetVector.setFrom(SystemCS2.YAxis)
+        OffsetVector.Normalize()
+        OffsetVector.Multiply(ApexStrutData.BottomPointOffset + PurlinData.Thickness)
+        Purlin2RefPoint2.Add(OffsetVector)
         '
         '   Create a new role
         '
@@ -1193,14 +1193,14 @@ Public Class ZenreNiaRoofApexTie
             ResultObjects.Add(CleatBeamEnd)
 
             ' Each leg and the tie share one mitre plane, so their cut faces meet.
-            CleatMiterCS = CType(apexCleat1.GetMiterCS(apexTie, eBeamEnd.eBeamEnd_2), DSCGEOMCOMLib.CS3d)
+            CleatMiterCS = apexCleat1.GetMiterCS(apexTie, eBeamEnd.eBeamEnd_2)
             CleatPlane2.CreateFromPointAndNormal(CleatMiterCS.Origin, CleatMiterCS.ZAxis)
             CleatBeamShortening = apexCleat1.addBeamShortening(eBeamEnd.eBeamEnd_2, CleatPlane2)
             ResultObjects.Add(CleatBeamShortening)
             CleatBeamEnd2 = apexTie.addBeamShortening(eBeamEnd.eBeamEnd_1, CleatPlane2)
             ResultObjects.Add(CleatBeamEnd2)
 
-            CleatMiterCS = CType(apexCleat2.GetMiterCS(apexTie, eBeamEnd.eBeamEnd_1), DSCGEOMCOMLib.CS3d)
+            CleatMiterCS = apexCleat2.GetMiterCS(apexTie, eBeamEnd.eBeamEnd_1)
             CleatPlane2.CreateFromPointAndNormal(CleatMiterCS.Origin, CleatMiterCS.ZAxis)
             CleatBeamEnd = apexTie.addBeamShortening(eBeamEnd.eBeamEnd_2, CleatPlane2)
             ResultObjects.Add(CleatBeamEnd)
@@ -1230,20 +1230,20 @@ Public Class ZenreNiaRoofApexTie
         Else
             ' On a flat roof each tie end is cut back Thickness + 1 along the tie. A thickness of
             ' 2 gives a cut 3 in from each end.
-            MiddlePoint.setFrom(Purlin2RefPoint2.Subtract(Purlin1RefPoint2))
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(PurlinData.Thickness + 1)
+            OffsetVector.setFrom(Purlin2RefPoint2.Subtract(Purlin1RefPoint2))
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(PurlinData.Thickness + 1)
             BoltPoint.setFrom(Purlin1RefPoint2)
-            BoltPoint.Add(MiddlePoint)
-            CleatPlane2.CreateFromPointAndNormal(BoltPoint, MiddlePoint)
+            BoltPoint.Add(OffsetVector)
+            CleatPlane2.CreateFromPointAndNormal(BoltPoint, OffsetVector)
             CleatBeamEnd = apexTie.addBeamShortening(eBeamEnd.eBeamEnd_1, CleatPlane2)
             ResultObjects.Add(CleatBeamEnd)
 
             ' Reversing the vector makes the second cut face the other end.
-            MiddlePoint.Multiply(-1)
+            OffsetVector.Multiply(-1)
             BoltPoint.setFrom(Purlin2RefPoint2)
-            BoltPoint.Add(MiddlePoint)
-            CleatPlane2.CreateFromPointAndNormal(BoltPoint, MiddlePoint)
+            BoltPoint.Add(OffsetVector)
+            CleatPlane2.CreateFromPointAndNormal(BoltPoint, OffsetVector)
             CleatBeamEnd = apexTie.addBeamShortening(eBeamEnd.eBeamEnd_2, CleatPlane2)
             ResultObjects.Add(CleatBeamEnd)
         End If
@@ -1256,50 +1256,50 @@ Public Class ZenreNiaRoofApexTie
             '   Position the holes on the slender web of PURLIN1
             '
             CleatMiterCS.setFrom(SystemCS1)
-            MiddlePoint.setFrom(CleatMiterCS.ZAxis)
-            MiddlePoint.Normalize()
+            OffsetVector.setFrom(CleatMiterCS.ZAxis)
+            OffsetVector.Normalize()
             ' Above 15 degrees the reference already sits at GaugeLine1 + GaugeLine2, so the
             ' half-gauge shift goes the other way. Both cases centre on GaugeLine1 + GaugeLine2/2
             ' - Height/2.
-            MiddlePoint.Multiply(PurlinData.GaugeLine2 / 2)
+            OffsetVector.Multiply(PurlinData.GaugeLine2 / 2)
             If RoofSlope1 > 15 Then
-                MiddlePoint.Multiply(-1)
+                OffsetVector.Multiply(-1)
             End If
             BoltPoint.setFrom(Purlin1RefPoint)
-            BoltPoint.Add(MiddlePoint)
+            BoltPoint.Add(OffsetVector)
             CleatMiterCS.Origin = BoltPoint
             CleatMiterCS.RotateCSAroundX(1.5707963267948966)
             '
             'create the holes on PURLIN1
             '
             HoleRole = ThisJoint.CreateRole("Hole#1")
-            Dim MRRHole As AstSTEELAUTOMATIONLib.Hole
-            MRRHole = Purlin1.CreateHolePattern(HoleRole, eHoleType.eRound, ePatternArranger.eRectangular, ApexStrutData.WebBoltsDiameter + 2, eBeamEnd.eBeamEnd_0, CleatMiterCS)
+            Dim Purlin1Hole As AstSTEELAUTOMATIONLib.Hole
+            Purlin1Hole = Purlin1.CreateHolePattern(HoleRole, eHoleType.eRound, ePatternArranger.eRectangular, ApexStrutData.WebBoltsDiameter + 2, eBeamEnd.eBeamEnd_0, CleatMiterCS)
             ' Two holes at GaugeLine2 spacing match the purlin's two web gauge lines.
-            MRRHole.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 2)
-            ResultObjects.Add(MRRHole)
+            Purlin1Hole.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 2)
+            ResultObjects.Add(Purlin1Hole)
 
             '
             '   Position the holes on the slender web of PURLIN2
             '
             CleatMiterCS.setFrom(SystemCS2)
-            MiddlePoint.setFrom(CleatMiterCS.ZAxis)
-            MiddlePoint.Normalize()
-            MiddlePoint.Multiply(PurlinData.GaugeLine2 / 2)
+            OffsetVector.setFrom(CleatMiterCS.ZAxis)
+            OffsetVector.Normalize()
+            OffsetVector.Multiply(PurlinData.GaugeLine2 / 2)
             If RoofSlope1 > 15 Then
-                MiddlePoint.Multiply(-1)
+                OffsetVector.Multiply(-1)
             End If
             BoltPoint.setFrom(Purlin2RefPoint)
-            BoltPoint.Add(MiddlePoint)
+            BoltPoint.Add(OffsetVector)
             CleatMiterCS.Origin = BoltPoint
             CleatMiterCS.RotateCSAroundX(1.5707963267948966)
             '
             'create the holes on PURLIN2
             '
-            Dim MRRHole2 As AstSTEELAUTOMATIONLib.Hole
-            MRRHole2 = Purlin2.CreateHolePattern(HoleRole, eHoleType.eRound, ePatternArranger.eRectangular, ApexStrutData.WebBoltsDiameter + 2, eBeamEnd.eBeamEnd_0, CleatMiterCS)
-            MRRHole2.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 2)
-            ResultObjects.Add(MRRHole2)
+            Dim Purlin2Hole As AstSTEELAUTOMATIONLib.Hole
+            Purlin2Hole = Purlin2.CreateHolePattern(HoleRole, eHoleType.eRound, ePatternArranger.eRectangular, ApexStrutData.WebBoltsDiameter + 2, eBeamEnd.eBeamEnd_0, CleatMiterCS)
+            Purlin2Hole.SetRectangularArrangerInfo(0, PurlinData.GaugeLine2, 1, 2)
+            ResultObjects.Add(Purlin2Hole)
         End If
     End Sub
 End Class

@@ -28,16 +28,16 @@ Public Overrides Sub UpdateDisplay()
     ' above keeps the control events from saving while the fields are filled.
     m_ThisRule.Joint.LoadData(m_ThisRule)
 
-    PlateThicknessEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateThickness
-    PlateWidthEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateWidth
-    PlateEndDistanceEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateEndDistance
-    WeldSizeEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).FinPlateWeldSize
-    VerticalRailGapEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnGap
-    VerticalRailEndDistanceEdit.DoubleValue = DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnEndDistance
+    PlateThicknessEdit.DoubleValue = m_ThisRule.VCRatColumnPlateThickness
+    PlateWidthEdit.DoubleValue = m_ThisRule.VCRatColumnPlateWidth
+    PlateEndDistanceEdit.DoubleValue = m_ThisRule.VCRatColumnPlateEndDistance
+    WeldSizeEdit.DoubleValue = m_ThisRule.FinPlateWeldSize
+    VerticalRailGapEdit.DoubleValue = m_ThisRule.VCRatColumnGap
+    VerticalRailEndDistanceEdit.DoubleValue = m_ThisRule.VCRatColumnEndDistance
 
     ' The fields are editable only when there is no top hat and the fixing method is "FinPlate".
     ' Every other case leaves them read-only.
-    If DirectCast(m_ThisRule,ZenreNiaVCRatColumn).UseTopHat = False AndAlso DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnFixingMethodDummy = "FinPlate" Then
+    If m_ThisRule.UseTopHat = False AndAlso m_ThisRule.VCRatColumnFixingMethodDummy = "FinPlate" Then
 
         PlateThicknessEdit.Enabled = True
         PlateWidthEdit.Enabled = True
@@ -62,9 +62,9 @@ End Sub
         ' Skips both while UpdateDisplay is filling the fields and when the value equals the one
         ' already held, so only a real edit saves and rebuilds. The other handlers follow the same
         ' pattern.
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateThickness = Me.PlateThicknessEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.VCRatColumnPlateThickness = Me.PlateThicknessEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateThickness = Me.PlateThicknessEdit.DoubleValue
+        m_ThisRule.VCRatColumnPlateThickness = Me.PlateThicknessEdit.DoubleValue
         ' Saves before rebuilding so the rebuild works from the new value.
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
@@ -76,9 +76,9 @@ End Sub
 
 
     Private Sub PlateWidthEdit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PlateWidthEdit.ValueChanged
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateWidth = Me.PlateWidthEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.VCRatColumnPlateWidth = Me.PlateWidthEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateWidth = Me.PlateWidthEdit.DoubleValue
+        m_ThisRule.VCRatColumnPlateWidth = Me.PlateWidthEdit.DoubleValue
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
 
@@ -87,9 +87,9 @@ End Sub
 
 
     Private Sub PlateEndDistanceEdit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PlateEndDistanceEdit.ValueChanged
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateEndDistance = Me.PlateEndDistanceEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.VCRatColumnPlateEndDistance = Me.PlateEndDistanceEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnPlateEndDistance = Me.PlateEndDistanceEdit.DoubleValue
+        m_ThisRule.VCRatColumnPlateEndDistance = Me.PlateEndDistanceEdit.DoubleValue
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
 
@@ -98,9 +98,9 @@ End Sub
 
 
     Private Sub WeldSizeEdit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles WeldSizeEdit.ValueChanged
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).FinPlateWeldSize = Me.WeldSizeEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.FinPlateWeldSize = Me.WeldSizeEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).FinPlateWeldSize = Me.WeldSizeEdit.DoubleValue
+        m_ThisRule.FinPlateWeldSize = Me.WeldSizeEdit.DoubleValue
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
 
@@ -109,9 +109,9 @@ End Sub
 
 
     Private Sub VerticalRailGapEdit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerticalRailGapEdit.ValueChanged
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnGap = Me.VerticalRailGapEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.VCRatColumnGap = Me.VerticalRailGapEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnGap = Me.VerticalRailGapEdit.DoubleValue
+        m_ThisRule.VCRatColumnGap = Me.VerticalRailGapEdit.DoubleValue
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
 
@@ -120,9 +120,9 @@ End Sub
 
 
     Private Sub VerticalRailEndDistanceEdit_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles VerticalRailEndDistanceEdit.ValueChanged
-        If m_IsInitialising = True OrElse DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnEndDistance = Me.VerticalRailEndDistanceEdit.DoubleValue Then Exit Sub
+        If m_IsInitialising = True OrElse m_ThisRule.VCRatColumnEndDistance = Me.VerticalRailEndDistanceEdit.DoubleValue Then Exit Sub
 
-        DirectCast(m_ThisRule,ZenreNiaVCRatColumn).VCRatColumnEndDistance = Me.VerticalRailEndDistanceEdit.DoubleValue
+        m_ThisRule.VCRatColumnEndDistance = Me.VerticalRailEndDistanceEdit.DoubleValue
         m_ThisRule.Joint.SaveData(m_ThisRule)
         m_ThisRule.Joint.UpdateDrivenConstruction()
 

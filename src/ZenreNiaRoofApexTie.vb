@@ -597,9 +597,9 @@ Public Class ZenreNiaRoofApexTie
         '
         BoltCS = New DSCGEOMCOMLib.CS3dClass
         BoltCS.setFrom(SystemCS1)
-        ' Angles are in radians, and 1.5707963267948966 is pi/2.
-        BoltCS.RotateCSAroundY(1.5707963267948966)
-        BoltCS.RotateCSAroundX(1.5707963267948966 * -1)
+        ' Angles are in radians.
+        BoltCS.RotateCSAroundY(Math.PI / 2)
+        BoltCS.RotateCSAroundX(Math.PI / 2 * -1)
         '
         '   Create a new role
         '
@@ -645,7 +645,7 @@ Public Class ZenreNiaRoofApexTie
             OffsetVector.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * BottomCleatDirection)
             BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the holes for apexCleat1 to connect to PURLIN1
             '
@@ -670,7 +670,7 @@ Public Class ZenreNiaRoofApexTie
             OffsetVector.Multiply(ApexStrutData.TieOffset * BottomCleatDirection)
             BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the bolt for apexCleat1
             '
@@ -724,8 +724,8 @@ Public Class ZenreNiaRoofApexTie
         ' The extra half turn about Z makes the second cleat face the other way from the first,
         ' which is why its X offsets below carry an extra -1.
         BoltCS.RotateCSAroundZ(Math.PI)
-        BoltCS.RotateCSAroundY(1.5707963267948966)
-        BoltCS.RotateCSAroundX(1.5707963267948966)
+        BoltCS.RotateCSAroundY(Math.PI / 2)
+        BoltCS.RotateCSAroundX(Math.PI / 2)
         '
         '   Create a new role
         '
@@ -765,7 +765,7 @@ Public Class ZenreNiaRoofApexTie
             OffsetVector.Multiply((ApexStrutData.SetoutDistance + ApexStrutData.BottomCleatThickness) * -1 * BottomCleatDirection)
             BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the holes for apexCleat2 to connect to PURLIN2
             '
@@ -789,7 +789,7 @@ Public Class ZenreNiaRoofApexTie
             OffsetVector.Multiply(ApexStrutData.TieOffset * -1 * BottomCleatDirection)
             BoltPoint.Add(OffsetVector)
             BoltCS.Origin = BoltPoint
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the bolt for apexCleat2
             '
@@ -886,12 +886,12 @@ Public Class ZenreNiaRoofApexTie
         '   Create the rigid apex tie
         '
         BoltCS.setFrom(SystemCS1)
-        BoltCS.RotateCSAroundZ(1.5707963267948966)
+        BoltCS.RotateCSAroundZ(Math.PI / 2)
 
         If MirrorApexTie Then
             BoltCS.RotateCSAroundX(Math.PI)
         Else
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
         End If
         m_RigidApexTieRole = ConstructionHelpers.ConstructRole(RigidApexRoleName & "#4" & m_RowCount, eClassType.ctBentBeam, False)
         RoofAntiSagBase1.EnableBeamAttributes(m_RigidApexTieRole)
@@ -910,7 +910,7 @@ Public Class ZenreNiaRoofApexTie
         '   Create the holes for the Apex brace and cleat
         '
         BoltCS.setFrom(SystemCS1)
-        BoltCS.RotateCSAroundY(1.5707963267948966)
+        BoltCS.RotateCSAroundY(Math.PI / 2)
         BoltCS.Origin = Purlin1AntiSagCutPoint
         ' The pattern is turned back by 15 degrees, which is half of the 30 degree slot arc below.
         BoltCS.RotateCSAroundZ(-15 * Math.PI / 180)
@@ -933,7 +933,7 @@ Public Class ZenreNiaRoofApexTie
         '
         BoltCS.setFrom(RigidApexTie.getSysCSMid())
         If MirrorApexTie Then
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             BoltCS.RotateCSAroundY(Math.PI)
         End If
         BoltPoint.setFrom(Purlin1AntiSagCutPoint)
@@ -974,7 +974,7 @@ Public Class ZenreNiaRoofApexTie
         ResultObjects.Add(CleatBolt)
 
         BoltCS.setFrom(SystemCS2)
-        BoltCS.RotateCSAroundY(1.5707963267948966)
+        BoltCS.RotateCSAroundY(Math.PI / 2)
 
         BoltCS.Origin = Purlin2AntiSagCutPoint
         BoltCS.RotateCSAroundZ(-15 * Math.PI / 180)
@@ -988,7 +988,7 @@ Public Class ZenreNiaRoofApexTie
         '
         BoltCS.setFrom(RigidApexTie.getSysCSMid())
         If MirrorApexTie Then
-            BoltCS.RotateCSAroundX(1.5707963267948966)
+            BoltCS.RotateCSAroundX(Math.PI / 2)
             BoltCS.RotateCSAroundY(Math.PI)
         End If
         BoltPoint.setFrom(Purlin2AntiSagCutPoint)
@@ -1268,7 +1268,7 @@ Public Class ZenreNiaRoofApexTie
             BoltPoint.setFrom(Purlin1RefPoint)
             BoltPoint.Add(OffsetVector)
             CleatMiterCS.Origin = BoltPoint
-            CleatMiterCS.RotateCSAroundX(1.5707963267948966)
+            CleatMiterCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the holes on PURLIN1
             '
@@ -1292,7 +1292,7 @@ Public Class ZenreNiaRoofApexTie
             BoltPoint.setFrom(Purlin2RefPoint)
             BoltPoint.Add(OffsetVector)
             CleatMiterCS.Origin = BoltPoint
-            CleatMiterCS.RotateCSAroundX(1.5707963267948966)
+            CleatMiterCS.RotateCSAroundX(Math.PI / 2)
             '
             'create the holes on PURLIN2
             '
